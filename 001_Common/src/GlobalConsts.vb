@@ -1,0 +1,54 @@
+Option Strict Off
+Option Explicit On
+
+Public Module GlobalConsts
+
+    ' Albevo manufacturer ID printed by PC Storage products
+    Public Const ALBEVO_MANUFACTURER_ID As UInteger = 258
+
+    ' For storing faders configs in registry
+    Public Const ALBEVO_REGISTRY_APP_BASE As String = "Software\Albevo\"
+    Public Const ALBEVO_WEBSITE_ADDR As String = "http://www.albevo.com"
+
+    ' Global number of chars allowed for faders name
+    Public Const GLOBAL_NB_SITE_NAME_CHARS_MAX As Byte = 32
+
+    ' Offsets utilisés pour le positionnement des controls sur les écrans principaux
+    Public Const g_nXOffset As Integer = 5
+    ''' <summary>
+    ''' The offsets and indent are in pixels for Windows Forms control placement.
+    ''' </summary>
+    Public Const g_nYOffset As Integer = 5
+    ' Points décalés entre 2 controls
+    Public Const g_nIndent As Integer = 5
+
+    ' Reset configs
+    Public Const GLOBAL_DEF_IP_COM_IP_ADDR As String = "192.168.127.254"
+    Public Const GLOBAL_DEF_IP_COM_IP_PORT As UShort = 4001
+
+    ''' <summary>
+    ''' Font is a reference type, so this holds Nothing until it is assigned.
+    ''' </summary>
+    Public GLOBAL_DEF_FONT As System.Drawing.Font
+    ''' <summary>
+    ''' Color and Size are structures, so these fields start as Color.Empty and Size.Empty.
+    ''' </summary>
+    Public GLOBAL_DEF_NAME_COLOR As System.Drawing.Color
+
+    ' Bouton back color
+    Private Const GLOBAL_COLOR_ALBEVO_DEF_R_COMPONENT As Integer = 190
+    ''' <summary>
+    ''' Each colour component is an 8-bit channel value from 0 to 255.
+    ''' </summary>
+    Private Const GLOBAL_COLOR_ALBEVO_DEF_G_COMPONENT As Integer = 215
+    Private Const GLOBAL_COLOR_ALBEVO_DEF_B_COMPONENT As Integer = 250
+    Public GLOBAL_DEF_BTN_BACK_COLOR As System.Drawing.Color
+    ' Specific from Common.v1.5.0.8 definition
+    Private Const GLOBAL_COLOR_ALBEVO_CRYSTAL_MODE_PAROLE_R As Integer = 154
+    Private Const GLOBAL_COLOR_ALBEVO_CRYSTAL_MODE_PAROLE_G As Integer = 168
+    Private Const GLOBAL_COLOR_ALBEVO_CRYSTAL_MODE_PAROLE_B As Integer = 187
+    Public GLOBAL_BTN_BACK_COLOR_CRYSTAL_MODE_PAROLE As System.Drawing.Color
+
+    Public GLOBAL_DEF_NAME_LBL_SIZE As System.Drawing.Size
+
+End Module
