@@ -61,7 +61,7 @@ Public Class Translations
         Me.m_sOkTxt = "Ok"
 
         Select Case p_tLanguage
-            Case Common.GlobalDefs.LANGUAGE_T.FR
+            Case Common.GlobalDefs.LANGUAGE_T.LANGUAGE_FR
                 Me.m_sCancelTxt = "Annuler"
 
                 Me.m_sAliasTxt = "Alias"
@@ -104,7 +104,7 @@ Public Class Translations
                 Me.m_sIncorrectCodeErrTxt = "Code incorrect"
                 Me.m_sIncorrectAdminPasswordErrTxt = "Mot de passe administrateur incorrect"
 
-            Case Common.GlobalDefs.LANGUAGE_T.ES
+            Case Common.GlobalDefs.LANGUAGE_T.LANGUAGE_ES
                 Me.m_sCancelTxt = "Cancelar"
 
                 Me.m_sAliasTxt = "Alias"

@@ -58,7 +58,7 @@ Public Class UserRightsCapture
   Private Sub UserRightsCapture_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
     ' Focus is set here because the Focus calls made from the constructor run before the form is
     ' visible.
-    If m_tUserRightsLevelTmp = Common.GlobalDefs.USER_RIGHTS_LEVEL_T.ADMIN_LEVEL Then
+    If m_tUserRightsLevelTmp = Common.GlobalDefs.USER_RIGHTS_LEVEL_T.USER_RIGHTS_LEVEL_ADMIN Then
       txtPassword.Focus()
     Else
       btnOk.Focus()
@@ -67,7 +67,7 @@ Public Class UserRightsCapture
 
   Private Sub UpdCtrlsState(ByVal p_tUserRightsLevel As Common.GlobalDefs.USER_RIGHTS_LEVEL_T)
     Select Case p_tUserRightsLevel
-      Case Common.GlobalDefs.USER_RIGHTS_LEVEL_T.USER_LEVEL
+      Case Common.GlobalDefs.USER_RIGHTS_LEVEL_T.USER_RIGHTS_LEVEL_NORMAL_USER
         If rbNormalUser.Checked = False Then
           rbNormalUser.Checked = True
         End If
@@ -85,7 +85,7 @@ Public Class UserRightsCapture
 
         btnOk.Focus()
 
-      Case Common.GlobalDefs.USER_RIGHTS_LEVEL_T.ADMIN_LEVEL
+      Case Common.GlobalDefs.USER_RIGHTS_LEVEL_T.USER_RIGHTS_LEVEL_ADMIN
         If rbNormalUser.Checked = True Then
           rbNormalUser.Checked = False
         End If
@@ -125,7 +125,7 @@ Public Class UserRightsCapture
       Exit Sub
     End If
 
-    m_tUserRightsLevel = Common.GlobalDefs.USER_RIGHTS_LEVEL_T.ADMIN_LEVEL
+    m_tUserRightsLevel = Common.GlobalDefs.USER_RIGHTS_LEVEL_T.USER_RIGHTS_LEVEL_ADMIN
     Me.Close()
   End Sub
 #End Region
@@ -136,7 +136,7 @@ Public Class UserRightsCapture
   End Sub
 
   Private Sub btnOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOk.Click
-    If m_tUserRightsLevelTmp = Common.GlobalDefs.USER_RIGHTS_LEVEL_T.USER_LEVEL Then
+    If m_tUserRightsLevelTmp = Common.GlobalDefs.USER_RIGHTS_LEVEL_T.USER_RIGHTS_LEVEL_NORMAL_USER Then
       Me.Close()
       Exit Sub
     End If
@@ -155,20 +155,20 @@ Public Class UserRightsCapture
 
   Private Sub rbUser_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles rbNormalUser.Click
     ' Returning early keeps a repeat click from clearing a password already typed.
-    If m_tUserRightsLevelTmp = Common.GlobalDefs.USER_RIGHTS_LEVEL_T.USER_LEVEL Then
+    If m_tUserRightsLevelTmp = Common.GlobalDefs.USER_RIGHTS_LEVEL_T.USER_RIGHTS_LEVEL_NORMAL_USER Then
       Exit Sub
     End If
 
-    m_tUserRightsLevelTmp = Common.GlobalDefs.USER_RIGHTS_LEVEL_T.USER_LEVEL
+    m_tUserRightsLevelTmp = Common.GlobalDefs.USER_RIGHTS_LEVEL_T.USER_RIGHTS_LEVEL_NORMAL_USER
     UpdCtrlsState(m_tUserRightsLevelTmp)
   End Sub
 
   Private Sub rbAdmin_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles rbAdmin.Click
-    If m_tUserRightsLevelTmp = Common.GlobalDefs.USER_RIGHTS_LEVEL_T.ADMIN_LEVEL Then
+    If m_tUserRightsLevelTmp = Common.GlobalDefs.USER_RIGHTS_LEVEL_T.USER_RIGHTS_LEVEL_ADMIN Then
       Exit Sub
     End If
 
-    m_tUserRightsLevelTmp = Common.GlobalDefs.USER_RIGHTS_LEVEL_T.ADMIN_LEVEL
+    m_tUserRightsLevelTmp = Common.GlobalDefs.USER_RIGHTS_LEVEL_T.USER_RIGHTS_LEVEL_ADMIN
     UpdCtrlsState(m_tUserRightsLevelTmp)
   End Sub
 #End Region
