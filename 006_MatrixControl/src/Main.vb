@@ -1349,7 +1349,7 @@ Public Class Main
     ''' Convert.ToByte of the enum. Each member's value must therefore equal its channel count. The
     ''' default is 8 inputs and 16 outputs.
     ''' </summary>
-    Private Sub InitCurrMatrixParams(Optional ByVal p_tNbAudioIns As XX3XXXDefs.XX3XXX_NB_AUDIO_INS_T = XX3XXXDefs.XX3XXX_NB_AUDIO_INS_T.XX3XXX_NB_AUDIO_INS_8, _
+    Private Sub InitCurrMatrixParams(Optional ByVal p_tNbAudioIns As XX3XXXDefs.XX3XXX_NB_AUDIO_INS_T = XX3XXXDefs.XX3XXX_NB_AUDIO_INS_T.XX3XXX_NB_INS_8, _
                                      Optional ByVal p_tNbAudioOuts As XX3XXXDefs.XX3XXX_NB_AUDIO_OUTS_T = XX3XXXDefs.XX3XXX_NB_AUDIO_OUTS_T.XX3XXX_NB_AUDIO_OUTS_16)
 
         ' Initialisation des paramètres courants de la XX3XXX
@@ -2362,7 +2362,7 @@ Public Class Main
 
 
         ' Mise à jour de la validation
-        If p_tMatrixConfig.m_tNbAudioIns = XX3XXXDefs.XX3XXX_NB_AUDIO_INS_T.XX3XXX_NB_AUDIO_INS_8 And p_tMatrixConfig.m_tNbAudioOuts = XX3XXXDefs.XX3XXX_NB_AUDIO_OUTS_T.XX3XXX_NB_AUDIO_OUTS_16 Then
+        If p_tMatrixConfig.m_tNbAudioIns = XX3XXXDefs.XX3XXX_NB_AUDIO_INS_T.XX3XXX_NB_INS_8 And p_tMatrixConfig.m_tNbAudioOuts = XX3XXXDefs.XX3XXX_NB_AUDIO_OUTS_T.XX3XXX_NB_AUDIO_OUTS_16 Then
             ' Without super-user mode, only growth is offered. 8x16 has no choice, 8x8 can go to
             ' 8x16, 4x4 can go to 8x8 or 8x16, and 6x4 hides the whole Resizing entry. Super users
             ' can pick any size except the current one.
@@ -2375,7 +2375,7 @@ Public Class Main
                 mnuResizing4x4.Enabled = False
             End If
 
-        ElseIf p_tMatrixConfig.m_tNbAudioIns = XX3XXXDefs.XX3XXX_NB_AUDIO_INS_T.XX3XXX_NB_AUDIO_INS_8 And p_tMatrixConfig.m_tNbAudioOuts = XX3XXXDefs.XX3XXX_NB_AUDIO_OUTS_T.XX3XXX_NB_AUDIO_OUTS_8 Then
+        ElseIf p_tMatrixConfig.m_tNbAudioIns = XX3XXXDefs.XX3XXX_NB_AUDIO_INS_T.XX3XXX_NB_INS_8 And p_tMatrixConfig.m_tNbAudioOuts = XX3XXXDefs.XX3XXX_NB_AUDIO_OUTS_T.XX3XXX_NB_AUDIO_OUTS_8 Then
             mnuResizing8x8.Enabled = False
 
             If Not g_tUserRightsConfig.m_bSuperUserMode Then
@@ -2543,7 +2543,7 @@ Public Class Main
         If Not SelectConfigFileForReading(sCfgFilePath, sErrMsg) Then GoTo ERR_LoadConfig
 
         ' Récupération de la configuration
-        m_tNextXX3XXXParams.Initialize(XX3XXXDefs.XX3XXX_NB_AUDIO_INS_T.XX3XXX_NB_AUDIO_INS_8, XX3XXXDefs.XX3XXX_NB_AUDIO_OUTS_T.XX3XXX_NB_AUDIO_OUTS_16)
+        m_tNextXX3XXXParams.Initialize(XX3XXXDefs.XX3XXX_NB_AUDIO_INS_T.XX3XXX_NB_INS_8, XX3XXXDefs.XX3XXX_NB_AUDIO_OUTS_T.XX3XXX_NB_AUDIO_OUTS_16)
 
         ' Chargement des la configuration
         If Not Config.LoadConfig(sCfgFilePath, m_tNextXX3XXXParams, sErrMsg) Then
@@ -3718,7 +3718,7 @@ ERR_HtmlExportCurrConfig:
     Private Sub checkMatrixUnlock(ByVal p_tnMatrix As TreeNode)
 
         If currentMatrixIsDN3816Locked() Then
-            ResizeMatrix(XX3XXXDefs.XX3XXX_NB_AUDIO_INS_T.XX3XXX_NB_AUDIO_INS_8, XX3XXXDefs.XX3XXX_NB_AUDIO_OUTS_T.XX3XXX_NB_AUDIO_OUTS_16, p_tnMatrix)
+            ResizeMatrix(XX3XXXDefs.XX3XXX_NB_AUDIO_INS_T.XX3XXX_NB_INS_8, XX3XXXDefs.XX3XXX_NB_AUDIO_OUTS_T.XX3XXX_NB_AUDIO_OUTS_16, p_tnMatrix)
         End If
 
     End Sub
