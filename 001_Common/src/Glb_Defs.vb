@@ -1,4 +1,7 @@
 Public Module GlobalDefs
+    ' Marks of the %name% placeholders in the translated texts
+    Public Const txtREPLACE_START As String = "%"
+    Public Const txtREPLACE_END As String = "%"
     '****************************************************************************
     'User Rights Definitions
     '****************************************************************************

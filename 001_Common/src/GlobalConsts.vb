@@ -27,13 +27,13 @@ Public Module GlobalConsts
     Public Const GLOBAL_DEF_IP_COM_IP_PORT As UShort = 4001
 
     ''' <summary>
-    ''' Font is a reference type, so this holds Nothing until it is assigned.
+    ''' The default font of the names and captions built in code.
     ''' </summary>
-    Public GLOBAL_DEF_FONT As System.Drawing.Font
+    Public GLOBAL_DEF_FONT As System.Drawing.Font = New System.Drawing.Font("Verdana", 8.25!)
     ''' <summary>
-    ''' Color and Size are structures, so these fields start as Color.Empty and Size.Empty.
+    ''' The colour of the name labels.
     ''' </summary>
-    Public GLOBAL_DEF_NAME_COLOR As System.Drawing.Color
+    Public GLOBAL_DEF_NAME_COLOR As System.Drawing.Color = System.Drawing.Color.DodgerBlue
 
     ' Bouton back color
     Private Const GLOBAL_COLOR_ALBEVO_DEF_R_COMPONENT As Integer = 190
@@ -42,13 +42,13 @@ Public Module GlobalConsts
     ''' </summary>
     Private Const GLOBAL_COLOR_ALBEVO_DEF_G_COMPONENT As Integer = 215
     Private Const GLOBAL_COLOR_ALBEVO_DEF_B_COMPONENT As Integer = 250
-    Public GLOBAL_DEF_BTN_BACK_COLOR As System.Drawing.Color
+    Public GLOBAL_DEF_BTN_BACK_COLOR As System.Drawing.Color = System.Drawing.Color.FromArgb(GLOBAL_COLOR_ALBEVO_DEF_R_COMPONENT, GLOBAL_COLOR_ALBEVO_DEF_G_COMPONENT, GLOBAL_COLOR_ALBEVO_DEF_B_COMPONENT)
     ' Specific from Common.v1.5.0.8 definition
     Private Const GLOBAL_COLOR_ALBEVO_CRYSTAL_MODE_PAROLE_R As Integer = 154
     Private Const GLOBAL_COLOR_ALBEVO_CRYSTAL_MODE_PAROLE_G As Integer = 168
     Private Const GLOBAL_COLOR_ALBEVO_CRYSTAL_MODE_PAROLE_B As Integer = 187
-    Public GLOBAL_BTN_BACK_COLOR_CRYSTAL_MODE_PAROLE As System.Drawing.Color
+    Public GLOBAL_BTN_BACK_COLOR_CRYSTAL_MODE_PAROLE As System.Drawing.Color = System.Drawing.Color.FromArgb(GLOBAL_COLOR_ALBEVO_CRYSTAL_MODE_PAROLE_R, GLOBAL_COLOR_ALBEVO_CRYSTAL_MODE_PAROLE_G, GLOBAL_COLOR_ALBEVO_CRYSTAL_MODE_PAROLE_B)
 
-    Public GLOBAL_DEF_NAME_LBL_SIZE As System.Drawing.Size
+    Public GLOBAL_DEF_NAME_LBL_SIZE As System.Drawing.Size = New System.Drawing.Size(62, 14)
 
 End Module

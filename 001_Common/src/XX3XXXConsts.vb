@@ -56,6 +56,8 @@ Public Module XX3XXXConsts
     ' maximum of Alpha Numeric Keys
     Public Const XX3XXX_NB_MAX_GX3016_KEYS As Byte = 16
     Public Const XX3XXX_NB_MAX_GX3016_KEYS_INDEX As Byte = XX3XXX_NB_MAX_GX3016_KEYS - 1
+    ' sources de détection de modulation (musique, parole)
+    Public Const XX3XXX_NB_MAX_MOD_DETECT_SOURCES As Byte = 2
 
     ' maximum de coefficients du filtre FIR
     Public Const XX3XXX_NB_MAX_FILTER_COEFFS As UInt16 = 512

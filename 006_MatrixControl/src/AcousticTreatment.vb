@@ -827,7 +827,7 @@ Public Class AcousticTreatment
         If Not XX3XXXMatrixDriverApi.SetAcousticTreatment(tAcousticTreatment.m_nCode, tAcousticTreatment.m_nNbOuts, nFirstOutNum, tAcousticTreatment.m_nNbBlocks, tAcousticTreatment.m_nBlockSize, anCoeffs(0)) Then
             ' The message is always shown in ENGLISH, whatever language the dialog was opened
             ' with.
-            Misc.ShowErrMsgBox(LANGUAGE_T.ENGLISH, "Envoi des coefficients vers la matrice")
+            Misc.ShowErrMsgBox(LANGUAGE_T.LANGUAGE_EN, "Envoi des coefficients vers la matrice")
         End If
 
         ' Informations are unlock

@@ -16,7 +16,7 @@ Public Class AudioInput
     ''' </summary>
     Private m_bActionInProgr As Boolean = False
     Private m_bConnected As Boolean = False
-    Private m_tComType As COM_TYPE_T = COM_TYPE_T.COM_TYPE_MATRIX
+    Private m_tComType As COM_TYPE_T = COM_TYPE_T.COM_TYPE_RS232
     Private m_tAudioInput As AUDIO_INPUT_T ' Holds the params info of the AudioInput - never Nothing
     Private m_tBassTrebleSettings As BassTrebleSettings = Nothing
     Private m_tNoiseGateSettings As NoiseGateSettings = Nothing
@@ -274,7 +274,7 @@ Public Class AudioInput
 
     Public Sub UpdCtrlsHostSystem()
         ' The name label is disabled for this host system type.
-        If (Main.CurrHostSystemType = DN3816_HOST_SYSTEM_TYPE_T.DN3816_HOST_ENGESYSTEM_M32) Then
+        If (Main.CurrHostSystemType = DN3816_HOST_SYSTEM_TYPE_T.DN3816_HOST_SYSTEM_MULTIDNSUPERVISION) Then
             If (lblName.Enabled) Then lblName.Enabled = False
         Else
             If (lblName.Enabled = False) Then lblName.Enabled = True
@@ -322,7 +322,7 @@ Public Class AudioInput
             If (XX3XXXMatrixDriverApi.SetInVolume(m_tAudioInput.m_nIndex, CType(oTrackBar.Value, Short), m_tAudioInput.m_tVolume.m_bMute)) Then
                 ' Only the matrix connection type applies the sent value locally here. Other
                 ' connection types leave the stored level unchanged.
-                If (m_tComType = COM_TYPE_T.COM_TYPE_MATRIX) Then
+                If (m_tComType = COM_TYPE_T.COM_TYPE_RS232) Then
                     OnIndInVolume(oTrackBar.Value, Convert.ToByte(m_tAudioInput.m_tVolume.m_bMute))
                 End If
             Else
@@ -406,7 +406,7 @@ Public Class AudioInput
 
         If (m_bConnected) Then
             If (XX3XXXMatrixDriverApi.SetInVolume(m_tAudioInput.m_nIndex, CType(oTrackBar.Value, Short), chkMute.Checked)) Then
-                If (m_tComType = COM_TYPE_T.COM_TYPE_MATRIX) Then
+                If (m_tComType = COM_TYPE_T.COM_TYPE_RS232) Then
                     OnIndInVolume(oTrackBar.Value, Convert.ToByte(chkMute.Checked))
                 End If
             Else

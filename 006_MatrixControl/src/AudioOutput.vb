@@ -315,7 +315,7 @@ Public Class AudioOutput
 
     Public Sub UpdCtrlsHostSystem()
 
-        If Main.CurrHostSystemType = DN3816_HOST_SYSTEM_TYPE_T.DN3816_HOST_SYSTEM_TYPE_OUT Then
+        If Main.CurrHostSystemType = DN3816_HOST_SYSTEM_TYPE_T.DN3816_HOST_SYSTEM_MULTIDNSUPERVISION Then
 
             If Me.lblName.Enabled Then
                 Me.lblName.Enabled = False
@@ -585,7 +585,7 @@ Public Class AudioOutput
     End Sub
 
     Private Function IsDefTestSignal() As Boolean
-        If Me.m_tAudioOutput.m_tSignalTestState = SIGNAL_TEST_STATE_T.SIGNAL_TEST_STATE_NONE Then
+        If Me.m_tAudioOutput.m_tSignalTestState = SIGNAL_TEST_STATE_T.STS_OFF Then
             Return True
         End If
         Return False

@@ -139,9 +139,9 @@ Public Class AudioOutputCrystal
                 If m_bTypeOccupant <> 0 Then
                     ' Every source type except car, test and text gets the parole colour. And
                     ' evaluates all three comparisons, reading the same element each time.
-                    If Main.CurrMatrixParams.m_tSourcesTypes(m_bTypeOccupant - 1) <> Common.XX3XXXDefs.SOURCE_TYPE_T.SOURCE_TYPE_CAR _
-                       And Main.CurrMatrixParams.m_tSourcesTypes(m_bTypeOccupant - 1) <> Common.XX3XXXDefs.SOURCE_TYPE_T.SOURCE_TYPE_TEST _
-                       And Main.CurrMatrixParams.m_tSourcesTypes(m_bTypeOccupant - 1) <> Common.XX3XXXDefs.SOURCE_TYPE_T.SOURCE_TYPE_TEXT Then
+                    If Main.CurrMatrixParams.m_tSourcesTypes(m_bTypeOccupant - 1) <> Common.XX3XXXDefs.SOURCE_TYPE_T.SOURCE_TYPE_PERSISTENT_MUSIC _
+                       And Main.CurrMatrixParams.m_tSourcesTypes(m_bTypeOccupant - 1) <> Common.XX3XXXDefs.SOURCE_TYPE_T.SOURCE_TYPE_MODULATION_DETECTION_MUSIC _
+                       And Main.CurrMatrixParams.m_tSourcesTypes(m_bTypeOccupant - 1) <> Common.XX3XXXDefs.SOURCE_TYPE_T.SOURCE_TYPE_REMOTE_CONTROL_MUSIC Then
 
                         btnCrystal.BackColor = Common.GlobalConsts.GLOBAL_BTN_BACK_COLOR_CRYSTAL_MODE_PAROLE
                     End If

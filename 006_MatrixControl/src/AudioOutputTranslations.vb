@@ -119,7 +119,7 @@ Public Class AudioOutputTranslations
         Select Case p_tLanguage
             ' Only French and Spanish have their own branch. Every other LANGUAGE_T value takes
             ' the English texts.
-            Case Common.GlobalDefs.LANGUAGE_T.LANGUAGE_FRENCH
+            Case Common.GlobalDefs.LANGUAGE_T.LANGUAGE_FR
 
                 ' Frequently used texts
                 m_sttCrystal_i_Txt = "Crystal - " & m_sOut_i_Txt
@@ -181,7 +181,7 @@ Public Class AudioOutputTranslations
                 ' The two NewLines leave an empty line between the warning and the question.
                 m_sAlertCrystalUnknowDeleteErrTxt = "Attention vous allez écraser un algorithme Crystal inconnu" + System.Environment.NewLine + System.Environment.NewLine + "Confirmez-vous ?"
 
-            Case Common.GlobalDefs.LANGUAGE_T.LANGUAGE_SPANISH
+            Case Common.GlobalDefs.LANGUAGE_T.LANGUAGE_ES
 
                 ' Frequently used texts
                 m_sttCrystal_i_Txt = "Crystal - " & m_sOut_i_Txt

@@ -44,7 +44,7 @@ Public Class BassTrebleSettings
     Public Sub UpdCtrlsHostSystem()
         ' For the HWC816 host type, both sliders and both text boxes are locked. Any other type
         ' unlocks them.
-        If (Main.CurrHostSystemType = Common.XX3XXXDefs.DN3816_HOST_SYSTEM_TYPE_T.HWC816) Then
+        If (Main.CurrHostSystemType = Common.XX3XXXDefs.DN3816_HOST_SYSTEM_TYPE_T.DN3816_HOST_SYSTEM_MULTIDNSUPERVISION) Then
             If (oBassLevelTrackBar.Enabled) Then
                 oBassLevelTrackBar.Enabled = False
             End If

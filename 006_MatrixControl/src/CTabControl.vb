@@ -10,40 +10,40 @@ Partial Public Class CTabControl : Inherits CTabPolling
     Private m_tOutsGrp As GroupBox
 
     'Audio inputs controls table
-    Private m_tAudioInputs(CType(MATRIX_LIMITS_T.MATRIX_LIMITS_MAX_AUDIO_INS_NUMBER - 1, Byte)) As AudioInput
+    Private m_tAudioInputs(CType(XX3XXX_NB_MAX_AUDIO_INPUTS - 1, Byte)) As AudioInput
 
     'Audio outputs controls table
-    Private m_tAudioOutputs(CType(MATRIX_LIMITS_T.MATRIX_LIMITS_MAX_AUDIO_OUTS_NUMBER - 1, Byte)) As AudioOutput
+    Private m_tAudioOutputs(CType(XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1, Byte)) As AudioOutput
 
     'Current output sources table
-    Private m_tabCurrOutOccup(CType(MATRIX_LIMITS_T.MATRIX_LIMITS_MAX_AUDIO_OUTS_NUMBER - 1, Byte)) As Byte
+    Private m_tabCurrOutOccup(CType(XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1, Byte)) As Byte
 
     'Current audio inputs efficients levels table
-    Private m_tabCurrInEffLevel(CType(MATRIX_LIMITS_T.MATRIX_LIMITS_MAX_AUDIO_INS_NUMBER - 1, Byte)) As Int16
+    Private m_tabCurrInEffLevel(CType(XX3XXX_NB_MAX_AUDIO_INPUTS - 1, Byte)) As Int16
 
     'Current audio outputs efficients levels table
-    Private m_tabCurrOutEffLevel(CType(MATRIX_LIMITS_T.MATRIX_LIMITS_MAX_AUDIO_OUTS_NUMBER - 1, Byte)) As Int16
+    Private m_tabCurrOutEffLevel(CType(XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1, Byte)) As Int16
 
     'Audio outputs occupation table
-    Private m_tabOutOccup(CType(MATRIX_LIMITS_T.MATRIX_LIMITS_MAX_AUDIO_OUTS_NUMBER - 1, Byte)) As Byte
+    Private m_tabOutOccup(CType(XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1, Byte)) As Byte
 
     'Audio outputs priority table
-    Private m_tabOutOccupPrio(CType(MATRIX_LIMITS_T.MATRIX_LIMITS_MAX_AUDIO_OUTS_NUMBER - 1, Byte)) As Byte
+    Private m_tabOutOccupPrio(CType(XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1, Byte)) As Byte
 
     'Audio audio outputs volume table
-    Private m_tabVol(CType(Math.Max(CType(MATRIX_LIMITS_T.MATRIX_LIMITS_MAX_AUDIO_INS_NUMBER - 1, Byte), CType(MATRIX_LIMITS_T.MATRIX_LIMITS_MAX_AUDIO_OUTS_NUMBER - 1, Byte)), Byte)) As Int16
+    Private m_tabVol(CType(Math.Max(CType(XX3XXX_NB_MAX_AUDIO_INPUTS - 1, Byte), CType(XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1, Byte)), Byte)) As Int16
 
     'Audio audio outputs mute table
-    Private m_tabMute(CType(Math.Max(CType(MATRIX_LIMITS_T.MATRIX_LIMITS_MAX_AUDIO_INS_NUMBER - 1, Byte), CType(MATRIX_LIMITS_T.MATRIX_LIMITS_MAX_AUDIO_OUTS_NUMBER - 1, Byte)), Byte)) As Byte
+    Private m_tabMute(CType(Math.Max(CType(XX3XXX_NB_MAX_AUDIO_INPUTS - 1, Byte), CType(XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1, Byte)), Byte)) As Byte
 
     'Audio inputs efficients levels table
-    Private m_tabInEffLevel(CType(MATRIX_LIMITS_T.MATRIX_LIMITS_MAX_AUDIO_INS_NUMBER - 1, Byte)) As Int16
+    Private m_tabInEffLevel(CType(XX3XXX_NB_MAX_AUDIO_INPUTS - 1, Byte)) As Int16
 
     'Audio outputs efficients levels table
-    Private m_tabOutEffLevel(CType(MATRIX_LIMITS_T.MATRIX_LIMITS_MAX_AUDIO_OUTS_NUMBER - 1, Byte)) As Int16
+    Private m_tabOutEffLevel(CType(XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1, Byte)) As Int16
 
     'Names
-    Private m_tabName(CType(Math.Max(CType(MATRIX_LIMITS_T.MATRIX_LIMITS_MAX_AUDIO_INS_NUMBER - 1, Byte), CType(MATRIX_LIMITS_T.MATRIX_LIMITS_MAX_AUDIO_OUTS_NUMBER - 1, Byte)), Byte)) As String
+    Private m_tabName(CType(Math.Max(CType(XX3XXX_NB_MAX_AUDIO_INPUTS - 1, Byte), CType(XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1, Byte)), Byte)) As String
 
     'Noise gate level
     Private _nNoiseGateLevel As Int16
@@ -85,7 +85,7 @@ Partial Public Class CTabControl : Inherits CTabPolling
     '''''''''''''''''''''''''''''''''''''''
     Public Sub New(ByVal p_tLanguage As Common.GlobalDefs.LANGUAGE_T)
         'Tab initialization
-        InitTab(Main.TAB_MODULE_INDEX_T.TAB_MODULE_INDEX_CONTROL, p_tLanguage)
+        Initialize(Main.TAB_MODULE_INDEX_T.TAB_MODULE_INDEX_CONTROL, p_tLanguage)
         ' Current levels start out of range so that the first poll updates every meter.
         InitEffLevelsVariables()
         ' This page polls every 30 ms, roughly 33 times per second, so level meters follow the
@@ -103,7 +103,7 @@ Partial Public Class CTabControl : Inherits CTabPolling
         Dim nNdx As Byte
 
         'At startup there is no occupation on the outputs
-        For nNdx = 0 To CType(MATRIX_LIMITS_T.MATRIX_LIMITS_MAX_AUDIO_OUTS_NUMBER - 1, Byte)
+        For nNdx = 0 To CType(XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1, Byte)
             m_tabCurrOutOccup(nNdx) = 0
             m_tabOutOccup(nNdx) = 0
             m_tabOutOccupPrio(nNdx) = 0
@@ -117,7 +117,7 @@ Partial Public Class CTabControl : Inherits CTabPolling
         m_tOutsGrp.Text = Translations.m_sOutsTxt
 
         'instanciate inputs controls group
-        For nNdx = 0 To CType(MATRIX_LIMITS_T.MATRIX_LIMITS_MAX_AUDIO_INS_NUMBER - 1, Byte)
+        For nNdx = 0 To CType(XX3XXX_NB_MAX_AUDIO_INPUTS - 1, Byte)
             ' Channel names are passed only when the strip is created; UpdCtrls later supplies
             ' the remaining settings.
             m_tAudioInputs(nNdx) = _
@@ -125,25 +125,25 @@ Partial Public Class CTabControl : Inherits CTabPolling
         Next
 
         'instanciate outputs controls group
-        For nNdx = 0 To CType(MATRIX_LIMITS_T.MATRIX_LIMITS_MAX_AUDIO_OUTS_NUMBER - 1, Byte)
+        For nNdx = 0 To CType(XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1, Byte)
             m_tAudioOutputs(nNdx) = _
                 New AudioOutputCrystal(nNdx, Main.CurrMatrixParams.m_tAudioOutputs(nNdx).m_sName, Main.g_tCurrLanguage, Main.g_ttNames)
         Next
 
         'Add corresponding controls in the corresponding box (inputs or outputs group boxes)
-        Dim nInsWidth As Object = 10 + MATRIX_LIMITS_T.MATRIX_LIMITS_MAX_AUDIO_INS_NUMBER * m_tAudioInputs(0).Size.Width
+        Dim nInsWidth As Object = 10 + XX3XXX_NB_MAX_AUDIO_INPUTS * m_tAudioInputs(0).Size.Width
         ' The extra 20 px leave room for the group caption above the strip row.
         Dim nInsHeight As Object = 20 + m_tAudioInputs(0).Size.Height
         m_tInsGrp.Size = New Size(nInsWidth, nInsHeight)
         m_tInsGrp.Location = New Point(5, 5)
 
-        Dim nOutsWidth As Object = 10 + MATRIX_LIMITS_T.MATRIX_LIMITS_MAX_AUDIO_OUTS_NUMBER * m_tAudioOutputs(0).Size.Width
+        Dim nOutsWidth As Object = 10 + XX3XXX_NB_MAX_AUDIO_OUTPUTS * m_tAudioOutputs(0).Size.Width
         Dim nOutsHeight As Object = 20 + m_tAudioOutputs(0).Size.Height
         m_tOutsGrp.Size = New Size(nOutsWidth, nOutsHeight)
         ' The outputs box starts 5 px below the inputs box, which itself sits at y = 5.
         m_tOutsGrp.Location = New Point(5, 10 + m_tInsGrp.Size.Height)
 
-        For nNdx = 0 To CType(MATRIX_LIMITS_T.MATRIX_LIMITS_MAX_AUDIO_INS_NUMBER - 1, Byte)
+        For nNdx = 0 To CType(XX3XXX_NB_MAX_AUDIO_INPUTS - 1, Byte)
             ' Strips sit side by side from x = 5, 15 px below the caption. For example, strip
             ' 2 of width 70 lands at x = 145.
             Dim pLocation As Object = New Point(5 + nNdx * m_tAudioInputs(nNdx).Size.Width, 15)
@@ -152,7 +152,7 @@ Partial Public Class CTabControl : Inherits CTabPolling
             m_tInsGrp.Controls.Add(m_tAudioInputs(nNdx))
         Next
 
-        For nNdx = 0 To CType(MATRIX_LIMITS_T.MATRIX_LIMITS_MAX_AUDIO_OUTS_NUMBER - 1, Byte)
+        For nNdx = 0 To CType(XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1, Byte)
             Dim pLocation As Object = New Point(5 + nNdx * m_tAudioOutputs(nNdx).Size.Width, 15)
 
             m_tAudioOutputs(nNdx).Location = pLocation
@@ -171,7 +171,7 @@ Partial Public Class CTabControl : Inherits CTabPolling
         Dim nNdx As Byte
 
         'take care of the audio inputs, channel per channel
-        For nNdx = 0 To CType(MATRIX_LIMITS_T.MATRIX_LIMITS_MAX_AUDIO_INS_NUMBER - 1, Byte)
+        For nNdx = 0 To CType(XX3XXX_NB_MAX_AUDIO_INPUTS - 1, Byte)
             ' Each strip receives its enable flag and the connection state together with its
             ' parameters, so a disabled or offline channel can show that state.
             m_tAudioInputs(nNdx).SetParams(Main.g_tComType, Main.CurrMatrixParams.m_tConfig.m_tAudioInsEnable(nNdx), Main.g_bConnected, _
@@ -179,7 +179,7 @@ Partial Public Class CTabControl : Inherits CTabPolling
         Next
 
         'take care of the audio outputs, channel per channel
-        For nNdx = 0 To CType(MATRIX_LIMITS_T.MATRIX_LIMITS_MAX_AUDIO_OUTS_NUMBER - 1, Byte)
+        For nNdx = 0 To CType(XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1, Byte)
             m_tAudioOutputs(nNdx).SetParams(Main.g_tComType, Main.CurrMatrixParams.m_tConfig.m_tAudioOutsEnable(nNdx), Main.g_bConnected, _
 Main.CurrMatrixParams.m_tAudioOutputs(nNdx))
         Next
@@ -188,11 +188,11 @@ Main.CurrMatrixParams.m_tAudioOutputs(nNdx))
     Private Sub UpdCtrlsHostSystem()
         Dim nIter As Byte
 
-        For nIter = 0 To CType(MATRIX_LIMITS_T.MATRIX_LIMITS_MAX_AUDIO_INS_NUMBER - 1, Byte)
+        For nIter = 0 To CType(XX3XXX_NB_MAX_AUDIO_INPUTS - 1, Byte)
             m_tAudioInputs(nIter).UpdCtrlsHostSystem()
         Next
 
-        For nIter = 0 To CType(MATRIX_LIMITS_T.MATRIX_LIMITS_MAX_AUDIO_OUTS_NUMBER - 1, Byte)
+        For nIter = 0 To CType(XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1, Byte)
             m_tAudioOutputs(nIter).UpdCtrlsHostSystem()
         Next
     End Sub
@@ -213,13 +213,13 @@ Main.CurrMatrixParams.m_tAudioOutputs(nNdx))
         ByVal p_bConnected As Boolean)
         Dim nNdx As Byte
 
-        For nNdx = 0 To CType(MATRIX_LIMITS_T.MATRIX_LIMITS_MAX_AUDIO_INS_NUMBER - 1, Byte)
+        For nNdx = 0 To CType(XX3XXX_NB_MAX_AUDIO_INPUTS - 1, Byte)
             If Main.CurrMatrixParams.m_tConfig.m_tAudioInsEnable(nNdx) <> False Then
                 m_tAudioInputs(nNdx).SetComState(False)
             End If
         Next
 
-        For nNdx = 0 To CType(MATRIX_LIMITS_T.MATRIX_LIMITS_MAX_AUDIO_OUTS_NUMBER - 1, Byte)
+        For nNdx = 0 To CType(XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1, Byte)
             If Main.CurrMatrixParams.m_tConfig.m_tAudioOutsEnable(nNdx) <> False Then
                 m_tAudioOutputs(nNdx).SetComState(False)
             End If
@@ -307,13 +307,13 @@ Main.CurrMatrixParams.m_tAudioOutputs(nNdx))
 
         'Initialize all current levels to an out of range value so that they are forced to
         'the correct value the 1st time they are updated
-        For nNdx = 0 To CType(MATRIX_LIMITS_T.MATRIX_LIMITS_MAX_AUDIO_INS_NUMBER - 1, Byte)
+        For nNdx = 0 To CType(XX3XXX_NB_MAX_AUDIO_INPUTS - 1, Byte)
             ' The value must differ from any level the device can report, otherwise the first
             ' comparison in UpdCtrlsEffLevels would skip the meter update.
             m_tabCurrInEffLevel(nNdx) = 100
         Next
 
-        For nNdx = 0 To CType(MATRIX_LIMITS_T.MATRIX_LIMITS_MAX_AUDIO_OUTS_NUMBER - 1, Byte)
+        For nNdx = 0 To CType(XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1, Byte)
             m_tabCurrOutEffLevel(nNdx) = 100
         Next
     End Sub
@@ -324,7 +324,7 @@ Main.CurrMatrixParams.m_tAudioOutputs(nNdx))
     Private Sub UpdCtrlsEffLevels()
         Dim nNdx As Byte
 
-        For nNdx = 0 To CType(MATRIX_LIMITS_T.MATRIX_LIMITS_MAX_AUDIO_INS_NUMBER - 1, Byte)
+        For nNdx = 0 To CType(XX3XXX_NB_MAX_AUDIO_INPUTS - 1, Byte)
             ' Disabled channels are skipped, so their cached current level and their meter
             ' keep their previous values.
             If Main.CurrMatrixParams.m_tConfig.m_tAudioInsEnable(nNdx) = False Then
@@ -347,7 +347,7 @@ Main.CurrMatrixParams.m_tAudioOutputs(nNdx))
             End If
         Next
 
-        For nNdx = 0 To CType(MATRIX_LIMITS_T.MATRIX_LIMITS_MAX_AUDIO_OUTS_NUMBER - 1, Byte)
+        For nNdx = 0 To CType(XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1, Byte)
             If Main.CurrMatrixParams.m_tConfig.m_tAudioOutsEnable(nNdx) = False Then
                 Continue For
             End If
@@ -370,7 +370,7 @@ Main.CurrMatrixParams.m_tAudioOutputs(nNdx))
     Private Sub UpdCtrlsOutsOccups()
         Dim nNdx As Byte
 
-        For nNdx = 0 To CType(MATRIX_LIMITS_T.MATRIX_LIMITS_MAX_AUDIO_OUTS_NUMBER - 1, Byte)
+        For nNdx = 0 To CType(XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1, Byte)
             If Main.CurrMatrixParams.m_tConfig.m_tAudioOutsEnable(nNdx) = False Then
                 Continue For
             End If

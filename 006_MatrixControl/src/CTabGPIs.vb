@@ -28,7 +28,7 @@ Partial Public Class CTabGPIs : Inherits CTabPolling
    '
    Public Sub New(ByVal p_tLanguage As GlobalDefs.LANGUAGE_T)
 
-      InitTab(Main.TAB_MODULE_INDEX_T.TAB_MODULE_INDEX_GPIS, p_tLanguage)
+      Initialize(Main.TAB_MODULE_INDEX_T.TAB_MODULE_INDEX_GPIS, p_tLanguage)
 
       ' The tick handler is attached once, here; InitCtrls must not add it again.
       AddHandler PollingTimer.Tick, AddressOf OnPollingTimerElapsed
@@ -421,7 +421,7 @@ Partial Public Class CTabGPIs : Inherits CTabPolling
       ElseIf (p_nOutIndex >= p_tNbAudioOuts) And (p_nOutIndex < CByte(p_tNbAudioOuts + 16)) Then
          ConvertOutNumIndexToNum = CByte(CByte(Convert.ToByte(p_nOutIndex) - p_tNbAudioOuts) + 1)
       Else
-         Call ShowErrMsgBox(GlobalDefs.LANGUAGE_T.EN_ENGLISH, "DEBUG ERROR: Invalid Audio Output Index")
+         Call ShowErrMsgBox(GlobalDefs.LANGUAGE_T.LANGUAGE_EN, "DEBUG ERROR: Invalid Audio Output Index")
       End If
 
    End Function
@@ -445,14 +445,14 @@ Partial Public Class CTabGPIs : Inherits CTabPolling
             ' Example: index 1 on a group gives 128, and day/night (9) on a group gives 136.
             ConvertFuncIndexToCode = CType(CByte(p_nFuncIndex + 128 - 1), GPI_FUNCTION_CODE_T)
          Else
-            Call ShowErrMsgBox(GlobalDefs.LANGUAGE_T.EN_ENGLISH, "DEBUG ERROR: Invalid Audio Output Index")
+            Call ShowErrMsgBox(GlobalDefs.LANGUAGE_T.LANGUAGE_EN, "DEBUG ERROR: Invalid Audio Output Index")
          End If
       End If
 
       ' With four inputs the combo list is shorter than the code table, so entries above 2 are
       ' shifted. Example, assuming four inputs are listed: index 3 gives code 5, and index 5
       ' (day/night) gives code 9.
-      If p_tNbAudioIns = XX3XXX_NB_AUDIO_INS_T.EN_NB_AUDIO_INS_4 Then
+      If p_tNbAudioIns = XX3XXX_NB_AUDIO_INS_T.XX3XXX_NB_INS_4 Then
          If p_nFuncIndex > 4 Then
             ConvertFuncIndexToCode = CType(CByte(ConvertFuncIndexToCode + 4), GPI_FUNCTION_CODE_T)
          ElseIf p_nFuncIndex > 2 Then
@@ -462,7 +462,7 @@ Partial Public Class CTabGPIs : Inherits CTabPolling
 
       ' With six inputs only day/night and mute need shifting. Example: index 7 gives 9 and index
       ' 8 gives 10.
-      If p_tNbAudioIns = XX3XXX_NB_AUDIO_INS_T.EN_NB_AUDIO_INS_6 Then
+      If p_tNbAudioIns = XX3XXX_NB_AUDIO_INS_T.XX3XXX_NB_INS_6 Then
          If p_nFuncIndex > 6 Then
             ConvertFuncIndexToCode = CType(CByte(ConvertFuncIndexToCode + 2), GPI_FUNCTION_CODE_T)
          End If
@@ -541,7 +541,7 @@ Partial Public Class CTabGPIs : Inherits CTabPolling
 
             ' In the four-input configuration, input n above 2 sits at combo position n - 2 (input
             ' 5 at position 3). This mirrors the +2 shift in ConvertFuncIndexToCode.
-            If Main.CurrMatrixParams.m_tConfig.m_tNbAudioIns = XX3XXX_NB_AUDIO_INS_T.EN_NB_AUDIO_INS_4 And AudIndex > 2 Then
+            If Main.CurrMatrixParams.m_tConfig.m_tNbAudioIns = XX3XXX_NB_AUDIO_INS_T.XX3XXX_NB_INS_4 And AudIndex > 2 Then
                AudComboIndex = CByte(AudIndex - 2)
             Else
                AudComboIndex = AudIndex
@@ -692,7 +692,7 @@ Partial Public Class CTabGPIs : Inherits CTabPolling
    Private Sub UpdCtrlsHostSystem()
 
       ' Check if the host system type allow modifying such information...
-      If Main.CurrHostSystemType = DN3816_HOST_SYSTEM_TYPE_T.DN3816_HOST_SYSTEM_TYPE_NETROUTE2000 Then
+      If Main.CurrHostSystemType = DN3816_HOST_SYSTEM_TYPE_T.DN3816_HOST_SYSTEM_MULTIDNSUPERVISION Then
          ' not allowed
          If m_btnApply.Enabled Then
             ' This host type must not receive GPI changes, so Apply stays disabled while it is

@@ -15,17 +15,17 @@ Partial Public Class CTabGPOs
 #Region "Declarations"
    Private m_tFuncLbl As Label
    Private m_tInsLbl As Label
-   Private m_tInLbl(CInt(GPO_INS_NB_MAX_PER_GPO) - 1) As Label
-   Private m_tInNameLbl(CInt(GPO_INS_NB_MAX_PER_GPO) - 1) As Label
+   Private m_tInLbl(CInt(XX3XXX_NB_MAX_AUDIO_INPUTS) - 1) As Label
+   Private m_tInNameLbl(CInt(XX3XXX_NB_MAX_AUDIO_INPUTS) - 1) As Label
    Private m_tOutLbl As Label
-   Private m_tGPOLbl(GPO_OUTS_NB_MAX - 1) As Label
-   Private m_tFuncCmb(GPO_OUTS_NB_MAX - 1) As ComboBox
-   Private m_tOutCmb(GPO_OUTS_NB_MAX - 1) As ComboBox
+   Private m_tGPOLbl(XX3XXX_NB_MAX_GPOS - 1) As Label
+   Private m_tFuncCmb(XX3XXX_NB_MAX_GPOS - 1) As ComboBox
+   Private m_tOutCmb(XX3XXX_NB_MAX_GPOS - 1) As ComboBox
    ''' <summary>
    ''' The checkbox grid is indexed as (GPO row, input). The other row arrays have one entry per
    ''' GPO.
    ''' </summary>
-   Private m_tInChk(GPO_OUTS_NB_MAX - 1, GPO_INS_NB_MAX_PER_GPO - 1) As CheckBox
+   Private m_tInChk(XX3XXX_NB_MAX_GPOS - 1, XX3XXX_NB_MAX_AUDIO_INPUTS - 1) As CheckBox
    Private m_btnReset As Button
    Private m_btnApply As Button
 
@@ -33,12 +33,12 @@ Partial Public Class CTabGPOs
    Private m_ttGlobal As New ToolTip
 
    ' Control info
-   Private m_nCurrFuncCodes(GPO_OUTS_NB_MAX - 1) As Short
+   Private m_nCurrFuncCodes(XX3XXX_NB_MAX_GPOS - 1) As Short
 
    ' Current GPO Config
-   Private _tabFuncCode(GPO_OUTS_NB_MAX - 1) As Byte
-   Private _tabInNum(GPO_OUTS_NB_MAX - 1) As Byte
-   Private _tabOutNum(GPO_OUTS_NB_MAX - 1) As Byte
+   Private _tabFuncCode(XX3XXX_NB_MAX_GPOS - 1) As Byte
+   Private _tabInNum(XX3XXX_NB_MAX_GPOS - 1) As Byte
+   Private _tabOutNum(XX3XXX_NB_MAX_GPOS - 1) As Byte
 
 
 #End Region
@@ -52,7 +52,7 @@ Partial Public Class CTabGPOs
 #Region "Methods"
 
    Public Sub New(ByVal p_tLanguage As LANGUAGE_T)
-      InitTab(Main.TAB_MODULE_INDEX_T.TAB_MODULE_INDEX_GPOS, p_tLanguage)
+      Initialize(Main.TAB_MODULE_INDEX_T.TAB_MODULE_INDEX_GPOS, p_tLanguage)
 
       ' The tick handler is added once per instance. Polling itself starts in TabEnter when
       ' connected and again after an online Apply.
@@ -113,7 +113,7 @@ Partial Public Class CTabGPOs
          .Text = Translations.m_sInsTxt
       End With
 
-      For byInit As Byte = 0 To GPO_INS_NB_MAX_PER_GPO - 1
+      For byInit As Byte = 0 To XX3XXX_NB_MAX_AUDIO_INPUTS - 1
          m_tInLbl(byInit) = New Label
          With m_tInLbl(byInit)
             .AutoSize = False
@@ -144,7 +144,7 @@ Partial Public Class CTabGPOs
       End With
 
 
-      For byInit As Byte = 0 To GPO_OUTS_NB_MAX - 1
+      For byInit As Byte = 0 To XX3XXX_NB_MAX_GPOS - 1
          m_tGPOLbl(byInit) = New Label
          With m_tGPOLbl(byInit)
             .AutoSize = False
@@ -174,7 +174,7 @@ Partial Public Class CTabGPOs
             .DropDownStyle = ComboBoxStyle.DropDownList
          End With
 
-         For byInit2 As Byte = 0 To GPO_INS_NB_MAX_PER_GPO - 1
+         For byInit2 As Byte = 0 To XX3XXX_NB_MAX_AUDIO_INPUTS - 1
             m_tInChk(byInit, byInit2) = New CheckBox
             With m_tInChk(byInit, byInit2)
                ' An empty checkbox's preferred size covers just the box, and that size sets the
@@ -217,7 +217,7 @@ Partial Public Class CTabGPOs
       nInsLblWidth = CInt(Fix(tLblSize.Width) + 2)
 
       ' In Lbl
-      tLblSize = Main.g_tGraphics.MeasureString(Translations.m_sIn_i_Txt.Replace("%sInIndex%", GPO_INS_NB_MAX_PER_GPO.ToString), GLOBAL_DEF_FONT)
+      tLblSize = Main.g_tGraphics.MeasureString(Translations.m_sIn_i_Txt.Replace("%sInIndex%", XX3XXX_NB_MAX_AUDIO_INPUTS.ToString), GLOBAL_DEF_FONT)
       ' The highest input number gives the widest In label.
       nInLblHeight = CInt(Fix(tLblSize.Height) + 2)
       nInLblWidth = CInt(Fix(tLblSize.Width) + 2)
@@ -235,7 +235,7 @@ Partial Public Class CTabGPOs
 
       ' GPO Lbl
       tLblSize = Main.g_tGraphics.MeasureString(m_tGPOLbl(15).Text, GLOBAL_DEF_FONT)
-      ' This is measured on the label of index 15, which must exist, so GPO_OUTS_NB_MAX must be at
+      ' This is measured on the label of index 15, which must exist, so XX3XXX_NB_MAX_GPOS must be at
       ' least 16.
       nGPOLblHeight = CInt(Fix(tLblSize.Height) + 2)
       nGPOLblWidth = CInt(Fix(tLblSize.Width) + 2)
@@ -262,7 +262,7 @@ Partial Public Class CTabGPOs
       nFuncCmbWidth = nFuncCmbWorstWidth + 25
 
       'Out Cmb
-      tComboSize = Main.g_tGraphics.MeasureString(Translations.m_sOut_i_Txt.Replace("%sOutIndex%", GPO_OUTS_NB_MAX.ToString) + " (XXXXXXXX)", GLOBAL_DEF_FONT)
+      tComboSize = Main.g_tGraphics.MeasureString(Translations.m_sOut_i_Txt.Replace("%sOutIndex%", XX3XXX_NB_MAX_GPOS.ToString) + " (XXXXXXXX)", GLOBAL_DEF_FONT)
       ' This is sized for the highest output number followed by an eight-character name in
       ' brackets.
       Dim nOutCmbWorst As Integer = CInt(Fix(tComboSize.Height) + 2)
@@ -331,7 +331,7 @@ Partial Public Class CTabGPOs
       ' This centres the Inputs heading over all input columns. The last column has no trailing
       ' gap, hence the -10. With 8 columns of 40 and a 60-pixel heading: (320 - 10 - 60) \ 2 =
       ' 125. A heading wider than the columns gives a negative offset.
-      nInsLblAdditionalXOffset = (GPO_INS_NB_MAX_PER_GPO * nColOffset - 10 - nInsLblWidth) \ 2
+      nInsLblAdditionalXOffset = (XX3XXX_NB_MAX_AUDIO_INPUTS * nColOffset - 10 - nInsLblWidth) \ 2
 
       Dim nInLblAdditionalXOffset As Integer = 0
       Dim nInLblAdditionalYOffset As Integer = 0
@@ -403,7 +403,7 @@ Partial Public Class CTabGPOs
          .Size = New Size(nOutLblWidth, nOutLblHeight)
          ' The output column starts after the GPO label column, the function column and all input
          ' columns.
-         .Location = New Point(5 + nGPOLblColOffset + nFuncColOffset + GPO_INS_NB_MAX_PER_GPO * nColOffset + 5 + nOutLblAdditionalXOffset, 5 + nInsLblRowOffset + nInLblRowOffset + 5)
+         .Location = New Point(5 + nGPOLblColOffset + nFuncColOffset + XX3XXX_NB_MAX_AUDIO_INPUTS * nColOffset + 5 + nOutLblAdditionalXOffset, 5 + nInsLblRowOffset + nInLblRowOffset + 5)
          Main.tabGPOs.Controls.Add(m_tOutLbl)
       End With
 
@@ -415,7 +415,7 @@ Partial Public Class CTabGPOs
 
       ' Input columns start after the GPO label and function columns and step by nColOffset.
       nCurrX = 5 + nGPOLblColOffset + nFuncColOffset + 5 + nInLblAdditionalXOffset
-      For byInit As Byte = 0 To GPO_INS_NB_MAX_PER_GPO - 1
+      For byInit As Byte = 0 To XX3XXX_NB_MAX_AUDIO_INPUTS - 1
          With m_tInLbl(byInit)
             .Size = New Size(nInLblWidth, nInLblHeight)
             .Location = New Point(nCurrX, 5 + nInsLblRowOffset + 5 + nInLblAdditionalYOffset)
@@ -427,7 +427,7 @@ Partial Public Class CTabGPOs
       Next byInit
 
       nCurrX = 5 + nGPOLblColOffset + nFuncColOffset + 5 + nInNameAdditionalXOffset
-      For byInit As Byte = 0 To GPO_INS_NB_MAX_PER_GPO - 1
+      For byInit As Byte = 0 To XX3XXX_NB_MAX_AUDIO_INPUTS - 1
          With m_tInNameLbl(byInit)
             .Size = New Size(nInNameLblWidth, nInNameLblHeight)
             .Location = New Point(nCurrX, 5 + nInsLblRowOffset + nInLblRowOffset + 5 + nInNameAdditionalYOffset)
@@ -441,7 +441,7 @@ Partial Public Class CTabGPOs
       ' GPO rows start under three header rows: the Inputs heading, the In labels and the input
       ' names.
       nCurrY = 5 + nInsLblRowOffset + nInLblRowOffset + nInNameLblRowOffset + 5 + nGPOLblAdditionalYOffset
-      For byInit As Byte = 0 To GPO_OUTS_NB_MAX - 1
+      For byInit As Byte = 0 To XX3XXX_NB_MAX_GPOS - 1
          With m_tGPOLbl(byInit)
             .Size = New Size(nGPOLblWidth, nGPOLblHeight)
             .Location = New Point(10, nCurrY)
@@ -453,7 +453,7 @@ Partial Public Class CTabGPOs
       Next byInit
 
       nCurrY = 5 + nInsLblRowOffset + nInLblRowOffset + nInNameLblRowOffset + 5 + nFuncCmbAdditionalYOffset
-      For byInit As Byte = 0 To GPO_OUTS_NB_MAX - 1
+      For byInit As Byte = 0 To XX3XXX_NB_MAX_GPOS - 1
          With m_tFuncCmb(byInit)
             .ItemHeight = nFuncCmbWorst
             .DropDownWidth = nFuncCmbWorstWidth
@@ -474,9 +474,9 @@ Partial Public Class CTabGPOs
       Next byInit
 
       nCurrY = 5 + nInsLblRowOffset + nInLblRowOffset + nInNameLblRowOffset + 5 + nInChkAdditionalYOffset
-      For byInit As Byte = 0 To GPO_OUTS_NB_MAX - 1
+      For byInit As Byte = 0 To XX3XXX_NB_MAX_GPOS - 1
          nCurrX = 5 + nGPOLblColOffset + nFuncColOffset + 5 + nInChkAdditionalXOffset
-         For byInit2 As Byte = 0 To GPO_INS_NB_MAX_PER_GPO - 1
+         For byInit2 As Byte = 0 To XX3XXX_NB_MAX_AUDIO_INPUTS - 1
 
             With m_tInChk(byInit, byInit2)
                .Size = New Size(nInChkWidth, nInChkHeight)
@@ -492,12 +492,12 @@ Partial Public Class CTabGPOs
       Next byInit
 
       nCurrY = 5 + nInsLblRowOffset + nInLblRowOffset + nInNameLblRowOffset + 5 + nOutCmbAdditionalYOffset
-      For byInit As Byte = 0 To GPO_OUTS_NB_MAX - 1
+      For byInit As Byte = 0 To XX3XXX_NB_MAX_GPOS - 1
          With m_tOutCmb(byInit)
             .ItemHeight = nOutCmbWorst
             .DropDownWidth = nOutCmbWorstWidth
             .Size = New Size(nOutCmbWidth, nOutCmbHeight)
-            .Location = New Point(5 + nGPOLblColOffset + nFuncColOffset + GPO_INS_NB_MAX_PER_GPO * nColOffset + 5 + nOutCmbAdditionalXOffset, nCurrY)
+            .Location = New Point(5 + nGPOLblColOffset + nFuncColOffset + XX3XXX_NB_MAX_AUDIO_INPUTS * nColOffset + 5 + nOutCmbAdditionalXOffset, nCurrY)
 
             Main.tabGPOs.Controls.Add(m_tOutCmb(byInit))
          End With
@@ -536,7 +536,7 @@ Partial Public Class CTabGPOs
       ' current input name.
       m_ttGlobal.RemoveAll()
 
-      For byInit As Byte = 0 To GPO_INS_NB_MAX_PER_GPO - 1
+      For byInit As Byte = 0 To XX3XXX_NB_MAX_AUDIO_INPUTS - 1
          If Not Main.CurrMatrixParams.m_tConfig.m_tAudioInsEnable(byInit) Then
             Continue For
          End If
@@ -567,8 +567,8 @@ Partial Public Class CTabGPOs
       Dim byOutNum As Byte = 0
 
       ' Converts a combo index to a 1-based output number, so index 3 gives 4. An index of -1
-      ' (nothing selected) or one past GPO_OUTS_NB_MAX gives 0.
-      If p_nOutIndex >= 0 And p_nOutIndex < GPO_OUTS_NB_MAX Then
+      ' (nothing selected) or one past XX3XXX_NB_MAX_GPOS gives 0.
+      If p_nOutIndex >= 0 And p_nOutIndex < XX3XXX_NB_MAX_GPOS Then
          byOutNum = CType(p_nOutIndex + 1, Byte)
       End If
 
@@ -580,7 +580,7 @@ Partial Public Class CTabGPOs
 
       ' The function code equals the list index, but only when a function is chosen and an output
       ' is selected. Index 0, or no selected output (-1), gives code 0.
-      If p_nFuncIndex > 0 And p_nOutIndex >= 0 And p_nOutIndex < GPO_OUTS_NB_MAX Then
+      If p_nFuncIndex > 0 And p_nOutIndex >= 0 And p_nOutIndex < XX3XXX_NB_MAX_GPOS Then
          tFuncCode = CType(p_nFuncIndex, GPO_FUNCTION_CODE_T)
       End If
 
@@ -591,7 +591,7 @@ Partial Public Class CTabGPOs
       Dim strOutCBString As String = ""
 
       ' Get the InName Text
-      For byInit As Byte = 0 To GPO_INS_NB_MAX_PER_GPO - 1
+      For byInit As Byte = 0 To XX3XXX_NB_MAX_AUDIO_INPUTS - 1
          If Not Main.CurrMatrixParams.m_tConfig.m_tAudioInsEnable(byInit) Then
             Continue For
          End If
@@ -602,9 +602,9 @@ Partial Public Class CTabGPOs
       Next byInit
 
       ' Get the OutCb Text
-      For byInit As Byte = 0 To GPO_OUTS_NB_MAX - 1
+      For byInit As Byte = 0 To XX3XXX_NB_MAX_GPOS - 1
          If m_tFuncCmb(byInit).SelectedIndex > 0 Then
-            For byInit2 As Byte = 0 To GPO_OUTS_NB_MAX - 1
+            For byInit2 As Byte = 0 To XX3XXX_NB_MAX_GPOS - 1
                If Not Main.CurrMatrixParams.m_tConfig.m_tAudioOutsEnable(byInit2) Then
                   Continue For
                End If
@@ -646,7 +646,7 @@ Partial Public Class CTabGPOs
          ' The grid is rebuilt only when the input or output count differs from the one last seen.
          ' The rebuild unchecks every input box, so the loop at the end must reapply the stored
          ' values.
-         For byTemp = 0 To GPO_INS_NB_MAX_PER_GPO - 1
+         For byTemp = 0 To XX3XXX_NB_MAX_AUDIO_INPUTS - 1
             bTemp = Main.CurrMatrixParams.m_tConfig.m_tAudioInsEnable(byTemp)
 
             If (m_tInLbl(byTemp).Enabled <> bTemp) Then
@@ -657,7 +657,7 @@ Partial Public Class CTabGPOs
                m_tInNameLbl(byTemp).Enabled = bTemp
             End If
 
-            For byTemp2 = 0 To GPO_OUTS_NB_MAX - 1
+            For byTemp2 = 0 To XX3XXX_NB_MAX_GPOS - 1
                If (m_tInChk(byTemp2, byTemp).Checked) Then
                   m_tInChk(byTemp2, byTemp).Checked = False
                End If
@@ -672,7 +672,7 @@ Partial Public Class CTabGPOs
             End If
          Next byTemp
 
-         For byTemp = 0 To GPO_OUTS_NB_MAX - 1
+         For byTemp = 0 To XX3XXX_NB_MAX_GPOS - 1
             bTemp = Main.CurrMatrixParams.m_tConfig.m_tGPOsEnable(byTemp)
 
             If (m_tGPOLbl(byTemp).Enabled <> bTemp) Then
@@ -704,7 +704,7 @@ Partial Public Class CTabGPOs
 
             If Not Main.CurrMatrixParams.m_tConfig.m_tGPOsEnable(byTemp) Then
                ' Dont forget to reset the Chk Boxes
-               For byTemp2 = 0 To GPO_INS_NB_MAX_PER_GPO - 1
+               For byTemp2 = 0 To XX3XXX_NB_MAX_AUDIO_INPUTS - 1
                   If Not Main.CurrMatrixParams.m_tConfig.m_tAudioInsEnable(byTemp2) Then
                      Continue For
                   End If
@@ -715,7 +715,7 @@ Partial Public Class CTabGPOs
 
                Continue For
             Else
-               For nTemp = 0 To GPO_OUTS_NB_MAX - 1
+               For nTemp = 0 To XX3XXX_NB_MAX_GPOS - 1
                   If Not Main.CurrMatrixParams.m_tConfig.m_tAudioOutsEnable(nTemp) Then
                      Continue For
                   End If
@@ -729,7 +729,7 @@ Partial Public Class CTabGPOs
 
       ' This runs on every call, whether or not the counts changed. It pushes the stored function,
       ' output and inputs of each enabled GPO into the controls.
-      For byTemp = 0 To GPO_OUTS_NB_MAX - 1
+      For byTemp = 0 To XX3XXX_NB_MAX_GPOS - 1
          If Not Main.CurrMatrixParams.m_tConfig.m_tGPOsEnable(byTemp) Then
             Continue For
          End If
@@ -753,7 +753,7 @@ Partial Public Class CTabGPOs
                   m_tOutCmb(byTemp).Enabled = False
                End If
 
-               For byTemp4 = 0 To GPO_INS_NB_MAX_PER_GPO - 1
+               For byTemp4 = 0 To XX3XXX_NB_MAX_AUDIO_INPUTS - 1
                   If Not Main.CurrMatrixParams.m_tConfig.m_tAudioInsEnable(byTemp4) Then
                      Continue For
                   End If
@@ -768,7 +768,7 @@ Partial Public Class CTabGPOs
             m_tOutCmb(byTemp).SelectedIndex = nTemp
          End If
 
-         For byTemp4 = 0 To GPO_INS_NB_MAX_PER_GPO - 1
+         For byTemp4 = 0 To XX3XXX_NB_MAX_AUDIO_INPUTS - 1
             If Not Main.CurrMatrixParams.m_tConfig.m_tAudioInsEnable(byTemp4) Then
                Continue For
             End If
@@ -783,7 +783,7 @@ Partial Public Class CTabGPOs
    End Sub
 
    Private Sub UpdCtrlsHostSystem()
-      If (Main.CurrHostSystemType = DN3816_HOST_SYSTEM_TYPE_T.DN3816_HOST_SYSTEM_NT) Then
+      If (Main.CurrHostSystemType = DN3816_HOST_SYSTEM_TYPE_T.DN3816_HOST_SYSTEM_MULTIDNSUPERVISION) Then
          ' Disabled dans NT
          If m_btnApply.Enabled Then
             m_btnApply.Enabled = False
@@ -819,7 +819,7 @@ Partial Public Class CTabGPOs
             m_tOutCmb(gpoInit).Enabled = False
          End If
 
-         For byTemp As Byte = 0 To GPO_INS_NB_MAX_PER_GPO - 1
+         For byTemp As Byte = 0 To XX3XXX_NB_MAX_AUDIO_INPUTS - 1
             If (m_tInChk(gpoInit, byTemp).Checked) Then
                m_tInChk(gpoInit, byTemp).Checked = False
             End If
@@ -839,7 +839,7 @@ Partial Public Class CTabGPOs
             m_tOutCmb(gpoInit).Enabled = True
          End If
 
-         For byTemp As Byte = 0 To GPO_INS_NB_MAX_PER_GPO - 1
+         For byTemp As Byte = 0 To XX3XXX_NB_MAX_AUDIO_INPUTS - 1
             If Not Main.CurrMatrixParams.m_tConfig.m_tAudioInsEnable(byTemp) Then
                Continue For
             End If
@@ -908,14 +908,14 @@ Partial Public Class CTabGPOs
       If Not Main.g_bConnected Then
          ' Offline, every enabled GPO row is copied into the stored config without comparison, and
          ' UpdCtrls then redisplays what was stored.
-         For byTemp = 0 To GPO_OUTS_NB_MAX - 1
+         For byTemp = 0 To XX3XXX_NB_MAX_GPOS - 1
             If Not Main.CurrMatrixParams.m_tConfig.m_tGPOsEnable(byTemp) Then
                Continue For
             End If
 
             Main.CurrMatrixParams.m_tGPOs(byTemp).m_tFuncCode = ConvertFuncIndexToCode(m_tFuncCmb(byTemp).SelectedIndex, m_tOutCmb(byTemp).SelectedIndex)
             Main.CurrMatrixParams.m_tGPOs(byTemp).m_nInsNum = 0
-            For byInsNum = 0 To GPO_INS_NB_MAX_PER_GPO - 1
+            For byInsNum = 0 To XX3XXX_NB_MAX_AUDIO_INPUTS - 1
                If m_tInChk(byTemp, byInsNum).Checked Then
                   ' This builds the same input bitmask as the online path: bit i stands for input
                   ' i + 1.
@@ -943,7 +943,7 @@ Partial Public Class CTabGPOs
       ' Polling is stopped and g_bActionInProgr is set for the whole loop, so no polling request
       ' and no second Apply or Reset runs between the SetGPOConfig calls. Both are undone after
       ' the loop.
-      For byTemp = 0 To GPO_OUTS_NB_MAX - 1
+      For byTemp = 0 To XX3XXX_NB_MAX_GPOS - 1
          If Not Main.CurrMatrixParams.m_tConfig.m_tGPOsEnable(byTemp) Then
             Continue For
          End If
@@ -953,11 +953,11 @@ Partial Public Class CTabGPOs
          byInsNum = 0
          ' byOutNum serves here as the input bit counter. It is overwritten with the real output
          ' number right after the loop.
-         For byOutNum = 0 To GPO_INS_NB_MAX_PER_GPO - 1
+         For byOutNum = 0 To XX3XXX_NB_MAX_AUDIO_INPUTS - 1
             If m_tInChk(byTemp, byOutNum).Checked Then
                ' Input i sets bit i, so checking inputs 1 and 3 gives 1 + 4 = 5. Each bit is added
                ' once, so the sum equals a bitwise Or. The Byte conversion holds only while
-               ' GPO_INS_NB_MAX_PER_GPO is at most 8.
+               ' XX3XXX_NB_MAX_AUDIO_INPUTS is at most 8.
                byInsNum = CType(byInsNum + ((1 << byOutNum)), Byte)
             End If
          Next byOutNum

@@ -28,7 +28,7 @@ Partial Public Class CTabGX3016Keys
 
     Public Sub New(ByVal p_nGX3016Index As Byte, ByVal p_tLanguage As LANGUAGE_T)
         MyBase.New()
-        Me.InitTranslations(Main.TAB_MODULE_INDEX_T.TAB_MODULE_INDEX_GX3016_1_KEYS, p_tLanguage)
+        Me.Initialize(Main.TAB_MODULE_INDEX_T.TAB_MODULE_INDEX_GX3016_1_KEYS, p_tLanguage)
         ' Attached once per instance, at construction.
         AddHandler PollingTimer.Tick, AddressOf Me.OnPollingTimerElapsed
 

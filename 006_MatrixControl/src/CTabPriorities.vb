@@ -15,17 +15,17 @@ Partial Public Class CTabPriorities
     Private m_tInsLbl As System.Windows.Forms.Label
     Private m_tOutsLbl As System.Windows.Forms.Label
 
-    Private m_tInLbl(-1 + CInt(GLOBAL_DEF_AUDIO_IN_NB_MAX)) As System.Windows.Forms.Label
-    Private m_tInNameLbl(-1 + CInt(GLOBAL_DEF_AUDIO_IN_NB_MAX)) As System.Windows.Forms.Label
+    Private m_tInLbl(-1 + CInt(XX3XXX_NB_MAX_AUDIO_INPUTS)) As System.Windows.Forms.Label
+    Private m_tInNameLbl(-1 + CInt(XX3XXX_NB_MAX_AUDIO_INPUTS)) As System.Windows.Forms.Label
 
-    Private m_tOutLbl(-1 + CInt(GLOBAL_DEF_AUDIO_OUT_NB_MAX)) As System.Windows.Forms.Label
-    Private m_tOutNameLbl(-1 + CInt(GLOBAL_DEF_AUDIO_OUT_NB_MAX)) As System.Windows.Forms.Label
+    Private m_tOutLbl(-1 + CInt(XX3XXX_NB_MAX_AUDIO_OUTPUTS)) As System.Windows.Forms.Label
+    Private m_tOutNameLbl(-1 + CInt(XX3XXX_NB_MAX_AUDIO_OUTPUTS)) As System.Windows.Forms.Label
 
     ''' <summary>
     ''' Indexed output first, then input, so m_tCmb(out, in) is the cell in row "out" and column
     ''' "in".
     ''' </summary>
-    Private m_tCmb(-1 + CInt(GLOBAL_DEF_AUDIO_OUT_NB_MAX), -1 + CInt(GLOBAL_DEF_AUDIO_IN_NB_MAX)) As System.Windows.Forms.ComboBox
+    Private m_tCmb(-1 + CInt(XX3XXX_NB_MAX_AUDIO_OUTPUTS), -1 + CInt(XX3XXX_NB_MAX_AUDIO_INPUTS)) As System.Windows.Forms.ComboBox
 
     Private m_btnReset As System.Windows.Forms.Button
     Private m_btnApply As System.Windows.Forms.Button
@@ -33,16 +33,16 @@ Partial Public Class CTabPriorities
     Private m_ttGlobal As New ToolTip
 
 
-    Private _tabInPrioValue(-1 + CInt(GLOBAL_DEF_AUDIO_IN_NB_MAX), -1 + CInt(GLOBAL_DEF_AUDIO_OUT_NB_MAX)) As Byte
+    Private _tabInPrioValue(-1 + CInt(XX3XXX_NB_MAX_AUDIO_INPUTS), -1 + CInt(XX3XXX_NB_MAX_AUDIO_OUTPUTS)) As Byte
 
-    Private _tabInPrioState(-1 + CInt(GLOBAL_DEF_AUDIO_IN_NB_MAX), -1 + CInt(GLOBAL_DEF_AUDIO_OUT_NB_MAX)) As Byte
+    Private _tabInPrioState(-1 + CInt(XX3XXX_NB_MAX_AUDIO_INPUTS), -1 + CInt(XX3XXX_NB_MAX_AUDIO_OUTPUTS)) As Byte
 
     Private _bIsPrioValueModified As Boolean = False
 
     '=================================================================
     ' Class constructor
     Public Sub New(ByVal p_tLanguage As LANGUAGE_T)
-        InitTab(Main.TAB_MODULE_INDEX_T.TAB_MODULE_INDEX_PRIORITIES, p_tLanguage)
+        Initialize(Main.TAB_MODULE_INDEX_T.TAB_MODULE_INDEX_PRIORITIES, p_tLanguage)
         ' Ticks of the inherited polling timer are routed to this tab's handler from construction
         ' on, before any control exists.
         AddHandler MyBase.PollingTimer.Tick, AddressOf Me.OnPollingTimerElapsed
@@ -114,7 +114,7 @@ Partial Public Class CTabPriorities
         m_tInsLbl.BorderStyle = BorderStyle.None
         m_tInsLbl.Text = Translations.m_sInsTxt
 
-        For bLoop = 0 To CByte(GLOBAL_DEF_AUDIO_IN_NB_MAX - 1)
+        For bLoop = 0 To CByte(XX3XXX_NB_MAX_AUDIO_INPUTS - 1)
             m_tInLbl(bLoop) = New Label
             m_tInLbl(bLoop).AutoSize = False
             m_tInLbl(bLoop).FlatStyle = Windows.Forms.FlatStyle.System
@@ -143,7 +143,7 @@ Partial Public Class CTabPriorities
         ' narrow.
         m_tOutsLbl.Text = Translations.m_sOutsTxt.Replace(" ", vbNewLine)
 
-        For bLoop = 0 To CByte(GLOBAL_DEF_AUDIO_OUT_NB_MAX - 1)
+        For bLoop = 0 To CByte(XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1)
             m_tOutLbl(bLoop) = New Label
             m_tOutLbl(bLoop).AutoSize = False
             m_tOutLbl(bLoop).FlatStyle = Windows.Forms.FlatStyle.System
@@ -162,8 +162,8 @@ Partial Public Class CTabPriorities
             m_tOutNameLbl(bLoop).Font = New Font(GLOBAL_DEF_FONT, FontStyle.Regular)
         Next bLoop
 
-        For bLoop2 = 0 To CByte(GLOBAL_DEF_AUDIO_IN_NB_MAX - 1)
-            For bLoop = 0 To CByte(GLOBAL_DEF_AUDIO_OUT_NB_MAX - 1)
+        For bLoop2 = 0 To CByte(XX3XXX_NB_MAX_AUDIO_INPUTS - 1)
+            For bLoop = 0 To CByte(XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1)
                 m_tCmb(bLoop, bLoop2) = New ComboBox
                 m_tCmb(bLoop, bLoop2).AutoSize = False
                 m_tCmb(bLoop, bLoop2).DrawMode = Windows.Forms.DrawMode.Normal
@@ -201,7 +201,7 @@ Partial Public Class CTabPriorities
         'of character to display will be used for sizing the control
         'A biggest number of character might exist but we consider that
         'this result is large enough
-        tInNbLblSize = Main.g_tGraphics.MeasureString(Translations.m_sIn_i_Txt.Replace("%sInIndex%", GLOBAL_DEF_AUDIO_IN_NB_MAX.ToString), GLOBAL_DEF_FONT)
+        tInNbLblSize = Main.g_tGraphics.MeasureString(Translations.m_sIn_i_Txt.Replace("%sInIndex%", XX3XXX_NB_MAX_AUDIO_INPUTS.ToString), GLOBAL_DEF_FONT)
         nInNbLblHeight = Fix(tInNbLblSize.Height) + 2
         nInNbLblWidth = Fix(tInNbLblSize.Width) + 2
 
@@ -222,7 +222,7 @@ Partial Public Class CTabPriorities
         'of character to display will be used for sizing the control
         'A biggest number of character might exist but we consider that
         'this result is large enough
-        tOutNbLblSize = Main.g_tGraphics.MeasureString(Translations.m_sOut_i_Txt.Replace("%sOutIndex%", GLOBAL_DEF_AUDIO_OUT_NB_MAX.ToString), GLOBAL_DEF_FONT)
+        tOutNbLblSize = Main.g_tGraphics.MeasureString(Translations.m_sOut_i_Txt.Replace("%sOutIndex%", XX3XXX_NB_MAX_AUDIO_OUTPUTS.ToString), GLOBAL_DEF_FONT)
         nOutNbLblHeight = Fix(tOutNbLblSize.Height) + 2
         nOutNbLblWidth = Fix(tOutNbLblSize.Width) + 2
 
@@ -237,7 +237,7 @@ Partial Public Class CTabPriorities
         'of character to display will be used for sizing the control
         'A biggest value might exist but we consider that
         'this result is large enough
-        tNbLblSize = Main.g_tGraphics.MeasureString(CByte(GLOBAL_DEF_AUDIO_OUT_NB_MAX - 1).ToString, GLOBAL_DEF_FONT)
+        tNbLblSize = Main.g_tGraphics.MeasureString(CByte(XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1).ToString, GLOBAL_DEF_FONT)
 
         nCmbHeight = Fix(tNbLblSize.Height) + 2
         nCmbDropDownWidth = Fix(tNbLblSize.Width) + 2
@@ -356,7 +356,7 @@ Partial Public Class CTabPriorities
         'In_i_Lbl placement
         nInLblXPos = 5 + nOutsLblHorSpacing + nOutNbLblHorSpacing + nOutNameLblHorSpacing + 5 + nInNbLblOffset
 
-        For bLoop = 0 To CByte(GLOBAL_DEF_AUDIO_IN_NB_MAX - 1)
+        For bLoop = 0 To CByte(XX3XXX_NB_MAX_AUDIO_INPUTS - 1)
             With m_tInLbl(bLoop)
                 .Size = New Size(nInNbLblWidth, nInNbLblHeight)
                 .Location = New Point(nInLblXPos, 5 + nInsLblSpacing + 5)
@@ -375,7 +375,7 @@ Partial Public Class CTabPriorities
         'In_i_NameLbl placement
         nInLblXPos = 5 + nOutsLblHorSpacing + nOutNbLblHorSpacing + nOutNameLblHorSpacing + 5 + nInNameLblOffset
 
-        For bLoop = 0 To CByte(GLOBAL_DEF_AUDIO_IN_NB_MAX - 1)
+        For bLoop = 0 To CByte(XX3XXX_NB_MAX_AUDIO_INPUTS - 1)
             With m_tInNameLbl(bLoop)
                 .Size = New Size(nNameLblWidth, nNameLblHeight)
                 .Location = New Point(nInLblXPos, 5 + nInsLblSpacing + nInNameLblSpacing + 5)
@@ -394,7 +394,7 @@ Partial Public Class CTabPriorities
         'Out_j_Lbl placement
         nOutLblYPos = 5 + nInsLblSpacing + nInNbLblSpacing + nInNameLblSpacing + 5 + nOutNbLblOffset
 
-        For bLoop = 0 To CByte(GLOBAL_DEF_AUDIO_OUT_NB_MAX - 1)
+        For bLoop = 0 To CByte(XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1)
             With m_tOutLbl(bLoop)
                 .Size = New Size(nOutNbLblWidth, nOutNbLblHeight)
                 .Location = New Point(5 + nOutsLblHorSpacing + 5, nOutLblYPos)
@@ -412,7 +412,7 @@ Partial Public Class CTabPriorities
 
         'Out_j_NameLbl placement
         nOutLblYPos = 5 + nInsLblSpacing + nInNbLblSpacing + nInNameLblSpacing + 5 + nOutNbLblOffset
-        For bLoop = 0 To CByte(GLOBAL_DEF_AUDIO_OUT_NB_MAX - 1)
+        For bLoop = 0 To CByte(XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1)
             With m_tOutNameLbl(bLoop)
                 .Size = New Size(nOutNameLblWidth, nOutNameLblHeight)
                 .Location = New Point(5 + nOutsLblHorSpacing + nOutNbLblHorSpacing + 5, nOutLblYPos)
@@ -425,12 +425,12 @@ Partial Public Class CTabPriorities
 
         nOutLblYPos = 5 + nInsLblSpacing + nInNbLblSpacing + nInNameLblSpacing + 5 + nCmbOutsOffset
 
-        For bLoop = 0 To CByte(GLOBAL_DEF_AUDIO_OUT_NB_MAX - 1)
+        For bLoop = 0 To CByte(XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1)
             ' The x position is reset for every output row. The y position is only advanced after
             ' a full row of inputs.
             nInLblXPos = 5 + nOutsLblHorSpacing + nOutNbLblHorSpacing + nOutNameLblHorSpacing + 5 + nCmbInsOffset
 
-            For bLoop2 = 0 To CByte(GLOBAL_DEF_AUDIO_IN_NB_MAX - 1)
+            For bLoop2 = 0 To CByte(XX3XXX_NB_MAX_AUDIO_INPUTS - 1)
                 m_tCmb(bLoop, bLoop2).ItemHeight = nCmbHeight
                 m_tCmb(bLoop, bLoop2).DropDownWidth = nCmbDropDownWidth
 
@@ -448,7 +448,7 @@ Partial Public Class CTabPriorities
         With m_btnReset
             .Size = New Size(nGlobalCtrlWidth, nGlobalCtrlHeight)
             ' Reset sits 10 pixels below the last output row, aligned with the first input column.
-            .Location = New Point(m_tCmb(GLOBAL_DEF_AUDIO_OUT_NB_MAX - 1, 0).Location.X, m_tCmb(GLOBAL_DEF_AUDIO_OUT_NB_MAX - 1, 0).Location.Y + m_tCmb(GLOBAL_DEF_AUDIO_OUT_NB_MAX - 1, 0).Height + 10)
+            .Location = New Point(m_tCmb(XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1, 0).Location.X, m_tCmb(XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1, 0).Location.Y + m_tCmb(XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1, 0).Height + 10)
             Main.tabPriorities.Controls.Add(m_btnReset)
 
         End With
@@ -478,11 +478,11 @@ Partial Public Class CTabPriorities
         ' Tooltips are rebuilt on every entry so that they show the current channel names.
         m_ttGlobal.RemoveAll()
 
-        For bLoop = 0 To CByte(GLOBAL_DEF_AUDIO_IN_NB_MAX - 1)
+        For bLoop = 0 To CByte(XX3XXX_NB_MAX_AUDIO_INPUTS - 1)
             m_ttGlobal.SetToolTip(m_tInLbl(bLoop), Translations.m_sIn_i_Txt.Replace("%sInIndex%", (bLoop + 1).ToString) & " (" & Main.CurrMatrixParams.m_tAudioInputs(bLoop).m_sName & ")")
         Next bLoop
 
-        For bLoop = 0 To CByte(GLOBAL_DEF_AUDIO_OUT_NB_MAX - 1)
+        For bLoop = 0 To CByte(XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1)
             m_ttGlobal.SetToolTip(m_tOutLbl(bLoop), Translations.m_sOut_i_Txt.Replace("%sOutIndex%", (bLoop + 1).ToString) & " (" & Main.CurrMatrixParams.m_tAudioOutputs(bLoop).m_sName & ")")
         Next bLoop
 
@@ -509,7 +509,7 @@ Partial Public Class CTabPriorities
         Dim bLoop As Byte
 
         ' Update disp names for audio inputs
-        For bLoop = 0 To CByte(GLOBAL_DEF_AUDIO_IN_NB_MAX - 1)
+        For bLoop = 0 To CByte(XX3XXX_NB_MAX_AUDIO_INPUTS - 1)
             If Main.CurrMatrixParams.m_tConfig.m_tAudioInsEnable(bLoop) Then
 
                 ' The text is only assigned when it differs. Disabled channels keep their label
@@ -521,7 +521,7 @@ Partial Public Class CTabPriorities
         Next bLoop
 
         ' Update disp names for audio outputs
-        For bLoop = 0 To CByte((GLOBAL_DEF_AUDIO_OUT_NB_MAX - 1))
+        For bLoop = 0 To CByte((XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1))
             If Main.CurrMatrixParams.m_tConfig.m_tAudioOutsEnable(bLoop) Then
                 If Not String.Compare(m_tOutNameLbl(bLoop).Text, Main.CurrMatrixParams.m_tAudioOutputs(bLoop).m_sNameDisplayTxt) = 0 Then
                     m_tOutNameLbl(bLoop).Text = Main.CurrMatrixParams.m_tAudioOutputs(bLoop).m_sNameDisplayTxt
@@ -545,7 +545,7 @@ Partial Public Class CTabPriorities
             NbAudioOuts = Main.CurrMatrixParams.m_tConfig.m_tNbAudioOuts
 
             ' Update ctrls for audio inputs
-            For bLoop = 0 To CByte(GLOBAL_DEF_AUDIO_IN_NB_MAX - 1)
+            For bLoop = 0 To CByte(XX3XXX_NB_MAX_AUDIO_INPUTS - 1)
                 bEnable = Main.CurrMatrixParams.m_tConfig.m_tAudioInsEnable(bLoop)
 
                 If Not m_tInLbl(bLoop).Enabled = bEnable Then
@@ -557,7 +557,7 @@ Partial Public Class CTabPriorities
                 End If
 
                 ' Update ctrls for audio outputs
-                For bLoop2 = 0 To CByte(GLOBAL_DEF_AUDIO_OUT_NB_MAX - 1)
+                For bLoop2 = 0 To CByte(XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1)
                     If Not (m_tCmb(bLoop2, bLoop).Enabled = bEnable) Then
                         m_tCmb(bLoop2, bLoop).Enabled = bEnable
                     End If
@@ -573,15 +573,15 @@ Partial Public Class CTabPriorities
                 End If
             Next bLoop
 
-            ' These are the priority choices "0" up to GLOBAL_DEF_AUDIO_OUT_NB_MAX - 1. If that
+            ' These are the priority choices "0" up to XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1. If that
             ' constant were 16, the list would be "0" to "15", matching the range accepted below.
-            ReDim sTmpArray(GLOBAL_DEF_AUDIO_OUT_NB_MAX - 1)
+            ReDim sTmpArray(XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1)
 
-            For bLoop = 0 To CByte((GLOBAL_DEF_AUDIO_OUT_NB_MAX - 1))
+            For bLoop = 0 To CByte((XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1))
                 sTmpArray(bLoop) = (bLoop).ToString()
             Next bLoop
 
-            For bLoop = 0 To CByte((GLOBAL_DEF_AUDIO_OUT_NB_MAX - 1))
+            For bLoop = 0 To CByte((XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1))
                 bEnable = Main.CurrMatrixParams.m_tConfig.m_tAudioOutsEnable(bLoop)
 
                 If Not (m_tOutLbl(bLoop).Enabled = bEnable) Then
@@ -597,7 +597,7 @@ Partial Public Class CTabPriorities
                 End If
 
                 ' Update ctrls for audio inputs
-                For bLoop2 = 0 To CByte(GLOBAL_DEF_AUDIO_IN_NB_MAX - 1)
+                For bLoop2 = 0 To CByte(XX3XXX_NB_MAX_AUDIO_INPUTS - 1)
                     If Main.CurrMatrixParams.m_tConfig.m_tAudioInsEnable(bLoop2) Then
                         If bEnable Then
                             m_tCmb(bLoop, bLoop2).Items.AddRange(CType(sTmpArray, Object()))
@@ -612,10 +612,10 @@ Partial Public Class CTabPriorities
                 Next bLoop2
             Next bLoop
         End If
-        For bLoop = 0 To CByte((GLOBAL_DEF_AUDIO_OUT_NB_MAX - 1))
+        For bLoop = 0 To CByte((XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1))
 
             If Main.CurrMatrixParams.m_tConfig.m_tAudioOutsEnable(bLoop) Then
-                For bLoop2 = 0 To CByte(GLOBAL_DEF_AUDIO_IN_NB_MAX - 1)
+                For bLoop2 = 0 To CByte(XX3XXX_NB_MAX_AUDIO_INPUTS - 1)
                     If Main.CurrMatrixParams.m_tConfig.m_tAudioInsEnable(bLoop2) Then
                         ' An out-of-range stored value is replaced by the one-based input number.
                         ' For example, input index 2 gets priority 3. This change is written back
@@ -639,7 +639,7 @@ Partial Public Class CTabPriorities
     Private Sub UpdCtrlsHostSystem()
         ' Priorities cannot be applied with this host system type, so Apply is disabled for it and
         ' enabled for any other.
-        If Main.CurrHostSystemType = DN3816_HOST_SYSTEM_TYPE_T.HOST_SYSTEM_TYPE_AND46K_WCS Then
+        If Main.CurrHostSystemType = DN3816_HOST_SYSTEM_TYPE_T.DN3816_HOST_SYSTEM_MULTIDNSUPERVISION Then
             ' Reports the currently selected host system to the interface elements
             If (m_btnApply.Enabled = True) Then
                 m_btnApply.Enabled = False
@@ -669,7 +669,7 @@ Partial Public Class CTabPriorities
             sOutPriority = nOutPriority.ToString
 
             ' Fills the whole column for this input, including cells of disabled outputs.
-            For bLoop As Byte = 0 To CByte(GLOBAL_DEF_AUDIO_OUT_NB_MAX - 1)
+            For bLoop As Byte = 0 To CByte(XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1)
                 m_tCmb(bLoop, bInLbl).Text = sOutPriority
             Next bLoop
         End If
@@ -690,7 +690,7 @@ Partial Public Class CTabPriorities
             sOutPriority = nOutPriority.ToString
 
             ' Fills the whole row for this output, including cells of disabled inputs.
-            For bLoop As Byte = 0 To CByte(GLOBAL_DEF_AUDIO_IN_NB_MAX - 1)
+            For bLoop As Byte = 0 To CByte(XX3XXX_NB_MAX_AUDIO_INPUTS - 1)
                 m_tCmb(bOutLbl, bLoop).Text = sOutPriority
             Next bLoop
         End If
@@ -724,10 +724,10 @@ Partial Public Class CTabPriorities
         ' Offline, the combo values go straight into the stored settings, and only cells where
         ' both the output and the input are enabled are written.
         If Main.g_bConnected = False Then
-            For bLoop = 0 To CByte(GLOBAL_DEF_AUDIO_OUT_NB_MAX - 1)
+            For bLoop = 0 To CByte(XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1)
                 If Not Main.CurrMatrixParams.m_tConfig.m_tAudioOutsEnable(bLoop) Then Continue For
 
-                For bLoop2 = 0 To CByte(GLOBAL_DEF_AUDIO_IN_NB_MAX - 1)
+                For bLoop2 = 0 To CByte(XX3XXX_NB_MAX_AUDIO_INPUTS - 1)
                     If Not Main.CurrMatrixParams.m_tConfig.m_tAudioInsEnable(bLoop2) Then Continue For
 
                     ' Update params
@@ -748,16 +748,16 @@ Partial Public Class CTabPriorities
 
             Main.g_bActionInProgr = True
 
-            ReDim bValues(-1 + CInt(GLOBAL_DEF_AUDIO_OUT_NB_MAX))
-            ReDim bStates(-1 + CInt(GLOBAL_DEF_AUDIO_OUT_NB_MAX))
+            ReDim bValues(-1 + CInt(XX3XXX_NB_MAX_AUDIO_OUTPUTS))
+            ReDim bStates(-1 + CInt(XX3XXX_NB_MAX_AUDIO_OUTPUTS))
             ' One request is sent per enabled input, carrying that input's priority for every
             ' output.
-            For bLoop = 0 To CByte(GLOBAL_DEF_AUDIO_IN_NB_MAX - 1)
+            For bLoop = 0 To CByte(XX3XXX_NB_MAX_AUDIO_INPUTS - 1)
                 If Not Main.CurrMatrixParams.m_tConfig.m_tAudioInsEnable(bLoop) Then Continue For
 
                 bUpdateFlag = False
 
-                For bLoop2 = 0 To CByte(GLOBAL_DEF_AUDIO_OUT_NB_MAX - 1)
+                For bLoop2 = 0 To CByte(XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1)
                     If Not Main.CurrMatrixParams.m_tConfig.m_tAudioOutsEnable(bLoop2) Then
                         ' Disabled outputs are sent as priority 0.
                         bValues(bLoop2) = 0
@@ -775,7 +775,7 @@ Partial Public Class CTabPriorities
                 If bUpdateFlag = True Then
                     ' Use Api function
                     If SetInPriorities(bLoop, bValues(0), bStates(0)) Then
-                        For bLoop3 = 0 To CByte((GLOBAL_DEF_AUDIO_OUT_NB_MAX - 1))
+                        For bLoop3 = 0 To CByte((XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1))
                             ' Only after a successful send are the stored values updated,
                             ' including the 0 for disabled outputs.
                             Main.CurrMatrixParams.m_tPriorities(bLoop3, bLoop).m_nValue = bValues(bLoop3)

@@ -46,33 +46,33 @@ Partial Public Class CTabRouting
     ''' Sized to the highest number of inputs. The configured count only enables or disables these
     ''' controls.
     ''' </summary>
-    Private m_tInLbl(GlobalDefs.XX3XXX_MAX_AUDIO_INS - 1) As Label
-    Private m_tInNameLbl(GlobalDefs.XX3XXX_MAX_AUDIO_INS - 1) As Label
+    Private m_tInLbl(XX3XXX_NB_MAX_AUDIO_INPUTS - 1) As Label
+    Private m_tInNameLbl(XX3XXX_NB_MAX_AUDIO_INPUTS - 1) As Label
 
     ' Outputs captions declarations
     Private m_tOutsLbl As Label
     ''' <summary>
     ''' Sized to the highest number of outputs, on the same rule as the inputs.
     ''' </summary>
-    Private m_tOutLbl(GlobalDefs.XX3XXX_MAX_AUDIO_OUTS - 1) As Label
-    Private m_tOutNameLbl(GlobalDefs.XX3XXX_MAX_AUDIO_OUTS - 1) As Label
+    Private m_tOutLbl(XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1) As Label
+    Private m_tOutNameLbl(XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1) As Label
 
     ' Occupations LED declarations
-    Private m_pbOccupLed(GlobalDefs.XX3XXX_MAX_AUDIO_OUTS - 1, GlobalDefs.XX3XXX_MAX_AUDIO_INS - 1) As PictureBox
+    Private m_pbOccupLed(XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1, XX3XXX_NB_MAX_AUDIO_INPUTS - 1) As PictureBox
 
     ' GPIs captions declarations
     Private m_tGPIStatesLbl As Label
-    Private m_tGPILbl(XX3XXX_MAX_GPIS - 1) As Label
-    Private m_tGPIStatesLed(XX3XXX_MAX_GPIS - 1) As PictureBox
+    Private m_tGPILbl(XX3XXX_NB_MAX_GPIS - 1) As Label
+    Private m_tGPIStatesLed(XX3XXX_NB_MAX_GPIS - 1) As PictureBox
 
     ' GPOs captions declarations
     Private m_tGPOStatesLbl As Label
-    Private m_tGPOLbl(XX3XXX_MAX_GPOS - 1) As Label
-    Private m_tGPOStatesLed(XX3XXX_MAX_GPOS - 1) As PictureBox
+    Private m_tGPOLbl(XX3XXX_NB_MAX_GPOS - 1) As Label
+    Private m_tGPOStatesLed(XX3XXX_NB_MAX_GPOS - 1) As PictureBox
 
     ' Occupations priorities captions declarations
     Private m_tOccupsPriosLbl As Label
-    Private m_tOccupPrioLbl(GlobalDefs.XX3XXX_MAX_AUDIO_OUTS - 1) As Label
+    Private m_tOccupPrioLbl(XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1) As Label
 
     ' Global tooltip declarations
     Private m_ttGlobal As New ToolTip
@@ -83,37 +83,37 @@ Partial Public Class CTabRouting
 
     ' *** Occupations variables ***
 
-    Private m_tabCurrOutOccup(GlobalDefs.XX3XXX_MAX_AUDIO_OUTS - 1) As Byte
+    Private m_tabCurrOutOccup(XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1) As Byte
     ''' <summary>
     ''' The LED grid and caption state last drawn on screen, per output. Occupation is a 1-based
     ''' input number, or 0 for none; a priority of 0 shows as "-". The update subs compare these
     ''' with the latest values and redraw only what differs.
     ''' </summary>
-    Private m_tabCurrOutOccupPrio(GlobalDefs.XX3XXX_MAX_AUDIO_OUTS - 1) As Byte
+    Private m_tabCurrOutOccupPrio(XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1) As Byte
 
     ' *** GPIs variables ***
 
-    Private m_tPrevGPIStates(XX3XXX_MAX_GPIS - 1) As Byte
-    Private m_tCurrGPIStates(XX3XXX_MAX_GPIS - 1) As Byte
+    Private m_tPrevGPIStates(XX3XXX_NB_MAX_GPIS - 1) As Byte
+    Private m_tCurrGPIStates(XX3XXX_NB_MAX_GPIS - 1) As Byte
 
     ' *** GPOs variables ***
 
-    Private m_tPrevGPOStates(XX3XXX_MAX_GPOS - 1) As Byte
-    Private m_tCurrGPOStates(XX3XXX_MAX_GPOS - 1) As Byte
+    Private m_tPrevGPOStates(XX3XXX_NB_MAX_GPOS - 1) As Byte
+    Private m_tCurrGPOStates(XX3XXX_NB_MAX_GPOS - 1) As Byte
 
     ' *** Other internal variables ***
 
-    Private m_tPrevSrcType(XX3XXX_MAX_AUDIO_INS - 1) As XX3XXXDefs.SOURCE_TYPE_T
+    Private m_tPrevSrcType(XX3XXX_NB_MAX_AUDIO_INPUTS - 1) As XX3XXXDefs.SOURCE_TYPE_T
 
     ' *** Outputs occupations ***
 
-    Private m_tabOutOccup(GlobalDefs.XX3XXX_MAX_AUDIO_OUTS - 1) As Byte
+    Private m_tabOutOccup(XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1) As Byte
     ''' <summary>
     ''' The latest occupation and priority per output, using the same encoding as the drawn copies
     ''' above. An occupation must stay in 0..input count, because it is used as value - 1 to index
     ''' the LED grid.
     ''' </summary>
-    Private m_tabOutOccupPrio(GlobalDefs.XX3XXX_MAX_AUDIO_OUTS - 1) As Byte
+    Private m_tabOutOccupPrio(XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1) As Byte
 
 #End Region
 
@@ -127,14 +127,14 @@ Partial Public Class CTabRouting
     Public Sub New(ByVal p_tLanguage As GlobalDefs.LANGUAGE_T)
 
         ' Inits tab module index
-        InitTabModule(Main.TAB_MODULE_INDEX_T.TAB_MODULE_INDEX_ROUTING, p_tLanguage)
+        Initialize(Main.TAB_MODULE_INDEX_T.TAB_MODULE_INDEX_ROUTING, p_tLanguage)
 
         ' Adds events handler for the polling timer
         AddHandler PollingTimer.Tick, AddressOf OnPollingTimerElapsed
 
         ' Inits occupations variables
 
-        For nCpt As Byte = 0 To GlobalDefs.XX3XXX_MAX_AUDIO_OUTS - 1
+        For nCpt As Byte = 0 To XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1
             m_tabCurrOutOccup(nCpt) = 0
             m_tabOutOccup(nCpt) = 0
             m_tabCurrOutOccupPrio(nCpt) = 0
@@ -144,13 +144,13 @@ Partial Public Class CTabRouting
         ' *** Inits internal variables ***
 
         ' inits GPIs variables
-        For nCpt As Byte = 0 To (XX3XXX_MAX_GPIS - 1)
+        For nCpt As Byte = 0 To (XX3XXX_NB_MAX_GPIS - 1)
             m_tPrevGPIStates(nCpt) = 0
             m_tCurrGPIStates(nCpt) = 0
         Next
 
         ' inits GPOs variables
-        For nCpt As Byte = 0 To (XX3XXX_MAX_GPOS - 1)
+        For nCpt As Byte = 0 To (XX3XXX_NB_MAX_GPOS - 1)
             m_tPrevGPOStates(nCpt) = 0
             m_tCurrGPOStates(nCpt) = 0
         Next
@@ -158,14 +158,14 @@ Partial Public Class CTabRouting
         ' Seeds the previous source type per input. On the first pass of
         ' UpdCtrlsOutsOccupsSourcesTypes, only inputs whose reported type differs from this seed
         ' get their LEDs redrawn.
-        m_tPrevSrcType(0) = XX3XXXDefs.SOURCE_TYPE_T.XX3XXX_SRC_LOCALSTEREOIN
-        m_tPrevSrcType(1) = XX3XXXDefs.SOURCE_TYPE_T.XX3XXX_SRC_LOCALSTEREOIN
-        m_tPrevSrcType(2) = XX3XXXDefs.SOURCE_TYPE_T.XX3XXX_SRC_PATCHREMOTE2
-        m_tPrevSrcType(3) = XX3XXXDefs.SOURCE_TYPE_T.XX3XXX_SRC_BNCSTEREOIN
-        m_tPrevSrcType(4) = XX3XXXDefs.SOURCE_TYPE_T.XX3XXX_SRC_LOCALMONOIN
-        m_tPrevSrcType(5) = XX3XXXDefs.SOURCE_TYPE_T.XX3XXX_SRC_LOCALMONOIN
-        m_tPrevSrcType(6) = XX3XXXDefs.SOURCE_TYPE_T.XX3XXX_SRC_PATCHREMOTE2
-        m_tPrevSrcType(7) = XX3XXXDefs.SOURCE_TYPE_T.XX3XXX_SRC_PATCHREMOTE1
+        m_tPrevSrcType(0) = XX3XXXDefs.SOURCE_TYPE_T.SOURCE_TYPE_PERSISTENT_MUSIC
+        m_tPrevSrcType(1) = XX3XXXDefs.SOURCE_TYPE_T.SOURCE_TYPE_PERSISTENT_MUSIC
+        m_tPrevSrcType(2) = XX3XXXDefs.SOURCE_TYPE_T.SOURCE_TYPE_REMOTE_CONTROL_SPEECH
+        m_tPrevSrcType(3) = XX3XXXDefs.SOURCE_TYPE_T.SOURCE_TYPE_PERSISTENT_MUSIC
+        m_tPrevSrcType(4) = XX3XXXDefs.SOURCE_TYPE_T.SOURCE_TYPE_PERSISTENT_MUSIC
+        m_tPrevSrcType(5) = XX3XXXDefs.SOURCE_TYPE_T.SOURCE_TYPE_PERSISTENT_MUSIC
+        m_tPrevSrcType(6) = XX3XXXDefs.SOURCE_TYPE_T.SOURCE_TYPE_REMOTE_CONTROL_SPEECH
+        m_tPrevSrcType(7) = XX3XXXDefs.SOURCE_TYPE_T.SOURCE_TYPE_REMOTE_CONTROL_MUSIC
 
     End Sub
 
@@ -219,7 +219,7 @@ Partial Public Class CTabRouting
         m_tInsLbl.Text = Translations.m_sInsTxt
 
         ' Inits the matrix inputs table
-        For nCpt As Byte = 0 To (XX3XXX_MAX_AUDIO_INS - 1)
+        For nCpt As Byte = 0 To (XX3XXX_NB_MAX_AUDIO_INPUTS - 1)
             m_tInLbl(nCpt) = New Label
             m_tInLbl(nCpt).AutoSize = False
             m_tInLbl(nCpt).FlatStyle = FlatStyle.System
@@ -228,7 +228,7 @@ Partial Public Class CTabRouting
             ' The IN number is 1-based on screen, while array indexes are 0-based.
             m_tInLbl(nCpt).Text = Translations.m_sIn_i_Txt.Replace("%sInIndex%", (nCpt + 1).ToString)
         Next
-        For nCpt As Byte = 0 To (XX3XXX_MAX_AUDIO_INS - 1)
+        For nCpt As Byte = 0 To (XX3XXX_NB_MAX_AUDIO_INPUTS - 1)
             m_tInNameLbl(nCpt) = New Label
             m_tInNameLbl(nCpt).AutoSize = False
             m_tInNameLbl(nCpt).FlatStyle = FlatStyle.System
@@ -251,7 +251,7 @@ Partial Public Class CTabRouting
         m_tOutsLbl.Text = Translations.m_sOutsTxt.Replace(" ", vbCrLf)
 
         ' Inits the matrix outputs table
-        For nCpt As Byte = 0 To (XX3XXX_MAX_AUDIO_OUTS - 1)
+        For nCpt As Byte = 0 To (XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1)
             m_tOutLbl(nCpt) = New Label
             m_tOutLbl(nCpt).AutoSize = False
             m_tOutLbl(nCpt).FlatStyle = FlatStyle.System
@@ -259,7 +259,7 @@ Partial Public Class CTabRouting
             m_tOutLbl(nCpt).BorderStyle = BorderStyle.None
             m_tOutLbl(nCpt).Text = Translations.m_sOut_i_Txt.Replace("%sOutIndex%", (nCpt + 1).ToString)
         Next
-        For nCpt As Byte = 0 To (XX3XXX_MAX_AUDIO_OUTS - 1)
+        For nCpt As Byte = 0 To (XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1)
             m_tOutNameLbl(nCpt) = New Label
             m_tOutNameLbl(nCpt).AutoSize = False
             m_tOutNameLbl(nCpt).FlatStyle = FlatStyle.System
@@ -270,8 +270,8 @@ Partial Public Class CTabRouting
         Next
 
         ' --- OCCUPATION LEDs ---
-        For nOutCol As Byte = 0 To (XX3XXX_MAX_AUDIO_INS - 1)
-            For nInRow As Byte = 0 To (XX3XXX_MAX_AUDIO_OUTS - 1)
+        For nOutCol As Byte = 0 To (XX3XXX_NB_MAX_AUDIO_INPUTS - 1)
+            For nInRow As Byte = 0 To (XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1)
 
                 ' Inits the states LED
                 m_pbOccupLed(nInRow, nOutCol) = New PictureBox
@@ -303,7 +303,7 @@ Partial Public Class CTabRouting
         m_tGPIStatesLbl.Text = Translations.m_sGPIsStatesTxt
 
         ' Inits the GPI labels
-        For nCpt As Byte = 0 To (XX3XXX_MAX_GPIS - 1)
+        For nCpt As Byte = 0 To (XX3XXX_NB_MAX_GPIS - 1)
             m_tGPILbl(nCpt) = New Label
             m_tGPILbl(nCpt).AutoSize = False
             m_tGPILbl(nCpt).FlatStyle = FlatStyle.System
@@ -313,7 +313,7 @@ Partial Public Class CTabRouting
         Next
 
         ' Inits the GPI states LEDs
-        For nCpt As Byte = 0 To (XX3XXX_MAX_GPIS - 1)
+        For nCpt As Byte = 0 To (XX3XXX_NB_MAX_GPIS - 1)
             m_tGPIStatesLed(nCpt) = New PictureBox
             m_tGPIStatesLed(nCpt).AutoSize = False
             ' Contact LEDs start grey, the look for the off state.
@@ -330,7 +330,7 @@ Partial Public Class CTabRouting
         m_tGPOStatesLbl.Text = Translations.m_sGPOsStatesTxt
 
         ' Inits the GPO labels
-        For nCpt As Byte = 0 To (XX3XXX_MAX_GPOS - 1)
+        For nCpt As Byte = 0 To (XX3XXX_NB_MAX_GPOS - 1)
             m_tGPOLbl(nCpt) = New Label
             m_tGPOLbl(nCpt).AutoSize = False
             m_tGPOLbl(nCpt).FlatStyle = FlatStyle.System
@@ -340,7 +340,7 @@ Partial Public Class CTabRouting
         Next
 
         ' Inits the GPO states LEDs
-        For nCpt As Byte = 0 To (XX3XXX_MAX_GPOS - 1)
+        For nCpt As Byte = 0 To (XX3XXX_NB_MAX_GPOS - 1)
             m_tGPOStatesLed(nCpt) = New PictureBox
             m_tGPOStatesLed(nCpt).AutoSize = False
             InitGPXLedType(m_tGPOStatesLed(nCpt))
@@ -358,7 +358,7 @@ Partial Public Class CTabRouting
         m_tOccupsPriosLbl.Text = Translations.m_sExternPriosTxt.Replace(" ", vbCrLf)
 
         ' Inits labels
-        For nCpt As Byte = 0 To (XX3XXX_MAX_AUDIO_OUTS - 1)
+        For nCpt As Byte = 0 To (XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1)
             m_tOccupPrioLbl(nCpt) = New Label
             m_tOccupPrioLbl(nCpt).AutoSize = False
             m_tOccupPrioLbl(nCpt).FlatStyle = FlatStyle.System
@@ -387,7 +387,7 @@ Partial Public Class CTabRouting
         nInsCapHeight = Fix(tSizeF.Height) + 2
         nInsCapWidth = Fix(tSizeF.Width) + 2
         ' Inits the IN labels size
-        tSizeF = Main.g_tGraphics.MeasureString(Translations.m_sIn_i_Txt.Replace("%sInIndex%", XX3XXX_MAX_AUDIO_INS.ToString), GlobalConsts.GLOBAL_DEF_FONT)
+        tSizeF = Main.g_tGraphics.MeasureString(Translations.m_sIn_i_Txt.Replace("%sInIndex%", XX3XXX_NB_MAX_AUDIO_INPUTS.ToString), GlobalConsts.GLOBAL_DEF_FONT)
         nInLblHeight = Fix(tSizeF.Height) + 2
         nInLblWidth = Fix(tSizeF.Width) + 2
         ' Inits the IN names labels size
@@ -400,7 +400,7 @@ Partial Public Class CTabRouting
         nOutsCapHeight = Fix(tSizeF.Height) + 2
         nOutsCapWidth = Fix(tSizeF.Width) + 2
         ' Inits the OUT labels size
-        tSizeF = Main.g_tGraphics.MeasureString(Translations.m_sOut_i_Txt.Replace("%sOutIndex%", XX3XXX_MAX_AUDIO_OUTS.ToString), GlobalConsts.GLOBAL_DEF_FONT)
+        tSizeF = Main.g_tGraphics.MeasureString(Translations.m_sOut_i_Txt.Replace("%sOutIndex%", XX3XXX_NB_MAX_AUDIO_OUTPUTS.ToString), GlobalConsts.GLOBAL_DEF_FONT)
         nOutLblHeight = Fix(tSizeF.Height) + 2
         nOutLblWidth = Fix(tSizeF.Width) + 2
         ' Inits the OUT names labels size
@@ -418,7 +418,7 @@ Partial Public Class CTabRouting
         nGPIStatesCapHeight = Fix(tSizeF.Height) + 2
         nGPIStatesCapWidth = Fix(tSizeF.Width) + 2
         ' Inits the GPI labels size
-        tSizeF = Main.g_tGraphics.MeasureString(m_tGPILbl(XX3XXX_MAX_GPIS - 1).Text, GlobalConsts.GLOBAL_DEF_FONT)
+        tSizeF = Main.g_tGraphics.MeasureString(m_tGPILbl(XX3XXX_NB_MAX_GPIS - 1).Text, GlobalConsts.GLOBAL_DEF_FONT)
         nGPILblHeight = Fix(tSizeF.Height) + 2
         nGPILblWidth = Fix(tSizeF.Width) + 2
         ' Inits the GPI states LEDs size
@@ -431,7 +431,7 @@ Partial Public Class CTabRouting
         nGPOStatesCapHeight = Fix(tSizeF.Height) + 2
         nGPOStatesCapWidth = Fix(tSizeF.Width) + 2
         ' Inits the GPO labels size
-        tSizeF = Main.g_tGraphics.MeasureString(m_tGPOLbl(XX3XXX_MAX_GPOS - 1).Text, GlobalConsts.GLOBAL_DEF_FONT)
+        tSizeF = Main.g_tGraphics.MeasureString(m_tGPOLbl(XX3XXX_NB_MAX_GPOS - 1).Text, GlobalConsts.GLOBAL_DEF_FONT)
         nGPOLblHeight = Fix(tSizeF.Height) + 2
         nGPOLblWidth = Fix(tSizeF.Width) + 2
         ' Inits the GPO states LEDs size
@@ -475,11 +475,11 @@ Partial Public Class CTabRouting
         nInsCapRowHeight = nInsCapHeight + 10
         ' The trailing gap is dropped from the last column. For example, 8 inputs with 40 px
         ' columns give 8 * 40 - 10 = 310 px.
-        nInsColsWidth = (XX3XXX_MAX_AUDIO_INS * nSoloColWidth) - 10
+        nInsColsWidth = (XX3XXX_NB_MAX_AUDIO_INPUTS * nSoloColWidth) - 10
         nInsCapColWidth = nInsColsWidth + 10
         nInsRowHeight = nInLblHeight + 5
         nInNamesRowHeight = nInNameLblHeight + 5
-        nOutsRowsHeight = (XX3XXX_MAX_AUDIO_OUTS * nSoloRowHeight) - 10
+        nOutsRowsHeight = (XX3XXX_NB_MAX_AUDIO_OUTPUTS * nSoloRowHeight) - 10
         nOutsCapRowHeight = nOutsRowsHeight + 10
         nOutsCapColWidth = nOutsCapWidth + 10
         nOutsColWidth = nOutLblWidth + 5
@@ -567,7 +567,7 @@ Partial Public Class CTabRouting
         ' IN labels
         nLblLeft = 5 + nOutsCapColWidth + nOutsColWidth + nOutNamesColWidth + 5 + nInLblLeftOffset
         ' Each IN label moves right by one grid column, so it stays above its LED column.
-        For nCpt As Byte = 0 To (XX3XXX_MAX_AUDIO_INS - 1)
+        For nCpt As Byte = 0 To (XX3XXX_NB_MAX_AUDIO_INPUTS - 1)
             m_tInLbl(nCpt).Size = New Drawing.Size(nInLblWidth, nInLblHeight)
             m_tInLbl(nCpt).Location = New Drawing.Point(nLblLeft, 5 + nInsCapRowHeight + 5)
             Main.tabRouting.Controls.Add(m_tInLbl(nCpt))
@@ -576,7 +576,7 @@ Partial Public Class CTabRouting
 
         ' IN names labels
         nLblLeft = 5 + nOutsCapColWidth + nOutsColWidth + nOutNamesColWidth + 5 + nInNameLblLeftOffset
-        For nCpt As Byte = 0 To (XX3XXX_MAX_AUDIO_INS - 1)
+        For nCpt As Byte = 0 To (XX3XXX_NB_MAX_AUDIO_INPUTS - 1)
             m_tInNameLbl(nCpt).Size = New Drawing.Size(nInNameLblWidth, nInNameLblHeight)
             m_tInNameLbl(nCpt).Location = New Drawing.Point(nLblLeft, 5 + nInsCapRowHeight + nInsRowHeight + 5)
             Main.tabRouting.Controls.Add(m_tInNameLbl(nCpt))
@@ -593,7 +593,7 @@ Partial Public Class CTabRouting
         nLblTop = 5 + nInsCapRowHeight + nInsRowHeight + nInNamesRowHeight + 5 + nOutLblTopOffset
         ' The grid's top edge is the top margin, the IN caption and IN label rows, the IN name
         ' row, and a 5 px gap. Each OUT row moves down by one grid row.
-        For nCpt As Byte = 0 To (XX3XXX_MAX_AUDIO_OUTS - 1)
+        For nCpt As Byte = 0 To (XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1)
             m_tOutLbl(nCpt).Size = New Drawing.Size(nOutLblWidth, nOutLblHeight)
             m_tOutLbl(nCpt).Location = New Drawing.Point(5 + nOutsCapColWidth + 5, nLblTop)
             Main.tabRouting.Controls.Add(m_tOutLbl(nCpt))
@@ -602,7 +602,7 @@ Partial Public Class CTabRouting
 
         ' OUT names labels
         nLblTop = 5 + nInsCapRowHeight + nInsRowHeight + nInNamesRowHeight + 5 + nOutLblTopOffset
-        For nCpt As Byte = 0 To (XX3XXX_MAX_AUDIO_OUTS - 1)
+        For nCpt As Byte = 0 To (XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1)
             m_tOutNameLbl(nCpt).Size = New Drawing.Size(nOutNameLblWidth, nOutNameLblHeight)
             m_tOutNameLbl(nCpt).Location = New Drawing.Point(5 + nOutsCapColWidth + nOutsColWidth + 5, nLblTop)
             Main.tabRouting.Controls.Add(m_tOutNameLbl(nCpt))
@@ -612,9 +612,9 @@ Partial Public Class CTabRouting
         ' Occupation LEDs
         nLblTop = 5 + nInsCapRowHeight + nInsRowHeight + nInNamesRowHeight + 5 + nOccupLedTopOffset
         ' Rows are outputs and columns are inputs, matching the m_pbOccupLed(out, in) index order.
-        For nOut As Byte = 0 To (XX3XXX_MAX_AUDIO_OUTS - 1)
+        For nOut As Byte = 0 To (XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1)
             nLblLeft = 5 + nOutsCapColWidth + nOutsColWidth + nOutNamesColWidth + 5 + nOccupLedLeftOffset
-            For nIn As Byte = 0 To (XX3XXX_MAX_AUDIO_INS - 1)
+            For nIn As Byte = 0 To (XX3XXX_NB_MAX_AUDIO_INPUTS - 1)
                 m_pbOccupLed(nOut, nIn).Location = New Drawing.Point(nLblLeft, nLblTop)
                 Main.tabRouting.Controls.Add(m_pbOccupLed(nOut, nIn))
                 nLblLeft += nSoloColWidth
@@ -623,7 +623,7 @@ Partial Public Class CTabRouting
         Next nOut
 
         ' GPIs states caption
-        nLblTop = 5 + nInsCapRowHeight + nInsRowHeight + nInNamesRowHeight + (XX3XXX_MAX_AUDIO_OUTS * nSoloRowHeight) + 10 + 5
+        nLblTop = 5 + nInsCapRowHeight + nInsRowHeight + nInNamesRowHeight + (XX3XXX_NB_MAX_AUDIO_OUTPUTS * nSoloRowHeight) + 10 + 5
         ' The GPI row sits one full grid height below the grid top, plus a 15 px gap.
         m_tGPIStatesLbl.Size = New Drawing.Size(nGPIStatesCapWidth, nGPIStatesCapHeight)
         ' The caption's right edge ends 10 px left of the grid, so the caption lines up with the
@@ -634,7 +634,7 @@ Partial Public Class CTabRouting
 
         ' GPI labels
         nLblLeft = 5 + nOutsCapColWidth + nOutsColWidth + nOutNamesColWidth + 5 + nGPILblLeftOffset
-        For nCpt As Byte = 0 To (XX3XXX_MAX_GPIS - 1)
+        For nCpt As Byte = 0 To (XX3XXX_NB_MAX_GPIS - 1)
             m_tGPILbl(nCpt).Size = New Drawing.Size(nGPILblWidth, nGPILblHeight)
             m_tGPILbl(nCpt).Location = New Drawing.Point(nLblLeft, nLblTop)
             Main.tabRouting.Controls.Add(m_tGPILbl(nCpt))
@@ -643,14 +643,14 @@ Partial Public Class CTabRouting
 
         ' GPI states LEDs
         nLblLeft = 5 + nOutsCapColWidth + nOutsColWidth + nOutNamesColWidth + 5 + nGPILedLeftOffset
-        For nCpt As Byte = 0 To (XX3XXX_MAX_GPIS - 1)
+        For nCpt As Byte = 0 To (XX3XXX_NB_MAX_GPIS - 1)
             m_tGPIStatesLed(nCpt).Location = New Drawing.Point(nLblLeft, nLblTop + nGPILblHeight)
             Main.tabRouting.Controls.Add(m_tGPIStatesLed(nCpt))
             nLblLeft += nSoloColWidth
         Next
 
         ' Priorities caption
-        nLblLeft = 5 + nOutsCapColWidth + nOutsColWidth + nOutNamesColWidth + (XX3XXX_MAX_AUDIO_INS * nSoloColWidth) + 10 + 5
+        nLblLeft = 5 + nOutsCapColWidth + nOutsColWidth + nOutNamesColWidth + (XX3XXX_NB_MAX_AUDIO_INPUTS * nSoloColWidth) + 10 + 5
         ' The priorities column starts just past the last grid column plus a 15 px gap. Its
         ' caption's bottom sits 5 px above the grid top.
         m_tOccupsPriosLbl.Size = New Drawing.Size(nOccupsPriosCapWidth, nOccupsPriosCapHeight)
@@ -660,7 +660,7 @@ Partial Public Class CTabRouting
 
         ' Priorities labels
         nLblTop = 5 + nInsCapRowHeight + nInsRowHeight + nInNamesRowHeight + 5 + nOccupPrioTopOffset
-        For nCpt As Byte = 0 To (XX3XXX_MAX_AUDIO_OUTS - 1)
+        For nCpt As Byte = 0 To (XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1)
             m_tOccupPrioLbl(nCpt).Size = New Drawing.Size(nOccupPrioWidth, nOccupPrioHeight)
             m_tOccupPrioLbl(nCpt).Location = New Drawing.Point(nLblLeft + nOccupPrioLeftOffset, nLblTop + nOccupPrioTopOffset)
             Main.tabRouting.Controls.Add(m_tOccupPrioLbl(nCpt))
@@ -668,7 +668,7 @@ Partial Public Class CTabRouting
         Next
 
         ' GPOs states caption
-        nLblLeft = 5 + nOutsCapColWidth + nOutsColWidth + nOutNamesColWidth + (XX3XXX_MAX_AUDIO_INS * nSoloColWidth) + 10 + 5
+        nLblLeft = 5 + nOutsCapColWidth + nOutsColWidth + nOutNamesColWidth + (XX3XXX_NB_MAX_AUDIO_INPUTS * nSoloColWidth) + 10 + 5
         m_tGPOStatesLbl.Size = New Drawing.Size(nGPOStatesCapWidth, nGPOStatesCapHeight)
         ' The GPOs column sits one priorities-column width further right, and its caption is
         ' aligned like the priorities caption.
@@ -678,7 +678,7 @@ Partial Public Class CTabRouting
 
         ' GPO labels
         nLblTop = 5 + nInsCapRowHeight + nInsRowHeight + nInNamesRowHeight + 5 + nGPOLblTopOffset
-        For nCpt As Byte = 0 To (XX3XXX_MAX_GPOS - 1)
+        For nCpt As Byte = 0 To (XX3XXX_NB_MAX_GPOS - 1)
             m_tGPOLbl(nCpt).Size = New Drawing.Size(nGPOLblWidth, nGPOLblHeight)
             m_tGPOLbl(nCpt).Location = New Drawing.Point(nLblLeft + nPriosColWidth, nLblTop)
             Main.tabRouting.Controls.Add(m_tGPOLbl(nCpt))
@@ -687,7 +687,7 @@ Partial Public Class CTabRouting
 
         ' GPO states LEDs
         nLblTop = 5 + nInsCapRowHeight + nInsRowHeight + nInNamesRowHeight + 5 + nGPOLedTopOffset
-        For nCpt As Byte = 0 To (XX3XXX_MAX_GPOS - 1)
+        For nCpt As Byte = 0 To (XX3XXX_NB_MAX_GPOS - 1)
             ' Each GPO LED sits right after its label, on the same grid row.
             m_tGPOStatesLed(nCpt).Location = New Drawing.Point(nLblLeft + nPriosColWidth + nGPOLblWidth, nLblTop)
             Main.tabRouting.Controls.Add(m_tGPOStatesLed(nCpt))
@@ -749,7 +749,7 @@ Partial Public Class CTabRouting
             NbAudioOuts = Main.CurrMatrixParams.m_tConfig.m_tNbAudioOuts
 
             ' Updates the INs labels enabled/disabled state
-            For nCpt As Byte = 0 To (XX3XXX_MAX_AUDIO_INS - 1)
+            For nCpt As Byte = 0 To (XX3XXX_NB_MAX_AUDIO_INPUTS - 1)
 
                 bEnabled = Main.CurrMatrixParams.m_tConfig.m_tAudioInsEnable(nCpt)
 
@@ -764,7 +764,7 @@ Partial Public Class CTabRouting
                 End If
 
                 ' Updates the local occupations LEDs if needed
-                For nOut As Byte = 0 To (XX3XXX_MAX_AUDIO_OUTS - 1)
+                For nOut As Byte = 0 To (XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1)
                     ' Updates the occup LED ctrl
                     If m_pbOccupLed(nOut, nCpt).Enabled <> bEnabled Then
                         ' Each LED column follows its input's enable state. Every LED is reset to
@@ -784,7 +784,7 @@ Partial Public Class CTabRouting
             Next nCpt
 
             ' Updates the OUTs labels enabled/disabled state
-            For nCpt As Byte = 0 To (XX3XXX_MAX_AUDIO_OUTS - 1)
+            For nCpt As Byte = 0 To (XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1)
 
                 bEnabled = Main.CurrMatrixParams.m_tConfig.m_tAudioOutsEnable(nCpt)
 
@@ -819,7 +819,7 @@ Partial Public Class CTabRouting
                     m_tOutNameLbl(nCpt).Text = ""
 
                     ' Disables the current OUT occup LEDs row
-                    For nCpt2 As Byte = 0 To (XX3XXX_MAX_AUDIO_INS - 1)
+                    For nCpt2 As Byte = 0 To (XX3XXX_NB_MAX_AUDIO_INPUTS - 1)
                         ' Inputs already disabled are skipped because the input loop above has
                         ' handled their LEDs. This loop must run after the input loop, or the
                         ' input loop would enable LEDs again on disabled outputs.
@@ -836,7 +836,7 @@ Partial Public Class CTabRouting
             Next nCpt
 
             ' Updates the GPIs labels & states LEDs enabled/disabled state
-            For nCpt As Byte = 0 To (XX3XXX_MAX_GPIS - 1)
+            For nCpt As Byte = 0 To (XX3XXX_NB_MAX_GPIS - 1)
 
                 bEnabled = Main.CurrMatrixParams.m_tConfig.m_tGPIsEnable(nCpt)
 
@@ -862,7 +862,7 @@ Partial Public Class CTabRouting
             Next nCpt
 
             ' Updates the GPOs labels & states LEDs enabled/disabled state
-            For nCpt As Byte = 0 To (XX3XXX_MAX_GPOS - 1)
+            For nCpt As Byte = 0 To (XX3XXX_NB_MAX_GPOS - 1)
 
                 bEnabled = Main.CurrMatrixParams.m_tConfig.m_tGPOsEnable(nCpt)
 
@@ -893,7 +893,7 @@ Partial Public Class CTabRouting
 
         ' *** Refreshes the sources types caption ***
 
-        For nCpt As Byte = 0 To XX3XXX_MAX_AUDIO_INS - 1
+        For nCpt As Byte = 0 To XX3XXX_NB_MAX_AUDIO_INPUTS - 1
 
             ' Checks if IN is enabled
             If Not Main.CurrMatrixParams.m_tConfig.m_tAudioInsEnable(nCpt) Then
@@ -902,7 +902,7 @@ Partial Public Class CTabRouting
 
             ' Inits the current source type data
             nSrcType = 0
-            If Main.CurrMatrixParams.m_tSourcesTypes(nCpt) = SOURCE_TYPE_T.XX3XXX_SRC_SPECIALUNDEFINED Then
+            If Main.CurrMatrixParams.m_tSourcesTypes(nCpt) = SOURCE_TYPE_T.SOURCE_TYPE_EXTERN Then
                 ' An undefined source maps to the last list entry. Any other type indexes the list
                 ' by its raw enum value, so the list order must follow SOURCE_TYPE_T.
                 nSrcType = (Translations.m_sSourceTypeListTxt.Length - 1)
@@ -920,7 +920,7 @@ Partial Public Class CTabRouting
 
         ' *** Refreshes the OUTs tooltips ***
 
-        For nCpt As Byte = 0 To XX3XXX_MAX_AUDIO_OUTS - 1
+        For nCpt As Byte = 0 To XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1
 
             ' Checks if OUT is enabled
             If Not Main.CurrMatrixParams.m_tConfig.m_tAudioOutsEnable(nCpt) Then
@@ -933,14 +933,14 @@ Partial Public Class CTabRouting
 
         ' *** Refreshes the occupations tooltips ***
 
-        For nCpt As Byte = 0 To XX3XXX_MAX_AUDIO_INS - 1
+        For nCpt As Byte = 0 To XX3XXX_NB_MAX_AUDIO_INPUTS - 1
 
             ' Checks if the current audio IN is enabled
             If Not Main.CurrMatrixParams.m_tConfig.m_tAudioInsEnable(nCpt) Then
                 Continue For
             End If
 
-            For nCpt2 As Byte = 0 To XX3XXX_MAX_AUDIO_OUTS - 1
+            For nCpt2 As Byte = 0 To XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1
 
                 ' Checks if the current audio OUT is enabled
                 If Not Main.CurrMatrixParams.m_tConfig.m_tAudioOutsEnable(nCpt2) Then
@@ -959,7 +959,7 @@ Partial Public Class CTabRouting
 
         ' *** Refreshes the GPIs tooltips ***
 
-        For nCpt As Byte = 0 To XX3XXX_MAX_GPIS - 1
+        For nCpt As Byte = 0 To XX3XXX_NB_MAX_GPIS - 1
 
             ' Checks if GPI is enabled
             If Not Main.CurrMatrixParams.m_tConfig.m_tGPIsEnable(nCpt) Then
@@ -975,9 +975,9 @@ Partial Public Class CTabRouting
                 Translations.m_sFunctionTxt & ": " & CTabGPIs.GetFuncTypeTxt(Translations, nFuncType) & vbCrLf & _
                 Translations.m_sOutGroupTxt & ": "
             Select Case tOutSelectionType
-                Case SELECTION_TYPE_T.XX3XXX_CMD_SEL_OUT
+                Case SELECTION_TYPE_T.SELECTION_TYPE_BY_OUT
                     sMsg &= Translations.m_sOut_i_Txt.Replace("%sOutIndex%", Main.CurrMatrixParams.m_tGPIs(nCpt).m_nOutNum.ToString)
-                Case SELECTION_TYPE_T.XX3XXX_CMD_SEL_GROUP
+                Case SELECTION_TYPE_T.SELECTION_TYPE_BY_GROUP
                     sMsg &= Translations.m_sGroup_i_Txt.Replace("%sGroupIndex%", Main.CurrMatrixParams.m_tGPIs(nCpt).m_nOutNum.ToString)
                 Case Else
                     sMsg &= Translations.m_sNATxt
@@ -990,7 +990,7 @@ Partial Public Class CTabRouting
 
         ' *** Refreshes the GPOs tooltips ***
 
-        For nCpt As Byte = 0 To XX3XXX_MAX_GPOS - 1
+        For nCpt As Byte = 0 To XX3XXX_NB_MAX_GPOS - 1
 
             ' Checks if GPO is enabled
             If Not Main.CurrMatrixParams.m_tConfig.m_tGPOsEnable(nCpt) Then
@@ -1002,11 +1002,11 @@ Partial Public Class CTabRouting
             sMsg = Translations.m_sGPOTxt.Replace("%sGPOIndex%", (nCpt + 1).ToString)
             sMsg = sMsg & vbCrLf & Translations.m_sFunctionTxt & ": " & Translations.m_sGPOsFuncsListTxt(nFuncType)
             sMsg = sMsg & vbCrLf & Translations.m_sInsTxt & ": "
-            If tOutSelectionType = SELECTION_TYPE_T.XX3XXX_CMD_SEL_NA Then
+            If tOutSelectionType = SELECTION_TYPE_T.SELECTION_TYPE_NONE Then
                 sMsg &= Translations.m_sNATxt
             Else
                 sList = ""
-                For nCpt2 As Byte = 0 To XX3XXX_MAX_AUDIO_INS - 1
+                For nCpt2 As Byte = 0 To XX3XXX_NB_MAX_AUDIO_INPUTS - 1
                     ' m_nInsNum is a bit mask in which bit n selects input n + 1. For example, a
                     ' mask of 5 lists inputs 1 and 3. A mask with no input bit set shows
                     ' m_sEmptyTxt.
@@ -1027,7 +1027,7 @@ Partial Public Class CTabRouting
             ' Only a single-output selection names an output; every other selection shows
             ' m_sNATxt.
             Select Case tOutSelectionType
-                Case SELECTION_TYPE_T.XX3XXX_CMD_SEL_OUT
+                Case SELECTION_TYPE_T.SELECTION_TYPE_BY_OUT
                     sMsg &= Translations.m_sOut_i_Txt.Replace("%sOutIndex%", Main.CurrMatrixParams.m_tGPOs(nCpt).m_nOutNum.ToString)
                 Case Else
                     sMsg &= Translations.m_sNATxt
@@ -1119,7 +1119,7 @@ Partial Public Class CTabRouting
 
         ' *** Updates the IN names ***
 
-        For nCpt As Byte = 0 To GlobalDefs.XX3XXX_MAX_AUDIO_INS - 1
+        For nCpt As Byte = 0 To XX3XXX_NB_MAX_AUDIO_INPUTS - 1
 
             ' Checks if the input is enabled
             If Not Main.CurrMatrixParams.m_tConfig.m_tAudioInsEnable(nCpt) Then
@@ -1137,7 +1137,7 @@ Partial Public Class CTabRouting
 
         ' *** Updates the OUT names ***
 
-        For nCpt As Byte = 0 To GlobalDefs.XX3XXX_MAX_AUDIO_OUTS - 1
+        For nCpt As Byte = 0 To XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1
 
             ' Checks if the output is enabled
             If Not Main.CurrMatrixParams.m_tConfig.m_tAudioOutsEnable(nCpt) Then
@@ -1169,15 +1169,15 @@ Partial Public Class CTabRouting
         ' Audio-only matrices disable the priorities column. Any type not listed keeps the default
         ' of True.
         Select Case p_tMatrixType
-            Case GlobalDefs.MATRIX_TYPE_T.MATRIX_TYPE_AUDIO_ONLY
+            Case GlobalDefs.MATRIX_TYPE_T.MATRIX_TYPE_CC3XXX
                 bEnable = False
-            Case GlobalDefs.MATRIX_TYPE_T.MATRIX_TYPE_AUDIODATA
+            Case GlobalDefs.MATRIX_TYPE_T.MATRIX_TYPE_DN3XXX
                 bEnable = True
         End Select
         If m_tOccupsPriosLbl.Enabled <> bEnable Then
             m_tOccupsPriosLbl.Enabled = bEnable
         End If
-        For nCpt As Byte = 0 To (XX3XXX_MAX_AUDIO_OUTS - 1)
+        For nCpt As Byte = 0 To (XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1)
             ' An output's priority label is enabled only when both the matrix type and the output
             ' allow it.
             bEnabled = bEnable And Main.CurrMatrixParams.m_tConfig.m_tAudioOutsEnable(nCpt)
@@ -1197,7 +1197,7 @@ Partial Public Class CTabRouting
 
         ' *** Inits occupations & priorities ***
 
-        For nCpt As Byte = 0 To GlobalDefs.XX3XXX_MAX_AUDIO_OUTS - 1
+        For nCpt As Byte = 0 To XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1
 
             ' Only the latest values are zeroed. The update subs compare them with what is drawn
             ' and clear whatever was shown.
@@ -1214,7 +1214,7 @@ Partial Public Class CTabRouting
 
         ' *** Inits GPIs states ***
 
-        For nCpt As Byte = 0 To (XX3XXX_MAX_GPIS - 1)
+        For nCpt As Byte = 0 To (XX3XXX_NB_MAX_GPIS - 1)
 
             m_tCurrGPIStates(nCpt) = 0
 
@@ -1225,7 +1225,7 @@ Partial Public Class CTabRouting
 
         ' *** Inits GPOs states ***
 
-        For nCpt As Byte = 0 To (XX3XXX_MAX_GPOS - 1)
+        For nCpt As Byte = 0 To (XX3XXX_NB_MAX_GPOS - 1)
 
             m_tCurrGPOStates(nCpt) = 0
 
@@ -1243,7 +1243,7 @@ Partial Public Class CTabRouting
 
     Private Sub UpdCtrlsGPIsStates()
 
-        For nCpt As Byte = 0 To (XX3XXX_MAX_GPIS - 1)
+        For nCpt As Byte = 0 To (XX3XXX_NB_MAX_GPIS - 1)
 
             ' Checks if the input is enabled
             If Not Main.CurrMatrixParams.m_tConfig.m_tGPIsEnable(nCpt) Then
@@ -1278,7 +1278,7 @@ Partial Public Class CTabRouting
 
     Private Sub UpdCtrlsGPOsStates()
 
-        For nCpt As Byte = 0 To (XX3XXX_MAX_GPOS - 1)
+        For nCpt As Byte = 0 To (XX3XXX_NB_MAX_GPOS - 1)
 
             ' Checks if the output is enabled
             If Not Main.CurrMatrixParams.m_tConfig.m_tGPOsEnable(nCpt) Then
@@ -1337,7 +1337,7 @@ Partial Public Class CTabRouting
 
         Dim tSrcType As XX3XXXDefs.SOURCE_TYPE_T
 
-        For nInput As Byte = 0 To GlobalDefs.XX3XXX_MAX_AUDIO_INS - 1
+        For nInput As Byte = 0 To XX3XXX_NB_MAX_AUDIO_INPUTS - 1
 
             ' Checks if the input is enabled
             If Not Main.CurrMatrixParams.m_tConfig.m_tAudioInsEnable(nInput) Then
@@ -1362,7 +1362,7 @@ Partial Public Class CTabRouting
             If IsSrcTypePatch(tSrcType) Then
 
                 ' Updates all the occupation LEDs related to the input
-                For nOutput As Byte = 0 To XX3XXX_MAX_AUDIO_OUTS - 1
+                For nOutput As Byte = 0 To XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1
 
                     ' m_tabOutOccup holds a 1-based input number per output, with 0 meaning no
                     ' input. An output is patched to input nInput only when the value equals
@@ -1386,7 +1386,7 @@ Partial Public Class CTabRouting
                     ' Going from a patch type to a non-patch type drops the crossed LED. The
                     ' patched output stays green only if its priority state is on, otherwise it
                     ' goes empty. A change between two non-patch types redraws nothing.
-                    For nOutput As Byte = 0 To XX3XXX_MAX_AUDIO_OUTS - 1
+                    For nOutput As Byte = 0 To XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1
 
                         If (m_tabOutOccup(nOutput) = nInput + 1) And Main.CurrMatrixParams.m_tPriorities(nOutput, nInput).m_bState Then
                             SetLedType(m_pbOccupLed(nOutput, nInput), LED_TYPE_T.LED_TYPE_GREEN)
@@ -1415,7 +1415,7 @@ Partial Public Class CTabRouting
 
         ' *** Updates the outputs occupations ctrls ***
 
-        For nCurrOut As Byte = 0 To GlobalDefs.XX3XXX_MAX_AUDIO_OUTS - 1
+        For nCurrOut As Byte = 0 To XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1
 
             ' Checks if the current output is enabled
             If Not Main.CurrMatrixParams.m_tConfig.m_tAudioOutsEnable(nCurrOut) Then
@@ -1456,7 +1456,7 @@ Partial Public Class CTabRouting
     Private Sub UpdCtrlsOutsOccupsPriorities()
 
         ' Updates the priority ctrls
-        For nCurrOut As Byte = 0 To GlobalDefs.XX3XXX_MAX_AUDIO_OUTS - 1
+        For nCurrOut As Byte = 0 To XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1
 
             ' Checks if the current output is enabled
             If Not Main.CurrMatrixParams.m_tConfig.m_tAudioOutsEnable(nCurrOut) Then
@@ -1657,9 +1657,9 @@ Partial Public Class CTabRouting
     Private Function IsSrcTypePatch(ByVal p_tSrcType As XX3XXXDefs.SOURCE_TYPE_T) As Boolean
 
         ' The three patch types are the only sources whose route priority the user can toggle.
-        If (p_tSrcType = XX3XXXDefs.SOURCE_TYPE_T.XX3XXX_SRC_PATCHREMOTE1) Or _
-            (p_tSrcType = XX3XXXDefs.SOURCE_TYPE_T.XX3XXX_SRC_PATCHREMOTE2) Or _
-            (p_tSrcType = XX3XXXDefs.SOURCE_TYPE_T.XX3XXX_SRC_PATCHSTEREO) Then
+        If (p_tSrcType = XX3XXXDefs.SOURCE_TYPE_T.SOURCE_TYPE_REMOTE_CONTROL_MUSIC) Or _
+            (p_tSrcType = XX3XXXDefs.SOURCE_TYPE_T.SOURCE_TYPE_REMOTE_CONTROL_SPEECH) Or _
+            (p_tSrcType = XX3XXXDefs.SOURCE_TYPE_T.SOURCE_TYPE_GX3016) Then
             Return True
         Else
             Return False

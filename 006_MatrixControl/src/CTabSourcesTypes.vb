@@ -63,7 +63,7 @@ Public Class CTabSourcesTypes
     ''' </summary>
     Public Sub New(ByVal p_tLanguage As LANGUAGE_T)
         ' Initialize Module Index
-        InitModuleIndex(Main.TAB_MODULE_INDEX_T.TAB_MODULE_INDEX_SOURCE_TYPES, p_tLanguage)
+        Initialize(Main.TAB_MODULE_INDEX_T.TAB_MODULE_INDEX_SOURCE_TYPES, p_tLanguage)
 
         'Handler definition
         AddHandler PollingTimer.Tick, AddressOf OnPollingTimerElapsed
@@ -471,10 +471,10 @@ Public Class CTabSourcesTypes
 
         ' Tags carry the source type so the shared Reset and Apply handlers know which group was
         ' clicked; handlers map it back to index 0 or 1.
-        m_btnMDPReset(0).Tag = SOURCE_TYPE_T.SOURCE_TYPE_CH
-        m_btnMDPApply(0).Tag = SOURCE_TYPE_T.SOURCE_TYPE_CH
-        m_btnMDPReset(1).Tag = SOURCE_TYPE_T.SOURCE_TYPE_SP
-        m_btnMDPApply(1).Tag = SOURCE_TYPE_T.SOURCE_TYPE_SP
+        m_btnMDPReset(0).Tag = SOURCE_TYPE_T.SOURCE_TYPE_MODULATION_DETECTION_MUSIC
+        m_btnMDPApply(0).Tag = SOURCE_TYPE_T.SOURCE_TYPE_MODULATION_DETECTION_MUSIC
+        m_btnMDPReset(1).Tag = SOURCE_TYPE_T.SOURCE_TYPE_MODULATION_DETECTION_SPEECH
+        m_btnMDPApply(1).Tag = SOURCE_TYPE_T.SOURCE_TYPE_MODULATION_DETECTION_SPEECH
 
         ' Get Half Height
         Dim tSize As SizeF
@@ -707,8 +707,8 @@ Public Class CTabSourcesTypes
 
     Private Sub UpdCtrls()
         UpdCtrlsSourcesTypes()          ' Update Sources Types values
-        UpdModDetectParamsCtrls(SOURCE_TYPE_T.SOURCE_TYPE_CH)
-        UpdModDetectParamsCtrls(SOURCE_TYPE_T.SOURCE_TYPE_SP)
+        UpdModDetectParamsCtrls(SOURCE_TYPE_T.SOURCE_TYPE_MODULATION_DETECTION_MUSIC)
+        UpdModDetectParamsCtrls(SOURCE_TYPE_T.SOURCE_TYPE_MODULATION_DETECTION_SPEECH)
     End Sub
 
     ''' <summary>
@@ -716,7 +716,7 @@ Public Class CTabSourcesTypes
     ''' </summary>
     Private Sub UpdCtrlsHostSystem()
         ' Update Host System Dependent Controls only if Changed (Not systematic update or win enable status change)
-        If Main.CurrHostSystemType = DN3816_HOST_SYSTEM_TYPE_T.DN3816_HOST_SYSTEM_TYPE_SWI Then
+        If Main.CurrHostSystemType = DN3816_HOST_SYSTEM_TYPE_T.DN3816_HOST_SYSTEM_MULTIDNSUPERVISION Then
             ' Apply Button Disable
             If m_btnSTApply.Enabled Then
                 m_btnSTApply.Enabled = False
@@ -796,7 +796,7 @@ Public Class CTabSourcesTypes
         Dim bIsCH_SP_DSNR_MUSIC_SPECH_option_enable As Boolean = False
         ' Entries 9 to 12 are selectable only with the SPDIF 2xDSNR extension card. This is
         ' checked on every update, not only when lists are rebuilt.
-        If Main.GetCurrXX3XXXExtensionCardType() = XX3XXX_EXTENSION_CARD_TYPE_T.XX3XXX_EXTENSION_CARD_TYPE_SPDIF_2XDSNR Then
+        If Main.GetCurrXX3XXXExtensionCardType() = XX3XXX_EXTENSION_CARD_TYPE_T.XX3XXX_EXTENSION_CARD_SPDIF_2XDSNR Then
             bIsCH_SP_DSNR_MUSIC_SPECH_option_enable = True
         End If
 
@@ -823,11 +823,11 @@ Public Class CTabSourcesTypes
             ' Only Enabled Inputs can change Source Type
             If Not Main.CurrMatrixParams.m_tConfig.m_tAudioInsEnable(nInIndex) Then
                 Continue For
-            ElseIf Main.CurrMatrixParams.m_tSourcesTypes(nInIndex) < 0 Or Main.CurrMatrixParams.m_tSourcesTypes(nInIndex) > SOURCE_TYPE_T.SOURCE_TYPE_WB_SYNC_REF Then
+            ElseIf Main.CurrMatrixParams.m_tSourcesTypes(nInIndex) < 0 Or Main.CurrMatrixParams.m_tSourcesTypes(nInIndex) > SOURCE_TYPE_T.SOURCE_TYPE_EXTERN Then
                 Main.CurrMatrixParams.m_tSourcesTypes(nInIndex) = CType(0, SOURCE_TYPE_T)
             End If
             ' The last list entry holds the WB Sync Ref Source Type
-            If Main.CurrMatrixParams.m_tSourcesTypes(nInIndex) = SOURCE_TYPE_T.SOURCE_TYPE_WB_SYNC_REF Then
+            If Main.CurrMatrixParams.m_tSourcesTypes(nInIndex) = SOURCE_TYPE_T.SOURCE_TYPE_EXTERN Then
                 ' Maps the stored WB sync ref value to the last list entry, the reverse of the
                 ' mapping done in the Apply handler.
                 nCurrSourceType = CByte(m_tCmb(nInIndex).Items.Count - 1)
@@ -912,9 +912,9 @@ Public Class CTabSourcesTypes
         Dim nIndex As Byte = 0
         ' Convert Source Type to array Index
         Select Case p_nSourceType
-            Case SOURCE_TYPE_T.SOURCE_TYPE_CH
+            Case SOURCE_TYPE_T.SOURCE_TYPE_MODULATION_DETECTION_MUSIC
                 nIndex = 0
-            Case SOURCE_TYPE_T.SOURCE_TYPE_SP
+            Case SOURCE_TYPE_T.SOURCE_TYPE_MODULATION_DETECTION_SPEECH
                 nIndex = 1
         End Select
         ' Update Threshold value if changed
@@ -991,7 +991,7 @@ Public Class CTabSourcesTypes
                 ' the SOURCE_TYPE_T value itself, so the translated list order must match the enum
                 ' below WB sync ref.
                 If nNewSourceType = m_tCmb(nInIndex).Items.Count - 1 Then
-                    Main.CurrMatrixParams.m_tSourcesTypes(nInIndex) = SOURCE_TYPE_T.SOURCE_TYPE_WB_SYNC_REF
+                    Main.CurrMatrixParams.m_tSourcesTypes(nInIndex) = SOURCE_TYPE_T.SOURCE_TYPE_EXTERN
                 Else
                     Main.CurrMatrixParams.m_tSourcesTypes(nInIndex) = CType(nNewSourceType, SOURCE_TYPE_T)
                 End If
@@ -1016,14 +1016,14 @@ Public Class CTabSourcesTypes
                 ' OLD
                 ' Get Selected Item
                 nNewSourceType = System.Convert.ToByte(m_tCmb(nInIndex).SelectedIndex)
-                If Main.CurrMatrixParams.m_tSourcesTypes(nInIndex) = SOURCE_TYPE_T.SOURCE_TYPE_WB_SYNC_REF Then
+                If Main.CurrMatrixParams.m_tSourcesTypes(nInIndex) = SOURCE_TYPE_T.SOURCE_TYPE_EXTERN Then
                     nCurrSourceType = CByte(m_tCmb(nInIndex).Items.Count - 1)
                 Else
                     nCurrSourceType = CByte(Main.CurrMatrixParams.m_tSourcesTypes(nInIndex))
                 End If
                 ' NEW
                 If nNewSourceType = m_tCmb(nInIndex).Items.Count - 1 Then
-                    nSourceType = SOURCE_TYPE_T.SOURCE_TYPE_WB_SYNC_REF   ' The last list entry holds the WB Sync Ref Source Type
+                    nSourceType = SOURCE_TYPE_T.SOURCE_TYPE_EXTERN   ' The last list entry holds the WB Sync Ref Source Type
                 Else
                     nSourceType = nNewSourceType
                 End If
@@ -1123,9 +1123,9 @@ Public Class CTabSourcesTypes
 
         ' Convert Source Type to array Index
         Select Case nSourceType
-            Case SOURCE_TYPE_T.SOURCE_TYPE_CH
+            Case SOURCE_TYPE_T.SOURCE_TYPE_MODULATION_DETECTION_MUSIC
                 nIndex = 0
-            Case SOURCE_TYPE_T.SOURCE_TYPE_SP
+            Case SOURCE_TYPE_T.SOURCE_TYPE_MODULATION_DETECTION_SPEECH
                 nIndex = 1
         End Select
 
@@ -1212,9 +1212,9 @@ Public Class CTabSourcesTypes
         Try
             ' Find Source Type
             Select Case p_nSourceType
-                Case SOURCE_TYPE_T.SOURCE_TYPE_CH
+                Case SOURCE_TYPE_T.SOURCE_TYPE_MODULATION_DETECTION_MUSIC
                     nIndex = 0
-                Case SOURCE_TYPE_T.SOURCE_TYPE_SP
+                Case SOURCE_TYPE_T.SOURCE_TYPE_MODULATION_DETECTION_SPEECH
                     nIndex = 1
             End Select
 
@@ -1244,9 +1244,9 @@ Public Class CTabSourcesTypes
         Try
             ' Find Source Type
             Select Case p_nSourceType
-                Case SOURCE_TYPE_T.SOURCE_TYPE_CH
+                Case SOURCE_TYPE_T.SOURCE_TYPE_MODULATION_DETECTION_MUSIC
                     nIndex = 0
-                Case SOURCE_TYPE_T.SOURCE_TYPE_SP
+                Case SOURCE_TYPE_T.SOURCE_TYPE_MODULATION_DETECTION_SPEECH
                     nIndex = 1
             End Select
             ' Get Detect Time
@@ -1275,9 +1275,9 @@ Public Class CTabSourcesTypes
         Try
             ' Find Source Type
             Select Case p_nSourceType
-                Case SOURCE_TYPE_T.SOURCE_TYPE_CH
+                Case SOURCE_TYPE_T.SOURCE_TYPE_MODULATION_DETECTION_MUSIC
                     nIndex = 0
-                Case SOURCE_TYPE_T.SOURCE_TYPE_SP
+                Case SOURCE_TYPE_T.SOURCE_TYPE_MODULATION_DETECTION_SPEECH
                     nIndex = 1
             End Select
             ' Get Release Time

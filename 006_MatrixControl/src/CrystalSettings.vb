@@ -57,7 +57,7 @@ Public Class CrystalSettings
     Public Sub UpdCtrlsHostSystem()
 
         ' On this host system Apply starts disabled.
-        If (Main.CurrHostSystemType = DN3816_HOST_SYSTEM_TYPE_T.MATRIX_MTX6x6) Then
+        If (Main.CurrHostSystemType = DN3816_HOST_SYSTEM_TYPE_T.DN3816_HOST_SYSTEM_MULTIDNSUPERVISION) Then
             If btnApply.Enabled Then
                 btnApply.Enabled = False
             End If
@@ -141,7 +141,7 @@ Public Class CrystalSettings
         ' Start on the "none" entry so that index 0 after the search means the stored code type
         ' matched no listed speaker.
         cmbTypeHp.SelectedIndex = 0
-        If (m_tMatrixCrystal.m_nCodeType <> DN3816_HPS_TYPE_T.NONE) Then
+        If (m_tMatrixCrystal.m_nCodeType <> XX3XXX_DEF_CRYSTAL_CODETYPE) Then
             For Each nItem In cmbTypeHp.Items
                 ' Items may also be the plain "unknown" string, so the type is checked before
                 ' DirectCast.
@@ -256,7 +256,7 @@ Public Class CrystalSettings
 
         If (cmbTypeHp.SelectedItem.GetType().Equals(GetType(TraitementAccoustique))) Then
             btnApply.Enabled = True
-            If (DirectCast(cmbTypeHp.SelectedItem, TraitementAccoustique).CodeType <> DN3816_HPS_TYPE_T.NONE) Then
+            If (DirectCast(cmbTypeHp.SelectedItem, TraitementAccoustique).CodeType <> XX3XXX_DEF_CRYSTAL_CODETYPE) Then
                 chkState.Enabled = True
             Else
                 chkState.Enabled = False

@@ -52,7 +52,7 @@ Public Class DelaySettings
     Public Sub UpdCtrlsHostSystem()
 
         ' On the MP host type Apply is disabled, while Reset and Close stay usable.
-        If (Main.CurrHostSystemType = DN3816_HOST_SYSTEM_TYPE_T.DN3816_HOST_SYSTEM_TYPE_MP) Then
+        If (Main.CurrHostSystemType = DN3816_HOST_SYSTEM_TYPE_T.DN3816_HOST_SYSTEM_MULTIDNSUPERVISION) Then
 
             If (btnApply.Enabled) Then btnApply.Enabled = False
 
@@ -154,14 +154,14 @@ Public Class DelaySettings
             ' match the enum values. With no unit selected no case matches, and False is returned
             ' without a message.
             Select Case cmbUnit.SelectedIndex
-                Case DELAY_UNIT_T.MS
+                Case DELAY_UNIT_T.DELAY_UNIT_MS
                     If (l_nValue < 0 Or l_nValue > 5000) Then
                         ShowErrMsgBox(m_tLanguage, m_tTranslations.m_sInvalidMsDelayValueBetweenErrTxt.Replace("%sDelayValue%", l_nValue.ToString()).Replace("%sMinValue%", 0.ToString()).Replace("%sMaxValue%", 5000.ToString()))
                     Else
                         l_bRet = True
                     End If
 
-                Case DELAY_UNIT_T.METER
+                Case DELAY_UNIT_T.DELAY_UNIT_M
                     If (l_nValue < 0 Or l_nValue > 1700) Then
                         ShowErrMsgBox(m_tLanguage, m_tTranslations.m_sInvalidMDelayValueBetweenErrTxt.Replace("%sDelayValue%", l_nValue.ToString()).Replace("%sMinValue%", 0.ToString()).Replace("%sMaxValue%", 1700.ToString()))
                     Else

@@ -75,7 +75,7 @@ Public Class ImpExpModuleParams
     ' Import starts from a freshly initialised set sized for 8 inputs and 16 outputs, which
     ' matches every 0 To 7 and 0 To 15 loop below. Entries for disabled channels are never
     ' overwritten and keep their initial values.
-    m_tXX3XXXParams.Initialize(XX3XXX_NB_AUDIO_INS_T.XX3XXX_NB_AUDIO_INS_8, _
+    m_tXX3XXXParams.Initialize(XX3XXX_NB_AUDIO_INS_T.XX3XXX_NB_INS_8, _
                                XX3XXX_NB_AUDIO_OUTS_T.XX3XXX_NB_AUDIO_OUTS_16)
 
     '-------------------------------------------------------------------------
@@ -825,16 +825,16 @@ ProcessErrorCounter16:
             If (m_tAction = ACTION_T.ACTION_IMPORT) Then
               ' Detection parameters are stored by position: index 0 always holds AES and index 1
               ' video. Import writes the source type too, so the positions stay labelled.
-              If (XX3XXXMatrixDriverApi.GetModDetectParams(SOURCE_TYPE_T.SOURCE_TYPE_AES, _
+              If (XX3XXXMatrixDriverApi.GetModDetectParams(SOURCE_TYPE_T.SOURCE_TYPE_MODULATION_DETECTION_MUSIC, _
                                                            l_nThreshold, _
                                                            l_nDetectTime, _
                                                            l_nReleaseTime) = False) Then GoTo ProcessErrorCounter17
-              m_tXX3XXXParams.m_tModDetectParams(0).m_tSourceType = SOURCE_TYPE_T.SOURCE_TYPE_AES
+              m_tXX3XXXParams.m_tModDetectParams(0).m_tSourceType = SOURCE_TYPE_T.SOURCE_TYPE_MODULATION_DETECTION_MUSIC
               m_tXX3XXXParams.m_tModDetectParams(0).m_nThreshold = l_nThreshold
               m_tXX3XXXParams.m_tModDetectParams(0).m_nDetectTime = l_nDetectTime
               m_tXX3XXXParams.m_tModDetectParams(0).m_nReleaseTime = l_nReleaseTime
             Else
-              If (XX3XXXMatrixDriverApi.SetModDetectParams(SOURCE_TYPE_T.SOURCE_TYPE_AES, _
+              If (XX3XXXMatrixDriverApi.SetModDetectParams(SOURCE_TYPE_T.SOURCE_TYPE_MODULATION_DETECTION_MUSIC, _
                                                            l_nThreshold, _
                                                            l_nDetectTime, _
                                                            l_nReleaseTime) = False) Then GoTo ProcessErrorCounter17
@@ -856,16 +856,16 @@ ProcessErrorCounter17:
 
           For m_nComErrorCounter = 0 To m_nNbComErrorRetries
             If (m_tAction = ACTION_T.ACTION_IMPORT) Then
-              If (XX3XXXMatrixDriverApi.GetModDetectParams(SOURCE_TYPE_T.SOURCE_TYPE_VIDEO, _
+              If (XX3XXXMatrixDriverApi.GetModDetectParams(SOURCE_TYPE_T.SOURCE_TYPE_MODULATION_DETECTION_SPEECH, _
                                                            l_nThreshold, _
                                                            l_nDetectTime, _
                                                            l_nReleaseTime) = False) Then GoTo ProcessErrorCounter18
-              m_tXX3XXXParams.m_tModDetectParams(1).m_tSourceType = SOURCE_TYPE_T.SOURCE_TYPE_VIDEO
+              m_tXX3XXXParams.m_tModDetectParams(1).m_tSourceType = SOURCE_TYPE_T.SOURCE_TYPE_MODULATION_DETECTION_SPEECH
               m_tXX3XXXParams.m_tModDetectParams(1).m_nThreshold = l_nThreshold
               m_tXX3XXXParams.m_tModDetectParams(1).m_nDetectTime = l_nDetectTime
               m_tXX3XXXParams.m_tModDetectParams(1).m_nReleaseTime = l_nReleaseTime
             Else
-              If (XX3XXXMatrixDriverApi.SetModDetectParams(SOURCE_TYPE_T.SOURCE_TYPE_VIDEO, _
+              If (XX3XXXMatrixDriverApi.SetModDetectParams(SOURCE_TYPE_T.SOURCE_TYPE_MODULATION_DETECTION_SPEECH, _
                                                            l_nThreshold, _
                                                            l_nDetectTime, _
                                                            l_nReleaseTime) = False) Then GoTo ProcessErrorCounter18
@@ -934,7 +934,7 @@ ProcessErrorCounter19:
     If (p_bIncrementProgressBar = True) Then Main.UpdCtrlProgressIncrement()
     ' A non-zero counter after success means at least one attempt failed first, so the error
     ' colour set by that failure is cleared here.
-    If (m_nComErrorCounter > 0) Then Main.UpdCtrlComStateColor(COM_STATE_T.COM_STATE_NO_ERROR)
+    If (m_nComErrorCounter > 0) Then Main.UpdCtrlComStateColor(COM_STATE_T.COM_STATE_CONNECTED_NO_RETRY)
 
     Return (True)
   End Function
@@ -945,7 +945,7 @@ ProcessErrorCounter19:
   Private Sub CheckRetriesCounterOnComError()
     ' Only the first failed attempt of a command sets the error colour; later retries of the same
     ' command leave it as it is.
-    If (m_nComErrorCounter = 0) Then Main.UpdCtrlComStateColor(COM_STATE_T.COM_STATE_ERROR)
+    If (m_nComErrorCounter = 0) Then Main.UpdCtrlComStateColor(COM_STATE_T.COM_STATE_DISCONNECTED)
   End Sub
   '---------------------------------------------------------------------------------------------------------------------------------------
 End Class

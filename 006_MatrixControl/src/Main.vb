@@ -294,10 +294,10 @@ Public Class Main
     Private Sub ApplyUserRightsConfig()
 
         'Initialize Level
-        g_tUserRightsConfig.m_tLevel = GlobalDefs.USER_RIGHTS_LEVEL_T.USER_RIGHTS_LEVEL_NONE
+        g_tUserRightsConfig.m_tLevel = GlobalDefs.USER_RIGHTS_LEVEL_T.USER_RIGHTS_LEVEL_NORMAL_USER
 
         If g_tUserRightsConfig.m_bSuperUserMode Then
-            g_tUserRightsConfig.m_tLevel = GlobalDefs.USER_RIGHTS_LEVEL_T.USER_RIGHTS_LEVEL_ADMINISTRATOR
+            g_tUserRightsConfig.m_tLevel = GlobalDefs.USER_RIGHTS_LEVEL_T.USER_RIGHTS_LEVEL_ADMIN
             Exit Sub
         End If
 
@@ -309,7 +309,7 @@ Public Class Main
 
         g_tUserRightsConfig.m_tLevel = UserRights.GetUserRightsLevel()
 
-        If g_tUserRightsConfig.m_tLevel <> GlobalDefs.USER_RIGHTS_LEVEL_T.USER_RIGHTS_LEVEL_ADMINISTRATOR Then
+        If g_tUserRightsConfig.m_tLevel <> GlobalDefs.USER_RIGHTS_LEVEL_T.USER_RIGHTS_LEVEL_ADMIN Then
             mnuSettings.DropDownItems.Remove(mnuPassword)
             mnuSettings.DropDownItems.Remove(ToolStripSeparator3)
         End If
@@ -359,7 +359,7 @@ Public Class Main
 
         ' The remaining pages are for administrators only. ApplyUserRightsConfig must have set
         ' m_tLevel before this runs.
-        If g_tUserRightsConfig.m_tLevel = GlobalDefs.USER_RIGHTS_LEVEL_T.USER_RIGHTS_LEVEL_ADMINISTRATOR Then
+        If g_tUserRightsConfig.m_tLevel = GlobalDefs.USER_RIGHTS_LEVEL_T.USER_RIGHTS_LEVEL_ADMIN Then
             tabPages = tabModule.TabPages
             tabPages.Add(Me.tabSourceTypes)
             tabPages.Add(Me.tabPriorities)
@@ -1241,15 +1241,15 @@ Public Class Main
 
         Select Case _tCurrXX3XXXParams.m_tAudioOutputs(p_nOutIndex).m_tSignalTestState
 
-            Case XX3XXXDefs.SIGNAL_TEST_STATE_T.SIGNAL_TEST_STATE_OFF
+            Case XX3XXXDefs.SIGNAL_TEST_STATE_T.STS_OFF
 
                 Return g_tTranslations.m_sOnOffTxt(0)
 
-            Case XX3XXXDefs.SIGNAL_TEST_STATE_T.SIGNAL_TEST_STATE_1kHz
+            Case XX3XXXDefs.SIGNAL_TEST_STATE_T.STS_1_KHZ
 
                 Return g_tTranslations.m_sTestSignal_1kHz_ActiveTxt
 
-            Case XX3XXXDefs.SIGNAL_TEST_STATE_T.SIGNAL_TEST_STATE_18kHz
+            Case XX3XXXDefs.SIGNAL_TEST_STATE_T.STS_18_KHZ
 
                 Return g_tTranslations.m_sTestSignal_18kHz_ActiveTxt
 
@@ -1365,7 +1365,7 @@ Public Class Main
     ''' </summary>
     Private Sub GetCurrXX3XXXParams(Optional ByVal p_IsExport As Boolean = True)
 
-        If p_IsExport And _tCurrHostSystemType = XX3XXXDefs.DN3816_HOST_SYSTEM_TYPE_T.DN3816_HOST_SYSTEM_EXPORT Then
+        If p_IsExport And _tCurrHostSystemType = XX3XXXDefs.DN3816_HOST_SYSTEM_TYPE_T.DN3816_HOST_SYSTEM_MULTIDNSUPERVISION Then
 
             Dim CurrCTabPolling As CTabPolling
 
@@ -1438,7 +1438,7 @@ Public Class Main
         End If
 
         ' Set Host
-        CurrHostSystemType = XX3XXXDefs.DN3816_HOST_SYSTEM_TYPE_T.DN3816_HOST_SYSTEM_LOCAL
+        CurrHostSystemType = XX3XXXDefs.DN3816_HOST_SYSTEM_TYPE_T.DN3816_HOST_SYSTEM_NONE
 
         ' Initialisation du matrice courante
         InitCurrMatrixParams(System.Convert.ToByte(sNbAudioIOs(0)), System.Convert.ToByte(sNbAudioIOs(1)))
@@ -1714,15 +1714,15 @@ Public Class Main
         Select Case p_tComState
 
             ' Etat OK
-            Case GlobalDefs.COM_STATE_T.COM_STATE_OK
+            Case GlobalDefs.COM_STATE_T.COM_STATE_CONNECTED_NO_RETRY
                 SetBackColorLblComState(Color.Chartreuse)
 
                 ' Etat Chargement
-            Case GlobalDefs.COM_STATE_T.COM_STATE_WARNING
+            Case GlobalDefs.COM_STATE_T.COM_STATE_CONNECTED_RETRY
                 SetBackColorLblComState(Color.Yellow)
 
                 ' Etat Erreur
-            Case GlobalDefs.COM_STATE_T.COM_STATE_ERROR
+            Case GlobalDefs.COM_STATE_T.COM_STATE_DISCONNECTED
                 SetBackColorLblComState(Color.OrangeRed)
 
         End Select
@@ -1769,12 +1769,12 @@ Public Class Main
         If g_bConnected Then
 
             ' Connect Succeed => Always Green State
-            UpdCtrlComStateColor(GlobalDefs.COM_STATE_T.COM_STATE_OK)
+            UpdCtrlComStateColor(GlobalDefs.COM_STATE_T.COM_STATE_CONNECTED_NO_RETRY)
 
         Else
 
             ' Se déconnecter => BackGround Color Rouge (ERROR Color)
-            UpdCtrlComStateColor(GlobalDefs.COM_STATE_T.COM_STATE_ERROR)
+            UpdCtrlComStateColor(GlobalDefs.COM_STATE_T.COM_STATE_DISCONNECTED)
 
             ' Effacer les informations sur les matrices
             SetTextLblMatrixInfos("")
@@ -1888,13 +1888,13 @@ Public Class Main
 
     Private Sub UpdCtrlsLanguage()
 
-        If g_tCurrLanguage = GlobalDefs.LANGUAGE_T.LANGUAGE_FRENCH Then
+        If g_tCurrLanguage = GlobalDefs.LANGUAGE_T.LANGUAGE_FR Then
 
             mnuEnglish.Checked = False
             mnuFrench.Checked = True
             mnuSpanish.Checked = False
 
-        ElseIf g_tCurrLanguage = GlobalDefs.LANGUAGE_T.LANGUAGE_SPANISH Then
+        ElseIf g_tCurrLanguage = GlobalDefs.LANGUAGE_T.LANGUAGE_ES Then
 
             mnuEnglish.Checked = False
             mnuFrench.Checked = False
@@ -1917,9 +1917,9 @@ Public Class Main
     Private Sub mnuEnglish_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuEnglish.Click
 
         ' Enregistrer la préférence
-        MyRegistry.SaveLanguage(GlobalDefs.LANGUAGE_T.LANGUAGE_ENGLISH)
+        MyRegistry.SaveLanguage(GlobalDefs.LANGUAGE_T.LANGUAGE_EN)
 
-        If g_tCurrLanguage <> GlobalDefs.LANGUAGE_T.LANGUAGE_ENGLISH Then
+        If g_tCurrLanguage <> GlobalDefs.LANGUAGE_T.LANGUAGE_EN Then
             ShowInfoMsgBox(g_tCurrLanguage, g_tTranslations.m_sAppRestartLanguageInfoTxt)
         End If
 
@@ -1927,9 +1927,9 @@ Public Class Main
 
     Private Sub mnuFrench_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFrench.Click
         ' Enregistrer la préférence
-        MyRegistry.SaveLanguage(GlobalDefs.LANGUAGE_T.LANGUAGE_FRENCH)
+        MyRegistry.SaveLanguage(GlobalDefs.LANGUAGE_T.LANGUAGE_FR)
 
-        If g_tCurrLanguage <> GlobalDefs.LANGUAGE_T.LANGUAGE_FRENCH Then
+        If g_tCurrLanguage <> GlobalDefs.LANGUAGE_T.LANGUAGE_FR Then
             ShowInfoMsgBox(g_tCurrLanguage, g_tTranslations.m_sAppRestartLanguageInfoTxt)
         End If
 
@@ -1938,9 +1938,9 @@ Public Class Main
     Private Sub mnuSpanish_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSpanish.Click
 
         ' Enregistrer la préférence
-        MyRegistry.SaveLanguage(GlobalDefs.LANGUAGE_T.LANGUAGE_SPANISH)
+        MyRegistry.SaveLanguage(GlobalDefs.LANGUAGE_T.LANGUAGE_ES)
 
-        If g_tCurrLanguage <> GlobalDefs.LANGUAGE_T.LANGUAGE_SPANISH Then
+        If g_tCurrLanguage <> GlobalDefs.LANGUAGE_T.LANGUAGE_ES Then
             ShowInfoMsgBox(g_tCurrLanguage, g_tTranslations.m_sAppRestartLanguageInfoTxt)
         End If
 
@@ -1956,7 +1956,7 @@ Public Class Main
     End Sub
     Private Sub mnuPassword_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuPassword.Click
 
-        Dim fPasswordCapture As New JalsaVik.Password(g_tCurrLanguage)
+        Dim fPasswordCapture As New Password(g_tCurrLanguage)
 
         ' Attente de l'utilisateur
         fPasswordCapture.ShowDialog()
@@ -2294,7 +2294,7 @@ Public Class Main
         AddHandler mnuLoad.Click, AddressOf MatrixCtxtMnuStrip_Click
 
         ' EN MODE EXPORT
-        mnuLoad.Enabled = Not CurrHostSystemType = XX3XXXDefs.DN3816_HOST_SYSTEM_TYPE_T.DN3816_HOST_SYSTEM_EXPORT
+        mnuLoad.Enabled = Not CurrHostSystemType = XX3XXXDefs.DN3816_HOST_SYSTEM_TYPE_T.DN3816_HOST_SYSTEM_MULTIDNSUPERVISION
 
         mnuConfig.DropDownItems.Add(mnuLoad)
 
@@ -2323,7 +2323,7 @@ Public Class Main
         End If
 
         ' ---- SI EN MODE SUPERUSERMODE ----
-        If Not p_bConnected Or Not p_tMatrixProperties.m_tType = GlobalDefs.MATRIX_TYPE_T.MATRIX_TYPE_STD Or Not g_tUserRightsConfig.m_tLevel = GlobalDefs.USER_RIGHTS_LEVEL_T.USER_RIGHTS_LEVEL_ADMINISTRATOR Then Return cmsMxStrip
+        If Not p_bConnected Or Not p_tMatrixProperties.m_tType = GlobalDefs.MATRIX_TYPE_T.MATRIX_TYPE_CC3XXX Or Not g_tUserRightsConfig.m_tLevel = GlobalDefs.USER_RIGHTS_LEVEL_T.USER_RIGHTS_LEVEL_ADMIN Then Return cmsMxStrip
 
 
         ' Séparation
@@ -2384,7 +2384,7 @@ Public Class Main
                 mnuResizing4x4.Enabled = False
             End If
 
-        ElseIf p_tMatrixConfig.m_tNbAudioIns = XX3XXXDefs.XX3XXX_NB_AUDIO_INS_T.XX3XXX_NB_AUDIO_INS_6 And p_tMatrixConfig.m_tNbAudioOuts = XX3XXXDefs.XX3XXX_NB_AUDIO_OUTS_T.XX3XXX_NB_AUDIO_OUTS_4 Then
+        ElseIf p_tMatrixConfig.m_tNbAudioIns = XX3XXXDefs.XX3XXX_NB_AUDIO_INS_T.XX3XXX_NB_INS_6 And p_tMatrixConfig.m_tNbAudioOuts = XX3XXXDefs.XX3XXX_NB_AUDIO_OUTS_T.XX3XXX_NB_AUDIO_OUTS_4 Then
             mnuResizing6x4.Enabled = False
 
             If Not g_tUserRightsConfig.m_bSuperUserMode Then
@@ -2395,7 +2395,7 @@ Public Class Main
                 mnuResizing4x4.Enabled = False
             End If
 
-        ElseIf p_tMatrixConfig.m_tNbAudioIns = XX3XXXDefs.XX3XXX_NB_AUDIO_INS_T.XX3XXX_NB_AUDIO_INS_4 And p_tMatrixConfig.m_tNbAudioOuts = XX3XXXDefs.XX3XXX_NB_AUDIO_OUTS_T.XX3XXX_NB_AUDIO_OUTS_4 Then
+        ElseIf p_tMatrixConfig.m_tNbAudioIns = XX3XXXDefs.XX3XXX_NB_AUDIO_INS_T.XX3XXX_NB_INS_4 And p_tMatrixConfig.m_tNbAudioOuts = XX3XXXDefs.XX3XXX_NB_AUDIO_OUTS_T.XX3XXX_NB_AUDIO_OUTS_4 Then
             mnuResizing4x4.Enabled = False
 
             If Not g_tUserRightsConfig.m_bSuperUserMode Then
@@ -2405,7 +2405,7 @@ Public Class Main
 
         Else
             ' ERROR 
-            ShowErrMsgBox(GlobalDefs.LANGUAGE_T.LANGUAGE_ENGLISH, "DEBUG ERROR: Unknown Matrix Config")
+            ShowErrMsgBox(GlobalDefs.LANGUAGE_T.LANGUAGE_EN, "DEBUG ERROR: Unknown Matrix Config")
 
         End If
 
@@ -3228,7 +3228,7 @@ ERR_HtmlExportCurrConfig:
     ''' </summary>
     Private Sub UpdCtrlsHostSystem()
 
-        If CurrHostSystemType = XX3XXXDefs.DN3816_HOST_SYSTEM_TYPE_T.DN3816_HOST_SYSTEM_EXPORT Then
+        If CurrHostSystemType = XX3XXXDefs.DN3816_HOST_SYSTEM_TYPE_T.DN3816_HOST_SYSTEM_MULTIDNSUPERVISION Then
 
             ' Désactiver le renommage des modules
             RemoveHandler tvModules.NodeMouseDoubleClick, AddressOf tvModules_NodeMouseDoubleClick
@@ -3241,7 +3241,7 @@ ERR_HtmlExportCurrConfig:
         End If
 
         'Update Ctryp Current Matrix
-        SetStateMatrixCtxtMnuStripItem(m_tnCurrXX3XXX, "load", Not CurrHostSystemType = XX3XXXDefs.DN3816_HOST_SYSTEM_TYPE_T.DN3816_HOST_SYSTEM_EXPORT)
+        SetStateMatrixCtxtMnuStripItem(m_tnCurrXX3XXX, "load", Not CurrHostSystemType = XX3XXXDefs.DN3816_HOST_SYSTEM_TYPE_T.DN3816_HOST_SYSTEM_MULTIDNSUPERVISION)
 
     End Sub
 
@@ -3685,7 +3685,7 @@ ERR_HtmlExportCurrConfig:
         If tAcousticTreatments.Count < 1 Then
             ' An empty collection covers every parse failure, since the parser catches its own
             ' errors and returns whatever it completed.
-            ShowErrMsgBox(GlobalDefs.LANGUAGE_T.LANGUAGE_FRENCH, "Format du fichier etx invalide")
+            ShowErrMsgBox(GlobalDefs.LANGUAGE_T.LANGUAGE_FR, "Format du fichier etx invalide")
             Exit Sub
         End If
 
@@ -3728,9 +3728,9 @@ ERR_HtmlExportCurrConfig:
     ''' </summary>
     Private Function currentMatrixIsDN3816Locked() As Boolean
 
-        Return _tCurrXX3XXXParams.m_tConfig.m_tNbAudioIns = XX3XXXDefs.XX3XXX_NB_AUDIO_INS_T.XX3XXX_NB_AUDIO_INS_0 And _
-               _tCurrXX3XXXParams.m_tConfig.m_tNbAudioOuts = XX3XXXDefs.XX3XXX_NB_AUDIO_OUTS_T.XX3XXX_NB_AUDIO_OUTS_0 And _
-               _tCurrXX3XXXParams.m_tProperties.m_tType = GlobalDefs.MATRIX_TYPE_T.MATRIX_TYPE_DN3816 And _
+        Return _tCurrXX3XXXParams.m_tConfig.m_tNbAudioIns = XX3XXXDefs.XX3XXX_NB_AUDIO_INS_T.XX3XXX_NB_INS_NONE And _
+               _tCurrXX3XXXParams.m_tConfig.m_tNbAudioOuts = XX3XXXDefs.XX3XXX_NB_AUDIO_OUTS_T.XX3XXX_NB_AUDIO_OUTS_NONE And _
+               _tCurrXX3XXXParams.m_tProperties.m_tType = GlobalDefs.MATRIX_TYPE_T.MATRIX_TYPE_DN3XXX And _
                g_bConnected
 
     End Function

@@ -43,12 +43,12 @@ Public Module MyRegistry
         If lcuValueVar IsNot Nothing Then
             Try
                 Select Case CByte(lcuValueVar)
-                    Case LANGUAGE_T.LanguageFRA
-                        Main.g_tCurrLanguage = LANGUAGE_T.LanguageFRA
-                    Case LANGUAGE_T.LanguageENG
-                        Main.g_tCurrLanguage = LANGUAGE_T.LanguageENG
+                    Case LANGUAGE_T.LANGUAGE_FR
+                        Main.g_tCurrLanguage = LANGUAGE_T.LANGUAGE_FR
+                    Case LANGUAGE_T.LANGUAGE_EN
+                        Main.g_tCurrLanguage = LANGUAGE_T.LANGUAGE_EN
                     Case Else
-                        Main.g_tCurrLanguage = LANGUAGE_T.LanguageFRA
+                        Main.g_tCurrLanguage = LANGUAGE_T.LANGUAGE_FR
                 End Select
             Catch ex As Exception
                 'ignore

@@ -82,7 +82,7 @@ Public Class NoiseGateSettings
     Public Sub UpdCtrlsHostSystem()
         ' This is public so the caller can re-run it when the host system mode changes after the
         ' dialog opens.
-        If Main.CurrHostSystemType = XX3XXXDefs.DN3816_HOST_SYSTEM_TYPE_T.DN_HOST_SYSTEM_CLOSED Then
+        If Main.CurrHostSystemType = XX3XXXDefs.DN3816_HOST_SYSTEM_TYPE_T.DN3816_HOST_SYSTEM_MULTIDNSUPERVISION Then
             If btnApply.Enabled = True Then
                 btnApply.Enabled = False
             End If

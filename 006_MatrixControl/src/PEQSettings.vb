@@ -77,7 +77,7 @@ Public Class PEQSettings
 
     Public Sub UpdCtrlsHostSystem()
         ' Apply stays disabled for the DN3XXX host type and enabled for every other.
-        If Main.CurrHostSystemType = XX3XXXDefs.DN3816_HOST_SYSTEM_TYPE_T.DN3XXX Then
+        If Main.CurrHostSystemType = XX3XXXDefs.DN3816_HOST_SYSTEM_TYPE_T.DN3816_HOST_SYSTEM_MULTIDNSUPERVISION Then
             If btnApply.Enabled = True Then btnApply.Enabled = False
         Else
             If btnApply.Enabled = False Then btnApply.Enabled = True

@@ -42,11 +42,11 @@ Public Class Password
 #End Region
 
     Private Sub btnOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnModify.Click
-        Dim lResponse As CHANGE_PASS_RESULT = CHANGE_PASS_RESULT.CHANGE_PASS_ERROR
+        Dim lResponse As CHANGE_PASS_RESULT = CHANGE_PASS_RESULT.CHANGE_PASS_RESULT_NO_OK
 
         lResponse = ChangeAdminPassword(Me.TxtBxCurrentPassword.Text, Me.TxtBxNewPassword1.Text(), Me.TxtBxNewPassword2.Text())
 
-        If lResponse <> CHANGE_PASS_RESULT.CHANGE_PASS_SUCCESS Then
+        If lResponse <> CHANGE_PASS_RESULT.CHANGE_PASS_RESULT_OK Then
             MessageBox.Show(Me.ErrorMsg, Me.ErrorLbl, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Else
             MessageBox.Show(Me.SuccessMsg, Me.SuccessLbl, MessageBoxButtons.OK, MessageBoxIcon.Information)

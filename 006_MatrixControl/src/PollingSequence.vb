@@ -58,7 +58,7 @@ Public Class PollingSequence
 
             Case Main.TAB_MODULE_INDEX_T.TAB_MODULE_INDEX_CONTROL
 
-                If (p_tMatrixType = GlobalDefs.MATRIX_TYPE_T._3XXXC) Then
+                If (p_tMatrixType = GlobalDefs.MATRIX_TYPE_T.MATRIX_TYPE_CC3XXX) Then
 
                     ' The loop variable only counts: 0 To 12 adds 13 level requests. With the
                     ' second run and the two single entries, one cycle holds 28 entries, so
@@ -81,7 +81,7 @@ Public Class PollingSequence
 
                 Else ' GX3016 and greater
 
-                    If (p_tHostSystemType = XX3XXXDefs.DN3816_HOST_SYSTEM_TYPE_T.DN3816_UNIVERSAL2) Then
+                    If (p_tHostSystemType = XX3XXXDefs.DN3816_HOST_SYSTEM_TYPE_T.DN3816_HOST_SYSTEM_MULTIDNSUPERVISION) Then
 
                         _lstReq.Add(COM_REQUEST_TYPE_T.COM_REQUEST_HOST_SYSTEM)
 
@@ -154,7 +154,7 @@ Public Class PollingSequence
 
             Case Main.TAB_MODULE_INDEX_T.TAB_MODULE_INDEX_ROUTING
 
-                If (p_tMatrixType = GlobalDefs.MATRIX_TYPE_T._3XXXC) Then
+                If (p_tMatrixType = GlobalDefs.MATRIX_TYPE_T.MATRIX_TYPE_CC3XXX) Then
 
                     _lstReq.Add(COM_REQUEST_TYPE_T.COM_REQUEST_OUT_OCCUPS)
                     _lstReq.Add(COM_REQUEST_TYPE_T.COM_REQUEST_GPIS_STATES)
@@ -181,7 +181,7 @@ Public Class PollingSequence
 
             Case Main.TAB_MODULE_INDEX_T.TAB_MODULE_INDEX_SOURCE_TYPES
 
-                If (p_tMatrixType = GlobalDefs.MATRIX_TYPE_T._3XXXC) Then
+                If (p_tMatrixType = GlobalDefs.MATRIX_TYPE_T.MATRIX_TYPE_CC3XXX) Then
 
                     _lstReq.Add(COM_REQUEST_TYPE_T.COM_REQUEST_TEST_CONNECT)
 
@@ -202,7 +202,7 @@ Public Class PollingSequence
             Case Main.TAB_MODULE_INDEX_T.TAB_MODULE_INDEX_PRIORITIES
 
 
-                If (p_tMatrixType = GlobalDefs.MATRIX_TYPE_T._3XXXC) Then
+                If (p_tMatrixType = GlobalDefs.MATRIX_TYPE_T.MATRIX_TYPE_CC3XXX) Then
 
                     _lstReq.Add(COM_REQUEST_TYPE_T.COM_REQUEST_TEST_CONNECT)
 
@@ -218,7 +218,7 @@ Public Class PollingSequence
 
             Case Main.TAB_MODULE_INDEX_T.TAB_MODULE_INDEX_GROUPS
 
-                If (p_tMatrixType = GlobalDefs.MATRIX_TYPE_T._3XXXC) Then
+                If (p_tMatrixType = GlobalDefs.MATRIX_TYPE_T.MATRIX_TYPE_CC3XXX) Then
 
                     _lstReq.Add(COM_REQUEST_TYPE_T.COM_REQUEST_TEST_CONNECT)
 
@@ -237,7 +237,7 @@ Public Class PollingSequence
 
             Case Main.TAB_MODULE_INDEX_T.TAB_MODULE_INDEX_GX3016_1_KEYS
 
-                If (p_tMatrixType = GlobalDefs.MATRIX_TYPE_T._3XXXC) Then
+                If (p_tMatrixType = GlobalDefs.MATRIX_TYPE_T.MATRIX_TYPE_CC3XXX) Then
 
                     _lstReq.Add(COM_REQUEST_TYPE_T.COM_REQUEST_TEST_CONNECT)
 
@@ -250,7 +250,7 @@ Public Class PollingSequence
 
             Case Main.TAB_MODULE_INDEX_T.TAB_MODULE_INDEX_GX3016_2_KEYS
 
-                If (p_tMatrixType = GlobalDefs.MATRIX_TYPE_T._3XXXC) Then
+                If (p_tMatrixType = GlobalDefs.MATRIX_TYPE_T.MATRIX_TYPE_CC3XXX) Then
 
                     _lstReq.Add(COM_REQUEST_TYPE_T.COM_REQUEST_TEST_CONNECT)
 
@@ -263,7 +263,7 @@ Public Class PollingSequence
 
             Case Main.TAB_MODULE_INDEX_T.TAB_MODULE_INDEX_GPIS
 
-                If (p_tMatrixType = GlobalDefs.MATRIX_TYPE_T._3XXXC) Then
+                If (p_tMatrixType = GlobalDefs.MATRIX_TYPE_T.MATRIX_TYPE_CC3XXX) Then
 
                     _lstReq.Add(COM_REQUEST_TYPE_T.COM_REQUEST_TEST_CONNECT)
 
@@ -276,7 +276,7 @@ Public Class PollingSequence
 
             Case Main.TAB_MODULE_INDEX_T.TAB_MODULE_INDEX_GPOS
 
-                If (p_tMatrixType = GlobalDefs.MATRIX_TYPE_T._3XXXC) Then
+                If (p_tMatrixType = GlobalDefs.MATRIX_TYPE_T.MATRIX_TYPE_CC3XXX) Then
 
                     _lstReq.Add(COM_REQUEST_TYPE_T.COM_REQUEST_TEST_CONNECT)
 

@@ -50,7 +50,7 @@ Public Class TestSignal
     Public Sub UpdCtrlsHostSystem()
 
         ' Only Apply is disabled on this host type; Reset and Close stay usable.
-        If Main.CurrHostSystemType = DN3816_HOST_SYSTEM_TYPE_16X8_T Then
+        If Main.CurrHostSystemType = DN3816_HOST_SYSTEM_TYPE_T.DN3816_HOST_SYSTEM_MULTIDNSUPERVISION Then
             If btnApply.Enabled = True Then
                 btnApply.Enabled = False
             End If
@@ -131,11 +131,11 @@ Public Class TestSignal
         rdo18kHz.Checked = False
 
         Select Case m_tSignalTestState
-            Case SIGNAL_TEST_STATE_OFF_T
+            Case SIGNAL_TEST_STATE_T.STS_OFF
                 rdoNone.Checked = True
-            Case SIGNAL_TEST_STATE_1000_HZ_T
+            Case SIGNAL_TEST_STATE_T.STS_1_KHZ
                 rdo1kHz.Checked = True
-            Case SIGNAL_TEST_STATE_18000_HZ_T
+            Case SIGNAL_TEST_STATE_T.STS_18_KHZ
                 rdo18kHz.Checked = True
         End Select
 
@@ -152,12 +152,12 @@ Public Class TestSignal
     Private Sub btnApply_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnApply.Click
 
         ' Falls back to off when neither tone is checked.
-        Dim tSignalTestState As SIGNAL_TEST_STATE_T = SIGNAL_TEST_STATE_OFF_T
+        Dim tSignalTestState As SIGNAL_TEST_STATE_T = SIGNAL_TEST_STATE_T.STS_OFF
 
         If rdo1kHz.Checked = True Then
-            tSignalTestState = SIGNAL_TEST_STATE_1000_HZ_T
+            tSignalTestState = SIGNAL_TEST_STATE_T.STS_1_KHZ
         ElseIf rdo18kHz.Checked = True Then
-            tSignalTestState = SIGNAL_TEST_STATE_18000_HZ_T
+            tSignalTestState = SIGNAL_TEST_STATE_T.STS_18_KHZ
         End If
 
         ' Offline, the choice is only stored, with no device call.

@@ -366,7 +366,7 @@ Public Class Translations
 		' FRENCH and SPANISH get their own branch. Every other value of p_tLanguage falls into
 		' Case Else and gets English.
 		Select Case p_tLanguage
-			Case GlobalDefs.LANGUAGE_T.FRENCH
+			Case GlobalDefs.LANGUAGE_T.LANGUAGE_FR
 				m_smnuFileTxt = "Fichier"
 				m_smnuNewTxt = "Nouveau"
 				m_smnuExitTxt = "Quitter"
@@ -702,7 +702,7 @@ Public Class Translations
 
 			' Must assign the same fields as the French and English branches. Any field it skips
 			' stays Nothing for Spanish users.
-			Case GlobalDefs.LANGUAGE_T.SPANISH
+			Case GlobalDefs.LANGUAGE_T.LANGUAGE_ES
 #Region " Spanish Translations "
 				m_smnuFileTxt = "Archivo"
 				m_smnuNewTxt = "Nuevo"

@@ -14,10 +14,10 @@ Public Module Config
 
         p_sErrMsg = ""
 
-        ' Give the parameters the XX3816_NB_AUDIO_INS / XX3816_NB_AUDIO_OUTS sizing before
+        ' Give the parameters the XX3XXX_NB_MAX_AUDIO_INPUTS / XX3XXX_NB_MAX_AUDIO_OUTPUTS sizing before
         ' anything is read. Every early exit below returns False with the structure in this
         ' state or partly filled.
-        p_tXX3XXXParams.Initialize(XX3XXX_NB_AUDIO_INS_T.XX3816_NB_AUDIO_INS, XX3XXX_NB_AUDIO_OUTS_T.XX3816_NB_AUDIO_OUTS)
+        p_tXX3XXXParams.Initialize(XX3XXX_NB_AUDIO_INS_T.XX3XXX_NB_INS_8, XX3XXX_NB_AUDIO_OUTS_T.XX3XXX_NB_AUDIO_OUTS_16)
 
         Try
             ' Loading never resolves DTDs or external entities named in the file. Only the
@@ -113,9 +113,9 @@ Public Module Config
             ' though it parsed. The value is stored before the test, so a rejected count stays
             ' in m_tNbAudioIns.
             Select Case p_tXX3XXXParams.m_tConfig.m_tNbAudioIns
-                Case XX3XXX_NB_AUDIO_INS_T.XX3816_4_NB_AUDIO_INS, _
-                     XX3XXX_NB_AUDIO_INS_T.XX3816_6_NB_AUDIO_INS, _
-                     XX3XXX_NB_AUDIO_INS_T.XX3816_NB_AUDIO_INS
+                Case XX3XXX_NB_AUDIO_INS_T.XX3XXX_NB_INS_4, _
+                     XX3XXX_NB_AUDIO_INS_T.XX3XXX_NB_INS_6, _
+                     XX3XXX_NB_AUDIO_INS_T.XX3XXX_NB_INS_8
                 Case Else
                     GoTo LoadParamErr
             End Select
@@ -129,9 +129,9 @@ Public Module Config
         Try
             p_tXX3XXXParams.m_tConfig.m_tNbAudioOuts = Convert.ToByte(l_tOutsCardsNoeud.InnerText.Trim())
             Select Case p_tXX3XXXParams.m_tConfig.m_tNbAudioOuts
-                Case XX3XXX_NB_AUDIO_OUTS_T.XX3816_4_NB_AUDIO_OUTS, _
-                     XX3XXX_NB_AUDIO_OUTS_T.XX3816_8_NB_AUDIO_OUTS, _
-                     XX3XXX_NB_AUDIO_OUTS_T.XX3816_NB_AUDIO_OUTS
+                Case XX3XXX_NB_AUDIO_OUTS_T.XX3XXX_NB_AUDIO_OUTS_4, _
+                     XX3XXX_NB_AUDIO_OUTS_T.XX3XXX_NB_AUDIO_OUTS_8, _
+                     XX3XXX_NB_AUDIO_OUTS_T.XX3XXX_NB_AUDIO_OUTS_16
                 Case Else
                     GoTo LoadParamErr
             End Select
@@ -141,10 +141,10 @@ Public Module Config
 
         ' For GPIs and GPOs only the presence of the elements is checked. Their contents are
         ' never read.
-        l_tGPIsCardsNoeud = p_tGeneral.SelectSingleNode("XX3816_NB_GPIS")
+        l_tGPIsCardsNoeud = p_tGeneral.SelectSingleNode("XX3XXX_NB_MAX_GPIS")
         If (l_tGPIsCardsNoeud Is Nothing) Then GoTo LoadParamErr
 
-        l_tGPOsCardsNoeud = p_tGeneral.SelectSingleNode("XX3816_NB_GPOS")
+        l_tGPOsCardsNoeud = p_tGeneral.SelectSingleNode("XX3XXX_NB_MAX_GPOS")
         If (l_tGPOsCardsNoeud Is Nothing) Then GoTo LoadParamErr
 
         LoadConfigParams = True
@@ -196,7 +196,7 @@ LoadParamErr:
     ''' </summary>
     Private Function LoadInsParams(ByVal p_tIns As Xml.XmlNodeList, ByRef p_tXX3XXXParams As XX3XXX_PARAMS_T, _
                                    ByRef p_sErrMsg As String) As Boolean
-        ' Holds indexes 0 to 7. The loops use XX3816_NB_AUDIO_INS - 1 as their bound, so that
+        ' Holds indexes 0 to 7. The loops use XX3XXX_NB_MAX_AUDIO_INPUTS - 1 as their bound, so that
         ' constant must not exceed 8.
         Dim l_bParamsState(7) As Boolean
         Dim l_tInNumTab() As String
@@ -222,7 +222,7 @@ LoadParamErr:
         p_sErrMsg = ""
 
         'Initialise la tableau de vérif de la présence des tous les params
-        For l_nInNum = 0 To (XX3816_NB_AUDIO_INS - 1)
+        For l_nInNum = 0 To (XX3XXX_NB_MAX_AUDIO_INPUTS - 1)
             ' Disabled inputs are pre-marked as done, so the final check does not require
             ' them. Enabled inputs start False and must be found in the file.
             l_bParamsState(l_nInNum) = Not (p_tXX3XXXParams.m_tConfig.m_tAudioInsEnable(l_nInNum))
@@ -239,7 +239,7 @@ LoadParamErr:
             End Try
             ' Byte is unsigned, so only the upper bound can reject an index. Values above 255
             ' have already failed in Convert.ToByte.
-            If ((l_nInNum < 0) Or (l_nInNum > XX3816_NB_AUDIO_INS - 1)) Then GoTo LoadParamErr
+            If ((l_nInNum < 0) Or (l_nInNum > XX3XXX_NB_MAX_AUDIO_INPUTS - 1)) Then GoTo LoadParamErr
 
 
             ' This test runs before the duplicate test. INPUT elements for disabled inputs are
@@ -336,22 +336,22 @@ LoadParamErr:
             l_tPriorityValueNoeud = l_tPriorityNoeud.SelectSingleNode("VALUES")
             If (l_tPriorityValueNoeud Is Nothing) Then GoTo LoadParamErr
 
-            ' VALUES must split into exactly XX3816_NB_AUDIO_OUTS comma-separated entries, one
+            ' VALUES must split into exactly XX3XXX_NB_MAX_AUDIO_OUTPUTS comma-separated entries, one
             ' per output, whether or not an output is enabled. With 4 outputs, "2,0,0,1" gives
             ' 4 entries. "2,0,0,1," gives an empty fifth entry and fails. InnerXml is split,
             ' so any markup inside the element becomes part of the text.
             l_tPriorityValueTab = l_tPriorityValueNoeud.InnerXml.Split(New Char() {","c})
-            If (l_tPriorityValueTab.Length <> XX3816_NB_AUDIO_OUTS) Then GoTo LoadParamErr
+            If (l_tPriorityValueTab.Length <> XX3XXX_NB_MAX_AUDIO_OUTPUTS) Then GoTo LoadParamErr
 
             l_tPriorityStateNoeud = l_tPriorityNoeud.SelectSingleNode("STATES")
             If (l_tPriorityStateNoeud Is Nothing) Then GoTo LoadParamErr
 
 
             l_tPriorityStateTab = l_tPriorityStateNoeud.InnerXml.Split(New Char() {","c})
-            If (l_tPriorityStateTab.Length <> XX3816_NB_AUDIO_OUTS) Then GoTo LoadParamErr
+            If (l_tPriorityStateTab.Length <> XX3XXX_NB_MAX_AUDIO_OUTPUTS) Then GoTo LoadParamErr
 
             Dim nOut As Byte
-            For nOut = 0 To XX3816_NB_AUDIO_OUTS - 1
+            For nOut = 0 To XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1
                 Try
                     ' m_tPriorities is indexed (output, input), output first. An empty or
                     ' non-numeric entry makes Convert.ToByte throw and fails the load.
@@ -372,7 +372,7 @@ ContinueLoadInsParams:
         Next
 
         ' Any enabled input with no INPUT element in the file fails the whole section.
-        For l_nInNum = 0 To XX3816_NB_AUDIO_INS - 1
+        For l_nInNum = 0 To XX3XXX_NB_MAX_AUDIO_INPUTS - 1
             If (Not l_bParamsState(l_nInNum)) Then GoTo LoadParamErr
         Next
 
@@ -393,7 +393,7 @@ LoadParamErr:
     ''' </summary>
     Private Function LoadOutsParams(ByVal p_tOuts As Xml.XmlNodeList, ByRef p_tXX3XXXParams As XX3XXX_PARAMS_T, _
                                     ByRef p_sErrMsg As String) As Boolean
-        ' Holds indexes 0 to 15. XX3816_NB_AUDIO_OUTS must not exceed 16 for the loops below.
+        ' Holds indexes 0 to 15. XX3XXX_NB_MAX_AUDIO_OUTPUTS must not exceed 16 for the loops below.
         Dim l_bParamsState(15) As Boolean
         Dim l_bPeqBandsState() As Boolean
         Dim l_tOutSignalTestNoeud As Xml.XmlNode
@@ -424,7 +424,7 @@ LoadParamErr:
         p_sErrMsg = ""
 
         'Initialise la tableau de vérif de la présence des tous les params
-        For l_nOutNum = 0 To (XX3816_NB_AUDIO_OUTS - 1)
+        For l_nOutNum = 0 To (XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1)
             l_bParamsState(l_nOutNum) = Not (p_tXX3XXXParams.m_tConfig.m_tAudioOutsEnable(l_nOutNum))
         Next
 
@@ -437,7 +437,7 @@ LoadParamErr:
             Catch Ex As Exception
                 GoTo LoadParamErr
             End Try
-            If ((l_nOutNum < 0) Or (l_nOutNum > (XX3816_NB_AUDIO_OUTS - 1))) Then GoTo LoadParamErr
+            If ((l_nOutNum < 0) Or (l_nOutNum > (XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1))) Then GoTo LoadParamErr
 
             ' Checked before the duplicate test. Elements for disabled outputs are skipped
             ' without reading their children.
@@ -476,8 +476,8 @@ LoadParamErr:
 
             ' Band tracking restarts for each output, so each output must carry its own
             ' complete set of bands.
-            ReDim l_bPeqBandsState(XX3816_PEQ_NB_BANDS - 1)
-            For l_nPeqBandNum = 0 To XX3816_PEQ_NB_BANDS - 1
+            ReDim l_bPeqBandsState(XX3XXX_NB_MAX_PEQ_BANDS - 1)
+            For l_nPeqBandNum = 0 To XX3XXX_NB_MAX_PEQ_BANDS - 1
                 l_bPeqBandsState(l_nPeqBandNum) = False
             Next
 
@@ -490,7 +490,7 @@ LoadParamErr:
                 Catch Ex As Exception
                     GoTo LoadParamErr
                 End Try
-                If ((l_nPeqBandNum < 0) Or (l_nPeqBandNum > XX3816_PEQ_NB_BANDS - 1)) Then GoTo LoadParamErr
+                If ((l_nPeqBandNum < 0) Or (l_nPeqBandNum > XX3XXX_NB_MAX_PEQ_BANDS - 1)) Then GoTo LoadParamErr
 
                 ' A repeated band index within one output fails the load.
                 If (l_bPeqBandsState(l_nPeqBandNum)) Then GoTo LoadParamErr
@@ -568,9 +568,9 @@ LoadParamErr:
 
             'check si tous les params de bandes de l'equaliseur sont présent et valides
             Dim m As Byte
-            ' Every band from 0 to XX3816_PEQ_NB_BANDS - 1 must have been seen for this
+            ' Every band from 0 to XX3XXX_NB_MAX_PEQ_BANDS - 1 must have been seen for this
             ' output.
-            For m = 0 To XX3816_PEQ_NB_BANDS - 1
+            For m = 0 To XX3XXX_NB_MAX_PEQ_BANDS - 1
                 If Not l_bPeqBandsState(m) Then
                     GoTo LoadParamErr
                 End If
@@ -659,7 +659,7 @@ ContinueLoadOutsParams:
 
         ' Enabled outputs missing from the file fail here. The crystal warning may already
         ' have been shown.
-        For l_nOutNum = 0 To XX3816_NB_AUDIO_OUTS - 1
+        For l_nOutNum = 0 To XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1
             If (l_bParamsState(l_nOutNum) = False) Then GoTo LoadParamErr
         Next
 
@@ -674,12 +674,12 @@ LoadParamErr:
     End Function
 
     ''' <summary>
-    ''' Requires exactly XX3816_NB_MAX_GROUPS GROUP elements, each index once. Groups have no
+    ''' Requires exactly XX3XXX_NB_MAX_GROUPS GROUP elements, each index once. Groups have no
     ''' enable table, so every group must be present.
     ''' </summary>
     Private Function LoadGroupsParams(ByVal p_tGroups As Xml.XmlNodeList, ByRef p_tGroupsParams() As XX3XXXDefs.tGroup, _
                                       ByRef p_sErrMsg As String) As Boolean
-        Dim l_bParamsState(XX3816_NB_MAX_GROUPS - 1) As Boolean
+        Dim l_bParamsState(XX3XXX_NB_MAX_GROUPS - 1) As Boolean
         Dim l_tOutNumTab() As String
         Dim l_nGroupNum As Byte
         Dim l_tGroupNumNoeud As Xml.XmlNode
@@ -689,13 +689,13 @@ LoadParamErr:
         p_sErrMsg = ""
 
         'Initialise la tableau de vérif de la présence des tous les params
-        For l_nGroupNum = 0 To (XX3816_NB_MAX_GROUPS - 1)
+        For l_nGroupNum = 0 To (XX3XXX_NB_MAX_GROUPS - 1)
             l_bParamsState(l_nGroupNum) = False
         Next
 
         ' With any other count the loop is skipped, every flag stays False, and the check
         ' below fails.
-        If (p_tGroups.Count = XX3816_NB_MAX_GROUPS) Then
+        If (p_tGroups.Count = XX3XXX_NB_MAX_GROUPS) Then
             For Each l_tGroupNumNoeud In p_tGroups
                 Dim l_nGroupNumAttrib As Xml.XmlAttribute = l_tGroupNumNoeud.Attributes("index")
 
@@ -706,7 +706,7 @@ LoadParamErr:
                 Catch Ex As Exception
                     GoTo LoadParamErr
                 End Try
-                If ((l_nGroupNum < 0) Or (l_nGroupNum > XX3816_NB_MAX_GROUPS - 1)) Then GoTo LoadParamErr
+                If ((l_nGroupNum < 0) Or (l_nGroupNum > XX3XXX_NB_MAX_GROUPS - 1)) Then GoTo LoadParamErr
 
                 If (l_bParamsState(l_nGroupNum)) Then GoTo LoadParamErr
 
@@ -722,10 +722,10 @@ LoadParamErr:
 
                 l_tOutNumTab = l_tGroupOutsNumNoeud.InnerXml.Split(New Char() {","c})
                 ' One 0/1 flag per output, whatever the output count of the loaded matrix.
-                If (l_tOutNumTab.Length <> XX3816_NB_AUDIO_OUTS) Then GoTo LoadParamErr
+                If (l_tOutNumTab.Length <> XX3XXX_NB_MAX_AUDIO_OUTPUTS) Then GoTo LoadParamErr
 
                 Dim nOutNum As Byte
-                For nOutNum = 0 To XX3816_NB_AUDIO_OUTS - 1
+                For nOutNum = 0 To XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1
                     Try
                         p_tGroupsParams(l_nGroupNum).m_bOutTab(nOutNum) = Convert.ToBoolean(Convert.ToByte(l_tOutNumTab(nOutNum).Trim()))
                     Catch Ex As Exception
@@ -738,7 +738,7 @@ LoadParamErr:
             Next
         End If
 
-        For l_nGroupNum = 0 To XX3816_NB_MAX_GROUPS - 1
+        For l_nGroupNum = 0 To XX3XXX_NB_MAX_GROUPS - 1
             If (l_bParamsState(l_nGroupNum) = False) Then GoTo LoadParamErr
         Next
 
@@ -753,13 +753,13 @@ LoadParamErr:
     End Function
 
     ''' <summary>
-    ''' Requires exactly XX3816_NB_MAX_GX3016S panels, each with exactly XX3816_GX3016_NB_KEYS
+    ''' Requires exactly XX3XXX_NB_MAX_GX3016 panels, each with exactly XX3XXX_NB_MAX_GX3016_KEYS
     ''' keys, and each index used once.
     ''' </summary>
     Private Function LoadGX3016sParams(ByVal p_tGX3016s As Xml.XmlNodeList, ByRef p_tGX3016sParams() As XX3XXXDefs.tGX3016, _
                                        ByRef p_sErrMsg As String) As Boolean
-        Dim l_bParamsState(XX3816_NB_MAX_GX3016S - 1) As Boolean
-        ' Holds keys 0 to 15. XX3816_GX3016_NB_KEYS must not exceed 16.
+        Dim l_bParamsState(XX3XXX_NB_MAX_GX3016 - 1) As Boolean
+        ' Holds keys 0 to 15. XX3XXX_NB_MAX_GX3016_KEYS must not exceed 16.
         Dim l_bKeysState(16 - 1) As Boolean
         Dim l_tGX3016NumNoeud As Xml.XmlNode
         Dim l_nGX3016NumAttrib As Xml.XmlAttribute
@@ -775,11 +775,11 @@ LoadParamErr:
         p_sErrMsg = ""
 
         'Initialise la tableau de vérif de la présence des tous les params
-        For l_nGX3016Num = 0 To (XX3816_NB_MAX_GX3016S - 1)
+        For l_nGX3016Num = 0 To (XX3XXX_NB_MAX_GX3016 - 1)
             l_bParamsState(l_nGX3016Num) = False
         Next
 
-        If (p_tGX3016s.Count = XX3816_NB_MAX_GX3016S) Then
+        If (p_tGX3016s.Count = XX3XXX_NB_MAX_GX3016) Then
             For Each l_tGX3016NumNoeud In p_tGX3016s
                 l_nGX3016NumAttrib = l_tGX3016NumNoeud.Attributes("index")
                 If (l_nGX3016NumAttrib Is Nothing) Then GoTo LoadParamErr
@@ -789,7 +789,7 @@ LoadParamErr:
                 Catch Ex As Exception
                     GoTo LoadParamErr
                 End Try
-                If ((l_nGX3016Num < 0) Or (l_nGX3016Num > XX3816_NB_MAX_GX3016S - 1)) Then GoTo LoadParamErr
+                If ((l_nGX3016Num < 0) Or (l_nGX3016Num > XX3XXX_NB_MAX_GX3016 - 1)) Then GoTo LoadParamErr
 
                 If (l_bParamsState(l_nGX3016Num)) Then GoTo LoadParamErr
 
@@ -797,10 +797,10 @@ LoadParamErr:
                 If (l_tGX3016KeysNoeuds Is Nothing) Then GoTo LoadParamErr
                 ' The key count must match exactly, so missing keys are caught here as well as
                 ' by the per-key flags.
-                If Not l_tGX3016KeysNoeuds.Count = XX3816_GX3016_NB_KEYS Then GoTo LoadParamErr
+                If Not l_tGX3016KeysNoeuds.Count = XX3XXX_NB_MAX_GX3016_KEYS Then GoTo LoadParamErr
 
                 ' Key tracking restarts for each panel.
-                For l_nKeyNum = 0 To XX3816_GX3016_NB_KEYS - 1
+                For l_nKeyNum = 0 To XX3XXX_NB_MAX_GX3016_KEYS - 1
                     l_bKeysState(l_nKeyNum) = False
                 Next
 
@@ -813,7 +813,7 @@ LoadParamErr:
                     Catch Ex As Exception
                         GoTo LoadParamErr
                     End Try
-                    If ((l_nKeyNum < 0) Or (l_nKeyNum > XX3816_GX3016_NB_KEYS - 1)) Then GoTo LoadParamErr
+                    If ((l_nKeyNum < 0) Or (l_nKeyNum > XX3XXX_NB_MAX_GX3016_KEYS - 1)) Then GoTo LoadParamErr
 
                     If (l_bKeysState(l_nKeyNum)) Then GoTo LoadParamErr
 
@@ -841,7 +841,7 @@ LoadParamErr:
 
                 Next
 
-                For l_nKeyNum = 0 To XX3816_GX3016_NB_KEYS - 1
+                For l_nKeyNum = 0 To XX3XXX_NB_MAX_GX3016_KEYS - 1
                     If (l_bKeysState(l_nKeyNum) = False) Then GoTo LoadParamErr
                 Next
 
@@ -850,7 +850,7 @@ LoadParamErr:
             Next
         End If
 
-        For l_nGX3016Num = 0 To (XX3816_NB_MAX_GX3016S - 1)
+        For l_nGX3016Num = 0 To (XX3XXX_NB_MAX_GX3016 - 1)
             If (l_bParamsState(l_nGX3016Num) = False) Then GoTo LoadParamErr
         Next
 
@@ -869,8 +869,8 @@ LoadParamErr:
     ''' </summary>
     Private Function LoadGPIsParams(ByVal p_tGPIS As Xml.XmlNodeList, ByRef p_tXX3XXXParams As XX3XXX_PARAMS_T, _
                                    ByRef p_sErrMsg As String) As Boolean
-        ' Holds indexes 0 to 7. The GPI index is range-checked against XX3816_NB_GPIS, and the
-        ' final check also runs up to XX3816_NB_GPIS - 1.
+        ' Holds indexes 0 to 7. The GPI index is range-checked against XX3XXX_NB_MAX_GPIS, and the
+        ' final check also runs up to XX3XXX_NB_MAX_GPIS - 1.
         Dim l_bParamsState(7) As Boolean
         Dim l_nGPINumAttrib As Xml.XmlAttribute
         Dim l_nGPINum As Byte
@@ -881,7 +881,7 @@ LoadParamErr:
         p_sErrMsg = ""
 
         'Initialise la tableau de vérif de la présence des tous les params
-        For l_nGPINum = 0 To (XX3816_NB_AUDIO_INS - 1)
+        For l_nGPINum = 0 To (XX3XXX_NB_MAX_AUDIO_INPUTS - 1)
             l_bParamsState(l_nGPINum) = Not (p_tXX3XXXParams.m_tConfig.m_tGPIsEnable(l_nGPINum))
         Next
 
@@ -894,7 +894,7 @@ LoadParamErr:
             Catch Ex As Exception
                 GoTo LoadParamErr
             End Try
-            If ((l_nGPINum < 0) Or (l_nGPINum > (XX3816_NB_GPIS - 1))) Then GoTo LoadParamErr
+            If ((l_nGPINum < 0) Or (l_nGPINum > (XX3XXX_NB_MAX_GPIS - 1))) Then GoTo LoadParamErr
 
             If (p_tXX3XXXParams.m_tConfig.m_tGPIsEnable(l_nGPINum) = False) Then GoTo ContinueLoadGPIsParams
 
@@ -925,7 +925,7 @@ LoadParamErr:
 ContinueLoadGPIsParams:
         Next
 
-        For l_nGPINum = 0 To XX3816_NB_GPIS - 1
+        For l_nGPINum = 0 To XX3XXX_NB_MAX_GPIS - 1
             If (Not l_bParamsState(l_nGPINum)) Then GoTo LoadParamErr
         Next
 
@@ -944,7 +944,7 @@ LoadParamErr:
     ''' </summary>
     Private Function LoadGPOsParams(ByVal p_tGPOS As Xml.XmlNodeList, ByRef p_tXX3XXXParams As XX3XXX_PARAMS_T, _
                                    ByRef p_sErrMsg As String) As Boolean
-        ' Holds indexes 0 to 15. The GPO index is range-checked against XX3816_NB_GPOS.
+        ' Holds indexes 0 to 15. The GPO index is range-checked against XX3XXX_NB_MAX_GPOS.
         Dim l_bParamsState(15) As Boolean
         Dim l_nGPONumAttrib As Xml.XmlAttribute
         Dim l_nGPONum As Byte
@@ -956,7 +956,7 @@ LoadParamErr:
         p_sErrMsg = ""
 
         'Initialise la tableau de vérif de la présence des tous les params
-        For l_nGPONum = 0 To (XX3816_NB_AUDIO_OUTS - 1)
+        For l_nGPONum = 0 To (XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1)
             l_bParamsState(l_nGPONum) = Not (p_tXX3XXXParams.m_tConfig.m_tGPOsEnable(l_nGPONum))
         Next
 
@@ -969,7 +969,7 @@ LoadParamErr:
             Catch Ex As Exception
                 GoTo LoadParamErr
             End Try
-            If ((l_nGPONum < 0) Or (l_nGPONum > (XX3816_NB_GPOS - 1))) Then GoTo LoadParamErr
+            If ((l_nGPONum < 0) Or (l_nGPONum > (XX3XXX_NB_MAX_GPOS - 1))) Then GoTo LoadParamErr
 
             If (p_tXX3XXXParams.m_tConfig.m_tGPOsEnable(l_nGPONum) = False) Then GoTo ContinueLoadGPOsParams
 
@@ -1011,7 +1011,7 @@ LoadParamErr:
 ContinueLoadGPOsParams:
         Next
 
-        For l_nGPONum = 0 To XX3816_NB_GPOS - 1
+        For l_nGPONum = 0 To XX3XXX_NB_MAX_GPOS - 1
             If (Not l_bParamsState(l_nGPONum)) Then GoTo LoadParamErr
         Next
 
@@ -1026,11 +1026,11 @@ LoadParamErr:
     End Function
 
     ''' <summary>
-    ''' Requires exactly XX3816_NB_MOD_DETECT_SOURCES SOURCE elements, each index once.
+    ''' Requires exactly XX3XXX_NB_MAX_MOD_DETECT_SOURCES SOURCE elements, each index once.
     ''' </summary>
     Private Function LoadModDetectParams(ByVal p_tModDetectSources As Xml.XmlNodeList, ByRef p_tModDetectParams() As MOD_DETECT_PARAMS_T, _
                                          ByRef p_sErrMsg As String) As Boolean
-        Dim l_bParamsState(XX3816_NB_MOD_DETECT_SOURCES - 1) As Boolean
+        Dim l_bParamsState(XX3XXX_NB_MAX_MOD_DETECT_SOURCES - 1) As Boolean
         Dim l_tModDetectSourceNoeud As Xml.XmlNode
         Dim l_nModDetectSourceNum As Byte
         Dim l_nModDetectSourceNumAttrib As Xml.XmlAttribute
@@ -1041,11 +1041,11 @@ LoadParamErr:
         p_sErrMsg = ""
 
         'Initialise la tableau de vérif de la présence des tous les params
-        For l_nModDetectSourceNum = 0 To (XX3816_NB_MOD_DETECT_SOURCES - 1)
+        For l_nModDetectSourceNum = 0 To (XX3XXX_NB_MAX_MOD_DETECT_SOURCES - 1)
             l_bParamsState(l_nModDetectSourceNum) = False
         Next
 
-        If (p_tModDetectSources.Count = XX3816_NB_MOD_DETECT_SOURCES) Then
+        If (p_tModDetectSources.Count = XX3XXX_NB_MAX_MOD_DETECT_SOURCES) Then
             For Each l_tModDetectSourceNoeud In p_tModDetectSources
                 l_nModDetectSourceNumAttrib = l_tModDetectSourceNoeud.Attributes("index")
 
@@ -1056,7 +1056,7 @@ LoadParamErr:
                 Catch Ex As Exception
                     GoTo LoadParamErr
                 End Try
-                If ((l_nModDetectSourceNum < 0) Or (l_nModDetectSourceNum > XX3816_NB_MOD_DETECT_SOURCES)) Then GoTo LoadParamErr
+                If ((l_nModDetectSourceNum < 0) Or (l_nModDetectSourceNum > XX3XXX_NB_MAX_MOD_DETECT_SOURCES)) Then GoTo LoadParamErr
 
                 l_tModDetectSourceTypeNoeud = l_tModDetectSourceNoeud.SelectSingleNode("TYPE")
                 If (l_tModDetectSourceTypeNoeud Is Nothing) Then GoTo LoadParamErr
@@ -1069,8 +1069,8 @@ LoadParamErr:
 
                 ' Only mono or stereo microphone sources are accepted for modulation
                 ' detection. The type is stored before this test.
-                If (p_tModDetectParams(l_nModDetectSourceNum).m_tSourceType <> SOURCE_TYPE_T.XX3816_MIC_MONO) And _
-                   (p_tModDetectParams(l_nModDetectSourceNum).m_tSourceType <> SOURCE_TYPE_T.XX3816_MIC_STEREO) Then GoTo LoadParamErr
+                If (p_tModDetectParams(l_nModDetectSourceNum).m_tSourceType <> SOURCE_TYPE_T.SOURCE_TYPE_MODULATION_DETECTION_MUSIC) And _
+                   (p_tModDetectParams(l_nModDetectSourceNum).m_tSourceType <> SOURCE_TYPE_T.SOURCE_TYPE_MODULATION_DETECTION_SPEECH) Then GoTo LoadParamErr
 
                 If (l_bParamsState(l_nModDetectSourceNum)) Then GoTo LoadParamErr
 
@@ -1108,7 +1108,7 @@ LoadParamErr:
             Next
         End If
 
-        For l_nModDetectSourceNum = 0 To (XX3816_NB_MOD_DETECT_SOURCES - 1)
+        For l_nModDetectSourceNum = 0 To (XX3XXX_NB_MAX_MOD_DETECT_SOURCES - 1)
             If (l_bParamsState(l_nModDetectSourceNum) = False) Then GoTo LoadParamErr
         Next
 
@@ -1254,29 +1254,29 @@ SaveParamsErr:
             p_tGeneralNode.AppendChild(l_tApplVersion)
 
             l_tXX3XXXType = p_tXmlDoc.CreateElement("XX3816_TYPE")
-            l_tXX3XXXType.SetAttribute("label", Main.g_tTranslations.m_sMatrixTypeText())
+            l_tXX3XXXType.SetAttribute("label", Main.g_tTranslations.m_sMatrixTypeText)
             l_tXX3XXXType.InnerText = Main.GetCurrXX3XXXTypeTxt
             p_tGeneralNode.AppendChild(l_tXX3XXXType)
 
             l_tXX3XXXName = p_tXmlDoc.CreateElement("XX3816_NAME")
-            l_tXX3XXXName.SetAttribute("label", Main.g_tTranslations.m_sMatrixNameTxt())
+            l_tXX3XXXName.SetAttribute("label", Main.g_tTranslations.m_sMatrixNameTxt)
             l_tXX3XXXName.InnerText = Main.CurrMatrixName
             p_tGeneralNode.AppendChild(l_tXX3XXXName)
 
             l_tXX3XXXId = p_tXmlDoc.CreateElement("XX3816_ID")
-            l_tXX3XXXId.SetAttribute("label", Main.g_tTranslations.m_sMatrixIdTxt())
+            l_tXX3XXXId.SetAttribute("label", Main.g_tTranslations.m_sMatrixIdTxt)
             l_tXX3XXXId.InnerText = Main.GetCurrXX3XXXIdTxt
             p_tGeneralNode.AppendChild(l_tXX3XXXId)
 
             l_tXX3XXXFirmware = p_tXmlDoc.CreateElement("XX3816_FIRMWARE")
-            l_tXX3XXXFirmware.SetAttribute("label", Main.g_tTranslations.m_sMatrixFirmwareTxt())
+            l_tXX3XXXFirmware.SetAttribute("label", Main.g_tTranslations.m_sMatrixFirmwareTxt)
             l_tXX3XXXFirmware.InnerText = Main.CurrMatrixFirmware
             p_tGeneralNode.AppendChild(l_tXX3XXXFirmware)
 
             l_tXX3XXXNbIns = p_tXmlDoc.CreateElement("XX3816_NB_INS")
             l_tXX3XXXNbIns.SetAttribute( _
                 "label", _
-                Main.g_tTranslations.m_sInsTxt())
+                Main.g_tTranslations.m_sInsTxt)
             ' Convert.ToByte yields a number that is stored in InnerText as its decimal text,
             ' which LoadConfigParams reads back with Convert.ToByte.
             l_tXX3XXXNbIns.InnerText = Convert.ToByte(Main.GetCurrXX3XXXNbAudioIns())
@@ -1285,24 +1285,24 @@ SaveParamsErr:
             l_tXX3XXXNbOuts = p_tXmlDoc.CreateElement("XX3816_NB_OUTS")
             l_tXX3XXXNbOuts.SetAttribute( _
                 "label", _
-                Main.g_tTranslations.m_sOutsTxt())
+                Main.g_tTranslations.m_sOutsTxt)
             l_tXX3XXXNbOuts.InnerText = Convert.ToByte(Main.GetCurrXX3XXXNbAudioOuts())
             p_tGeneralNode.AppendChild(l_tXX3XXXNbOuts)
 
-            l_tXX3XXXNbGPIs = p_tXmlDoc.CreateElement("XX3816_NB_GPIS")
+            l_tXX3XXXNbGPIs = p_tXmlDoc.CreateElement("XX3XXX_NB_MAX_GPIS")
             l_tXX3XXXNbGPIs.SetAttribute( _
                 "label", _
-                Main.g_tTranslations.m_sGPIsTxt())
+                Main.g_tTranslations.m_sGPIsTxt)
             ' The GPI count written is the current audio input count, and the GPO count the
             ' current audio output count. LoadConfigParams only checks that these two elements
             ' exist.
             l_tXX3XXXNbGPIs.InnerText = Convert.ToByte(Main.GetCurrXX3XXXNbAudioIns())
             p_tGeneralNode.AppendChild(l_tXX3XXXNbGPIs)
 
-            l_tXX3XXXNbGPOs = p_tXmlDoc.CreateElement("XX3816_NB_GPOS")
+            l_tXX3XXXNbGPOs = p_tXmlDoc.CreateElement("XX3XXX_NB_MAX_GPOS")
             l_tXX3XXXNbGPOs.SetAttribute( _
                 "label", _
-                Main.g_tTranslations.m_sGPOsTxt())
+                Main.g_tTranslations.m_sGPOsTxt)
             l_tXX3XXXNbGPOs.InnerText = Convert.ToByte(Main.GetCurrXX3XXXNbAudioOuts())
             p_tGeneralNode.AppendChild(l_tXX3XXXNbGPOs)
 
@@ -1310,7 +1310,7 @@ SaveParamsErr:
             If (p_bForDisplay) Then
                 l_tExtensionCardType.SetAttribute( _
                     "label", _
-                    Main.g_tTranslations.m_sExtensionCardTypeTxt())
+                    Main.g_tTranslations.m_sExtensionCardTypeTxt)
                 l_tExtensionCardType.InnerText = Main.GetCurrXX3XXXExtensionCardTypeTxt
             Else
                 ' Save mode writes the raw card type number. Display mode, above, writes its
@@ -1322,7 +1322,7 @@ SaveParamsErr:
             l_tDateHour = p_tXmlDoc.CreateElement("DATE_HOUR")
             l_tDateHour.SetAttribute( _
                "label", _
-               Main.g_tTranslations.m_sExportDateHourTxt())
+               Main.g_tTranslations.m_sExportDateHourTxt)
             l_tDateHour.InnerText = GetCurrDateHour()
             p_tGeneralNode.AppendChild(l_tDateHour)
 
@@ -1366,7 +1366,7 @@ SaveParamsErr:
         p_sErrMsg = ""
 
         Try
-            For l_nIn = 0 To XX3816_NB_AUDIO_INS - 1
+            For l_nIn = 0 To XX3XXX_NB_MAX_AUDIO_INPUTS - 1
 
                 ' Disabled inputs are not written. LoadInsParams does not require them.
                 If (p_tXX3XXXParams.m_tConfig.m_tAudioInsEnable(l_nIn) = False) Then GoTo ContinueSaveInsParams
@@ -1384,7 +1384,7 @@ SaveParamsErr:
 
                 l_tVolume = p_tXmlDoc.CreateElement("VOLUME")
                 If p_bForDisplay Then
-                    l_tVolume.SetAttribute("label", Main.g_tTranslations.m_sVolumeTxt())
+                    l_tVolume.SetAttribute("label", Main.g_tTranslations.m_sVolumeTxt)
                     l_tVolume.SetAttribute("unit", "dB")
                 End If
                 l_tVolume.InnerText = p_tXX3XXXParams.m_tAudioInputs(l_nIn).m_tVolume.m_nLevel.ToString()
@@ -1394,7 +1394,7 @@ SaveParamsErr:
                 If p_bForDisplay Then
                     l_tInAudioVolMute.SetAttribute( _
                         "label", _
-                        Main.g_tTranslations.m_sMuteTxt())
+                        Main.g_tTranslations.m_sMuteTxt)
                     ' A Boolean becomes 0 or 1 through Convert.ToByte, so m_sYesNoTxt needs
                     ' entries 0 and 1.
                     l_tInAudioVolMute.InnerText = Main.g_tTranslations.m_sYesNoTxt(Convert.ToByte(p_tXX3XXXParams.m_tAudioInputs(l_nIn).m_tVolume.m_bMute))
@@ -1413,7 +1413,7 @@ SaveParamsErr:
 
                 l_tTreble = p_tXmlDoc.CreateElement("TREBLE")
                 If p_bForDisplay Then
-                    l_tTreble.SetAttribute("label", Main.g_tTranslations.m_sTrebleTxt())
+                    l_tTreble.SetAttribute("label", Main.g_tTranslations.m_sTrebleTxt)
                     l_tTreble.SetAttribute("unit", "dB")
                 End If
                 l_tTreble.InnerText = p_tXX3XXXParams.m_tAudioInputs(l_nIn).m_tBassTreble.m_nTreble.ToString
@@ -1445,7 +1445,7 @@ SaveParamsErr:
                     l_tType.SetAttribute("label", Main.g_tTranslations.m_sTypeTxt)
 
                     'Si la source est de type tel, afficher comme type 'Divers'
-                    If p_tXX3XXXParams.m_tSourcesTypes(l_nIn) = SOURCE_TYPE_T.XX3816_TEL Then
+                    If p_tXX3XXXParams.m_tSourcesTypes(l_nIn) = SOURCE_TYPE_T.SOURCE_TYPE_EXTERN Then
                         l_tType.InnerText = Main.g_tTranslations.m_sSourceTypeListTxt(Main.g_tTranslations.m_sSourceTypeListTxt.Length - 1)
                     Else
                         ' Other types index the translated list directly by their numeric
@@ -1461,7 +1461,7 @@ SaveParamsErr:
                 If p_bForDisplay Then
                     l_tPriorities.SetAttribute( _
                         "label", _
-                        Main.g_tTranslations.m_sPrioritiesTxt())
+                        Main.g_tTranslations.m_sPrioritiesTxt)
                 End If
                 l_tPrioritiesValues = p_tXmlDoc.CreateElement("VALUES")
                 l_tPrioritiesStates = p_tXmlDoc.CreateElement("STATES")
@@ -1472,13 +1472,13 @@ SaveParamsErr:
                 ' m_sOut_i_Txt set to "Out %sOutIndex%", this gives "Out 1:3(On),    Out
                 ' 2:0(Off)". Save mode writes two plain comma lists with no spaces, for
                 ' example "3,0" and "1,0", which is the form LoadInsParams splits.
-                For l_nOut = 0 To XX3816_NB_AUDIO_OUTS - 1
+                For l_nOut = 0 To XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1
                     If (p_bForDisplay) Then
 
                         If (l_prioritiesValuesTab <> "") Then
                             l_prioritiesValuesTab = l_prioritiesValuesTab & ", " & "    "
                         End If
-                        l_prioritiesValuesTab = l_prioritiesValuesTab & Main.g_tTranslations.m_sOut_i_Txt().Replace("%sOutIndex%", (l_nOut + 1).ToString()) & ":" & p_tXX3XXXParams.m_tPriorities(l_nOut, l_nIn).m_nValue.ToString()
+                        l_prioritiesValuesTab = l_prioritiesValuesTab & Main.g_tTranslations.m_sOut_i_Txt.Replace("%sOutIndex%", (l_nOut + 1).ToString()) & ":" & p_tXX3XXXParams.m_tPriorities(l_nOut, l_nIn).m_nValue.ToString()
                         l_prioritiesValuesTab = l_prioritiesValuesTab & "(" & Main.g_tTranslations.m_sOnOffTxt(Convert.ToByte(p_tXX3XXXParams.m_tPriorities(l_nOut, l_nIn).m_bState)) & ")"
                     Else
                         If (l_prioritiesValuesTab <> "") Then
@@ -1545,14 +1545,14 @@ SaveParamsErr:
 
         p_sErrMsg = ""
 
-        For l_nOut = 0 To XX3816_NB_AUDIO_OUTS - 1
+        For l_nOut = 0 To XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1
 
             ' Disabled outputs are not written. LoadOutsParams does not require them.
             If (p_tXX3XXXParams.m_tConfig.m_tAudioOutsEnable(l_nOut) = False) Then GoTo ContinueSaveOutsParams
 
             l_tOut = p_tXmlDoc.CreateElement("OUTPUT")
             l_tOut.SetAttribute("index", l_nOut.ToString())
-            If p_bForDisplay Then l_tOut.SetAttribute("label", Main.g_tTranslations.m_sOut_i_Txt().Replace("%sOutIndex%", (l_nOut + 1).ToString))
+            If p_bForDisplay Then l_tOut.SetAttribute("label", Main.g_tTranslations.m_sOut_i_Txt.Replace("%sOutIndex%", (l_nOut + 1).ToString))
 
             l_tOutName = p_tXmlDoc.CreateElement("NAME")
             l_tOutName.InnerText = p_tXX3XXXParams.m_tAudioOutputs(l_nOut).m_sName
@@ -1570,7 +1570,7 @@ SaveParamsErr:
             If p_bForDisplay Then
                 l_tOutAudioVolMute.SetAttribute( _
                     "label", _
-                    Main.g_tTranslations.m_sMuteTxt())
+                    Main.g_tTranslations.m_sMuteTxt)
                 l_tOutAudioVolMute.InnerText = Main.g_tTranslations.m_sYesNoTxt(Convert.ToByte(p_tXX3XXXParams.m_tAudioOutputs(l_nOut).m_tVolume.m_bMute))
             Else
                 l_tOutAudioVolMute.InnerText = Convert.ToByte(p_tXX3XXXParams.m_tAudioOutputs(l_nOut).m_tVolume.m_bMute).ToString()
@@ -1581,7 +1581,7 @@ SaveParamsErr:
 
             ' All PEQ bands are written for every enabled output, matching the complete set
             ' the loader demands.
-            For l_nBand = 0 To XX3816_PEQ_NB_BANDS - 1
+            For l_nBand = 0 To XX3XXX_NB_MAX_PEQ_BANDS - 1
                 l_tPEQBand = p_tXmlDoc.CreateElement("BAND")
                 l_tPEQBand.SetAttribute("index", l_nBand.ToString)
                 If p_bForDisplay Then l_tPEQBand.SetAttribute("label", Main.g_tTranslations.m_sPEQTxt & " " & Main.g_tTranslations.m_sBandTxt.Replace("%sBandIndex%", (l_nBand + 1).ToString))
@@ -1617,9 +1617,9 @@ SaveParamsErr:
                 ' Only the two known units get text. Any other value leaves UNIT empty in
                 ' display mode.
                 Select Case p_tXX3XXXParams.m_tAudioOutputs(l_nOut).m_tDelay.m_tUnit
-                    Case DELAY_UNIT_T.mili_sec
+                    Case DELAY_UNIT_T.DELAY_UNIT_MS
                         l_tDelayUnit.InnerText = "ms"
-                    Case DELAY_UNIT_T.meter
+                    Case DELAY_UNIT_T.DELAY_UNIT_M
                         l_tDelayUnit.InnerText = "m"
                 End Select
             Else
@@ -1630,14 +1630,14 @@ SaveParamsErr:
 
             l_tDelayValue = p_tXmlDoc.CreateElement("VALUE")
             If p_bForDisplay Then
-                l_tDelayValue.SetAttribute("label", Main.g_tTranslations.m_sDelayValueTxt())
+                l_tDelayValue.SetAttribute("label", Main.g_tTranslations.m_sDelayValueTxt)
             End If
             l_tDelayValue.InnerText = p_tXX3XXXParams.m_tAudioOutputs(l_nOut).m_tDelay.m_nValue.ToString
             l_tDelayElement.AppendChild(l_tDelayValue)
 
             l_tDelayState = p_tXmlDoc.CreateElement("STATE")
             If p_bForDisplay Then
-                l_tDelayState.SetAttribute("label", Main.g_tTranslations.m_sDelayStateTxt())
+                l_tDelayState.SetAttribute("label", Main.g_tTranslations.m_sDelayStateTxt)
                 l_tDelayState.InnerText = Main.g_tTranslations.m_sOnOffTxt(Convert.ToByte(p_tXX3XXXParams.m_tAudioOutputs(l_nOut).m_tDelay.m_bState))
             Else
                 l_tDelayState.InnerText = Convert.ToByte(p_tXX3XXXParams.m_tAudioOutputs(l_nOut).m_tDelay.m_bState).ToString()
@@ -1675,7 +1675,7 @@ SaveParamsErr:
 
             l_tTraitState = p_tXmlDoc.CreateElement("STATE")
             If p_bForDisplay Then
-                l_tTraitState.SetAttribute("label", Main.g_tTranslations.m_sCrystalState())
+                l_tTraitState.SetAttribute("label", Main.g_tTranslations.m_sCrystalState)
                 l_tTraitState.InnerText = Main.g_tTranslations.m_sOnOffTxt(Convert.ToByte(p_tXX3XXXParams.m_tAudioOutputs(l_nOut).m_tCrystal.m_bState))
             Else
                 l_tTraitState.InnerText = Convert.ToByte(p_tXX3XXXParams.m_tAudioOutputs(l_nOut).m_tCrystal.m_bState).ToString()
@@ -1686,7 +1686,7 @@ SaveParamsErr:
 
             l_tSignalTest = p_tXmlDoc.CreateElement("TEST_SIGNAL_STATE")
             If p_bForDisplay Then
-                l_tSignalTest.SetAttribute("label", Main.g_tTranslations.m_sTestSignalStateTxt())
+                l_tSignalTest.SetAttribute("label", Main.g_tTranslations.m_sTestSignalStateTxt)
                 ' Display text comes from Main's current state for this output, not from
                 ' m_tSignalTestState. Save mode below uses the stored value.
                 l_tSignalTest.InnerText = Main.GetCurrXX3XXXOutTestSignalStateTxt(l_nOut)
@@ -1716,10 +1716,10 @@ ContinueSaveOutsParams:
         p_sErrMsg = ""
 
         ' Every group is written, enabled or not. LoadGroupsParams requires the full count.
-        For l_nGroup = 0 To XX3816_NB_MAX_GROUPS - 1
+        For l_nGroup = 0 To XX3XXX_NB_MAX_GROUPS - 1
             l_tGroup = p_tXmlDoc.CreateElement("GROUP")
             l_tGroup.SetAttribute("index", l_nGroup.ToString())
-            If p_bForDisplay Then l_tGroup.SetAttribute("label", Main.g_tTranslations.m_sGroup_i_Txt().Replace("%sGroupIndex%", (l_nGroup + 1).ToString))
+            If p_bForDisplay Then l_tGroup.SetAttribute("label", Main.g_tTranslations.m_sGroup_i_Txt.Replace("%sGroupIndex%", (l_nGroup + 1).ToString))
 
             l_tGroupName = p_tXmlDoc.CreateElement("NAME")
             l_tGroupName.InnerText = p_tGroupsParams(l_nGroup).m_sName
@@ -1731,29 +1731,29 @@ ContinueSaveOutsParams:
             If p_bForDisplay Then
                 l_tOutTabTxt = ""
                 Dim l_nOut As Byte
-                For l_nOut = 0 To XX3816_NB_AUDIO_OUTS - 1
+                For l_nOut = 0 To XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1
                     If p_tGroupsParams(l_nGroup).m_bOutTab(l_nOut) Then
                         If l_tOutTabTxt <> "" Then
                             l_tOutTabTxt = l_tOutTabTxt & ", " & "    "
                         End If
-                        l_tOutTabTxt = l_tOutTabTxt & Main.g_tTranslations.m_sOut_i_Txt().Replace("%sOutIndex%", (l_nOut + 1).ToString)
+                        l_tOutTabTxt = l_tOutTabTxt & Main.g_tTranslations.m_sOut_i_Txt.Replace("%sOutIndex%", (l_nOut + 1).ToString)
                     End If
                 Next
 
                 ' A group with no outputs shows m_sEmptyTxt instead of an empty element.
                 If l_tOutTabTxt = "" Then
-                    l_tOutTabTxt = Main.g_tTranslations.m_sEmptyTxt()
+                    l_tOutTabTxt = Main.g_tTranslations.m_sEmptyTxt
                 End If
 
                 l_tGroupOuts.InnerText = l_tOutTabTxt
             Else
                 ' The first flag is written bare and each later one is prefixed with a comma.
                 ' With 4 outputs, where outputs 1 and 3 belong to the group, this gives
-                ' "1,0,1,0". That is exactly the XX3816_NB_AUDIO_OUTS entries LoadGroupsParams
+                ' "1,0,1,0". That is exactly the XX3XXX_NB_MAX_AUDIO_OUTPUTS entries LoadGroupsParams
                 ' requires.
                 l_tGroupOuts.InnerText = Convert.ToByte(p_tGroupsParams(l_nGroup).m_bOutTab(0)).ToString
                 Dim l_nOut As Byte
-                For l_nOut = 1 To XX3816_NB_AUDIO_OUTS - 1
+                For l_nOut = 1 To XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1
                     l_tGroupOuts.InnerText &= "," & Convert.ToByte(p_tGroupsParams(l_nGroup).m_bOutTab(l_nOut)).ToString
                 Next
             End If
@@ -1781,18 +1781,18 @@ ContinueSaveOutsParams:
 
         ' Every panel and every key is written, matching the exact counts LoadGX3016sParams
         ' requires.
-        For l_nGX3016 = 0 To XX3816_NB_MAX_GX3016S - 1
+        For l_nGX3016 = 0 To XX3XXX_NB_MAX_GX3016 - 1
             l_tGX3016 = p_tXmlDoc.CreateElement("GX3016")
             l_tGX3016.SetAttribute("index", l_nGX3016.ToString())
             If p_bForDisplay Then _
-                l_tGX3016.SetAttribute("label", Main.g_tTranslations.m_sGX3016Txt().Replace("%sGX3016Index%", (l_nGX3016 + 1).ToString))
+                l_tGX3016.SetAttribute("label", Main.g_tTranslations.m_sGX3016Txt.Replace("%sGX3016Index%", (l_nGX3016 + 1).ToString))
 
             l_tGX3016Keys = p_tXmlDoc.CreateElement("KEYS")
 
-            For l_nKey = 0 To XX3816_GX3016_NB_KEYS - 1
+            For l_nKey = 0 To XX3XXX_NB_MAX_GX3016_KEYS - 1
                 l_tKey = p_tXmlDoc.CreateElement("KEY")
                 l_tKey.SetAttribute("index", l_nKey.ToString())
-                If p_bForDisplay Then l_tKey.SetAttribute("label", Main.g_tTranslations.m_sKeyTxt().Replace("%sKeyIndex%", (l_nKey + 1).ToString))
+                If p_bForDisplay Then l_tKey.SetAttribute("label", Main.g_tTranslations.m_sKeyTxt.Replace("%sKeyIndex%", (l_nKey + 1).ToString))
 
                 l_tGX3016KeyFunc = p_tXmlDoc.CreateElement("FUNCTION")
                 If p_bForDisplay Then
@@ -1812,7 +1812,7 @@ ContinueSaveOutsParams:
                     If p_tGX3016sParams(l_nGX3016).m_tGX3016KeysConfigs(l_nKey).m_nFuncCode = 0 Then
                         l_tGX3016KeyOutGrp.InnerText = Main.g_tTranslations.m_sNATxt
                     ElseIf p_tGX3016sParams(l_nGX3016).m_tGX3016KeysConfigs(l_nKey).m_nFuncCode = 1 Then
-                        l_tGX3016KeyOutGrp.InnerText = Main.g_tTranslations.m_sOut_i_Txt().Replace("%sOutIndex%", _
+                        l_tGX3016KeyOutGrp.InnerText = Main.g_tTranslations.m_sOut_i_Txt.Replace("%sOutIndex%", _
                                                                                   p_tGX3016sParams(l_nGX3016).m_tGX3016KeysConfigs(l_nKey).m_nOutNum.ToString())
                     Else
                         l_tGX3016KeyOutGrp.InnerText = Main.g_tTranslations.m_sGroup_i_Txt.Replace("%sGroupIndex%", _
@@ -1849,13 +1849,13 @@ ContinueSaveOutsParams:
 
         p_sErrMsg = ""
 
-        For l_nGPINum = 0 To XX3816_NB_GPIS - 1
+        For l_nGPINum = 0 To XX3XXX_NB_MAX_GPIS - 1
 
             If (p_tXX3XXXConfig.m_tGPIsEnable(l_nGPINum) = False) Then GoTo ContinueSaveGPIsParams
 
             l_tGPI = p_tXmlDoc.CreateElement("GPI")
             l_tGPI.SetAttribute("index", l_nGPINum.ToString())
-            If p_bForDisplay Then l_tGPI.SetAttribute("label", Main.g_tTranslations.m_sGPITxt().Replace("%sGPIIndex%", (l_nGPINum + 1).ToString))
+            If p_bForDisplay Then l_tGPI.SetAttribute("label", Main.g_tTranslations.m_sGPITxt.Replace("%sGPIIndex%", (l_nGPINum + 1).ToString))
 
             ' The display text below depends on l_nOutNum and l_tSelectionType as set by this
             ' call. Save mode writes only the stored values.
@@ -1874,10 +1874,10 @@ ContinueSaveOutsParams:
                 Dim l_sGpiOutGrpTxt As String = ""
 
                 Select Case l_tSelectionType
-                    Case SELECTION_TYPE_T.OUT
+                    Case SELECTION_TYPE_T.SELECTION_TYPE_BY_OUT
                         ' m_nOutNum is inserted as stored, without adding 1.
                         l_sGpiOutGrpTxt = Main.g_tTranslations.m_sOut_i_Txt.Replace("%sOutIndex%", p_tGPIsParams(l_nGPINum).m_nOutNum.ToString())
-                    Case SELECTION_TYPE_T.GROUP
+                    Case SELECTION_TYPE_T.SELECTION_TYPE_BY_GROUP
                         l_sGpiOutGrpTxt = Main.g_tTranslations.m_sGroup_i_Txt.Replace("%sGroupIndex%", p_tGPIsParams(l_nGPINum).m_nOutNum.ToString())
                     Case Else
                         l_sGpiOutGrpTxt = Main.g_tTranslations.m_sNATxt
@@ -1912,13 +1912,13 @@ ContinueSaveGPIsParams:
         Dim l_tGPOOutNum As Xml.XmlElement
         p_sErrMsg = ""
 
-        For l_nGPONum = 0 To XX3816_NB_GPOS - 1
+        For l_nGPONum = 0 To XX3XXX_NB_MAX_GPOS - 1
 
             If (p_tXX3XXXConfig.m_tGPOsEnable(l_nGPONum) = False) Then GoTo ContinueSaveGPOsParams
 
             l_tGPO = p_tXmlDoc.CreateElement("GPO")
             l_tGPO.SetAttribute("index", l_nGPONum.ToString())
-            If p_bForDisplay Then l_tGPO.SetAttribute("label", Main.g_tTranslations.m_sGPOTxt().Replace("%sGPOIndex%", (l_nGPONum + 1).ToString))
+            If p_bForDisplay Then l_tGPO.SetAttribute("label", Main.g_tTranslations.m_sGPOTxt.Replace("%sGPOIndex%", (l_nGPONum + 1).ToString))
 
 
             ' Display mode depends on l_nOutNum and l_tSelectionType as set by this call. Save
@@ -1937,12 +1937,12 @@ ContinueSaveGPIsParams:
             l_tGPOInsWord = p_tXmlDoc.CreateElement("INS")
             If p_bForDisplay Then
                 ' With no selection the INS text is N/A, whatever bits m_nInsNum holds.
-                If l_tSelectionType = SELECTION_TYPE_T.NONE Then
+                If l_tSelectionType = SELECTION_TYPE_T.SELECTION_TYPE_NONE Then
                     l_tGPOInsWord.InnerText = Main.g_tTranslations.m_sNATxt
                 Else
                     l_tInsWordTxt = ""
                     Dim l_nIn As Byte
-                    For l_nIn = 0 To XX3816_NB_AUDIO_INS - 1
+                    For l_nIn = 0 To XX3XXX_NB_MAX_AUDIO_INPUTS - 1
                         ' Bit n of m_nInsNum stands for input n + 1. For example, 5 (bits 0
                         ' and 2) is shown as In 1 and In 3. Save mode writes the whole number
                         ' unchanged.
@@ -1956,7 +1956,7 @@ ContinueSaveGPIsParams:
 
                     ' A mask with no input bits shows m_sEmptyTxt.
                     If l_tInsWordTxt = "" Then
-                        l_tInsWordTxt = Main.g_tTranslations.m_sEmptyTxt()
+                        l_tInsWordTxt = Main.g_tTranslations.m_sEmptyTxt
                     End If
                     l_tGPOInsWord.InnerText = l_tInsWordTxt
                 End If
@@ -1971,7 +1971,7 @@ ContinueSaveGPIsParams:
                 ' Only an output selection shows a number. Every other selection type shows
                 ' N/A.
                 Select Case l_tSelectionType
-                    Case SELECTION_TYPE_T.OUT
+                    Case SELECTION_TYPE_T.SELECTION_TYPE_BY_OUT
                         l_tGPOOutNumTxt = Main.g_tTranslations.m_sOut_i_Txt.Replace("%sOutIndex%", p_tGPOsParams(l_nGPONum).m_nOutNum.ToString())
                     Case Else
                         l_tGPOOutNumTxt = Main.g_tTranslations.m_sNATxt
@@ -2006,7 +2006,7 @@ ContinueSaveGPOsParams:
 
         ' Every source is written, matching the exact count LoadModDetectParams requires.
         ' SOURCE gets no label, even in display mode.
-        For l_nSource = 0 To XX3816_NB_MOD_DETECT_SOURCES - 1
+        For l_nSource = 0 To XX3XXX_NB_MAX_MOD_DETECT_SOURCES - 1
             l_tSource = p_tXmlDoc.CreateElement("SOURCE")
             l_tSource.SetAttribute("index", l_nSource.ToString())
 
@@ -2022,7 +2022,7 @@ ContinueSaveGPOsParams:
 
             l_tSourceTreshold = p_tXmlDoc.CreateElement("THRESHOLD")
             If p_bForDisplay Then
-                l_tSourceTreshold.SetAttribute("label", Main.g_tTranslations.m_sThresholdTxt())
+                l_tSourceTreshold.SetAttribute("label", Main.g_tTranslations.m_sThresholdTxt)
                 l_tSourceTreshold.SetAttribute("unit", "dBm")
             End If
             l_tSourceTreshold.InnerText = p_tModDetectParams(l_nSource).m_nThreshold.ToString
@@ -2030,7 +2030,7 @@ ContinueSaveGPOsParams:
 
             l_tSourceDetectTime = p_tXmlDoc.CreateElement("DETECT_TIME")
             If p_bForDisplay Then
-                l_tSourceDetectTime.SetAttribute("label", Main.g_tTranslations.m_sDetectTimeTxt())
+                l_tSourceDetectTime.SetAttribute("label", Main.g_tTranslations.m_sDetectTimeTxt)
                 l_tSourceDetectTime.SetAttribute("unit", "ms")
             End If
             l_tSourceDetectTime.InnerText = p_tModDetectParams(l_nSource).m_nDetectTime.ToString
@@ -2038,7 +2038,7 @@ ContinueSaveGPOsParams:
 
             l_tSourceReleaseTime = p_tXmlDoc.CreateElement("RELEASE_TIME")
             If p_bForDisplay Then
-                l_tSourceReleaseTime.SetAttribute("label", Main.g_tTranslations.m_sReleaseTimeTxt())
+                l_tSourceReleaseTime.SetAttribute("label", Main.g_tTranslations.m_sReleaseTimeTxt)
                 l_tSourceReleaseTime.SetAttribute("unit", "ms")
             End If
             l_tSourceReleaseTime.InnerText = p_tModDetectParams(l_nSource).m_nReleaseTime.ToString
