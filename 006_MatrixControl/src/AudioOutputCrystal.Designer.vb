@@ -30,7 +30,7 @@ Partial Class AudioOutputCrystal
         Me.btnCrystal.Name = "btnCrystal"
         Me.btnCrystal.Size = New System.Drawing.Size(53, 20)
         Me.btnCrystal.TabIndex = 15
-        Me.btnCrystal.Image = My.Resources.Crystal
+        Me.btnCrystal.Image = My.Resources.MatrixControl.Crystal
         Me.btnCrystal.Text = ""
         Me.btnCrystal.UseVisualStyleBackColor = False
 

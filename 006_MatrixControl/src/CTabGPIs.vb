@@ -471,6 +471,42 @@ Partial Public Class CTabGPIs : Inherits CTabPolling
    End Function
    '
    '********************************************************************************
+   ' Name:  ConvertFuncCodeToIndexes
+   ' Descr: Convert a protocol code and output number to the interface indexes (the inverse of
+   '        ConvertFuncIndexToCode and ConvertOutNumIndexToNum)
+   '********************************************************************************
+   '
+   Public Shared Sub ConvertFuncCodeToIndexes(ByVal p_tNbAudioIns As XX3XXX_NB_AUDIO_INS_T, ByVal p_tNbAudioOuts As XX3XXX_NB_AUDIO_OUTS_T, ByVal p_tFuncCode As GPI_FUNCTION_CODE_T, ByVal p_nOutNum As Byte, ByRef p_nFuncIndex As Byte, ByRef p_nOutIndex As Integer, ByRef p_tSelectionType As SELECTION_TYPE_T)
+
+      p_nFuncIndex = CByte(p_tFuncCode)
+      p_nOutIndex = -1
+      p_tSelectionType = SELECTION_TYPE_T.SELECTION_TYPE_NONE
+      If p_nFuncIndex = 0 Then Exit Sub
+
+      ' Codes 128 and up target a group, listed after the outputs
+      If p_nFuncIndex >= 128 Then
+         p_nFuncIndex = CByte(p_nFuncIndex - 128 + 1)
+         p_nOutIndex = p_tNbAudioOuts + p_nOutNum - 1
+         p_tSelectionType = SELECTION_TYPE_T.SELECTION_TYPE_BY_GROUP
+      Else
+         p_nOutIndex = p_nOutNum - 1
+         p_tSelectionType = SELECTION_TYPE_T.SELECTION_TYPE_BY_OUT
+      End If
+
+      ' The shorter lists of four and six inputs
+      If p_tNbAudioIns = XX3XXX_NB_AUDIO_INS_T.XX3XXX_NB_INS_4 Then
+         If p_nFuncIndex > 8 Then
+            p_nFuncIndex = CByte(p_nFuncIndex - 4)
+         ElseIf p_nFuncIndex > 4 Then
+            p_nFuncIndex = CByte(p_nFuncIndex - 2)
+         End If
+      ElseIf p_tNbAudioIns = XX3XXX_NB_AUDIO_INS_T.XX3XXX_NB_INS_6 And p_nFuncIndex > 8 Then
+         p_nFuncIndex = CByte(p_nFuncIndex - 2)
+      End If
+
+   End Sub
+   '
+   '********************************************************************************
    ' NAME: GetFuncTypeTxt
    ' DESC: Get a function description
    ' RET : - string describing the desired function

@@ -587,6 +587,18 @@ Partial Public Class CTabGPOs
       Return tFuncCode
    End Function
 
+   ' The inverse of ConvertFuncIndexToCode and ConvertOutNumIndexToNum
+   Public Shared Sub ConvertFuncCodeToIndexes(ByVal p_tFuncCode As GPO_FUNCTION_CODE_T, ByVal p_nOutNum As Byte, ByRef p_nFuncIndex As Byte, ByRef p_nOutIndex As Integer, ByRef p_tSelectionType As SELECTION_TYPE_T)
+      p_nFuncIndex = CByte(p_tFuncCode)
+      p_nOutIndex = -1
+      p_tSelectionType = SELECTION_TYPE_T.SELECTION_TYPE_NONE
+
+      If p_nFuncIndex > 0 Then
+         p_nOutIndex = p_nOutNum - 1
+         p_tSelectionType = SELECTION_TYPE_T.SELECTION_TYPE_BY_OUT
+      End If
+   End Sub
+
    Private Sub UpdCtrlsNamesValues()
       Dim strOutCBString As String = ""
 
