@@ -259,6 +259,9 @@ Public Class CTabPolling
     Public Sub StopPolling()
         Me.PollingTimer.Stop()
     End Sub
+    ' PLACEHOLDER: the polling tick (issue 6)
+    Protected Sub OnPollingTimerElapsed(ByVal sender As Object, ByVal e As EventArgs)
+    End Sub
 
 #End Region
 

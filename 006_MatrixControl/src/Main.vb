@@ -630,6 +630,10 @@ Public Class Main
 
     End Sub
 
+    ' PLACEHOLDER: opening the link (issue 5)
+    Private Sub InitCom()
+    End Sub
+
     ' ----------------------------------------
     ' AddNewIPComMatrixTreeNode
     '
