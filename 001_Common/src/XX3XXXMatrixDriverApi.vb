@@ -36,11 +36,11 @@ Public Module XX3XXXMatrixDriverApi
 #End Region
 #Region "NAMES"
     ''' <summary>
-    ''' AnsiBStr makes the driver return a BSTR holding ANSI text. The marshaller converts it to a
-    ''' String and frees the BSTR.
+    ''' LPStr makes the driver return a string it allocated (Mono implements no AnsiBStr). The
+    ''' marshaller converts it to a String and frees it.
     ''' </summary>
     <DllImport("MatrixDriver.dll", CharSet:=CharSet.Ansi, ExactSpelling:=True, SetLastError:=True)> _
-    Public Function GetMatrixName(<MarshalAs(UnmanagedType.AnsiBStr)> _
+    Public Function GetMatrixName(<MarshalAs(UnmanagedType.LPStr)> _
         ByRef p_psName As String) As Boolean
     End Function
     ''' <summary>
@@ -56,21 +56,21 @@ Public Module XX3XXXMatrixDriverApi
     ''' GetMatrixNbAudioInsOuts reports, and every slot has to be passed.
     ''' </summary>
     <DllImport("MatrixDriver.dll", CharSet:=CharSet.Ansi, ExactSpelling:=True, SetLastError:=True)> _
-    Public Function GetInNames(<MarshalAs(UnmanagedType.AnsiBStr)> _
+    Public Function GetInNames(<MarshalAs(UnmanagedType.LPStr)> _
 ByRef p_psNameIn1 As String, _
-<MarshalAs(UnmanagedType.AnsiBStr)> _
+<MarshalAs(UnmanagedType.LPStr)> _
 ByRef p_psNameIn2 As String, _
-<MarshalAs(UnmanagedType.AnsiBStr)> _
+<MarshalAs(UnmanagedType.LPStr)> _
 ByRef p_psNameIn3 As String, _
-<MarshalAs(UnmanagedType.AnsiBStr)> _
+<MarshalAs(UnmanagedType.LPStr)> _
 ByRef p_psNameIn4 As String, _
-<MarshalAs(UnmanagedType.AnsiBStr)> _
+<MarshalAs(UnmanagedType.LPStr)> _
 ByRef p_psNameIn5 As String, _
-<MarshalAs(UnmanagedType.AnsiBStr)> _
+<MarshalAs(UnmanagedType.LPStr)> _
 ByRef p_psNameIn6 As String, _
-<MarshalAs(UnmanagedType.AnsiBStr)> _
+<MarshalAs(UnmanagedType.LPStr)> _
 ByRef p_psNameIn7 As String, _
-<MarshalAs(UnmanagedType.AnsiBStr)> _
+<MarshalAs(UnmanagedType.LPStr)> _
 ByRef p_psNameIn8 As String) As Boolean
     End Function
 
@@ -92,37 +92,37 @@ ByRef p_psNameIn8 As String) As Boolean
     ''' Sixteen output names per call, fixed by the signature as with the inputs.
     ''' </summary>
     <DllImport("MatrixDriver.dll", CharSet:=CharSet.Ansi, ExactSpelling:=True, SetLastError:=True)> _
-    Public Function GetOutNames(<MarshalAs(UnmanagedType.AnsiBStr)> _
+    Public Function GetOutNames(<MarshalAs(UnmanagedType.LPStr)> _
 ByRef p_psNameOut1 As String, _
-<MarshalAs(UnmanagedType.AnsiBStr)> _
+<MarshalAs(UnmanagedType.LPStr)> _
 ByRef p_psNameOut2 As String, _
-<MarshalAs(UnmanagedType.AnsiBStr)> _
+<MarshalAs(UnmanagedType.LPStr)> _
 ByRef p_psNameOut3 As String, _
-<MarshalAs(UnmanagedType.AnsiBStr)> _
+<MarshalAs(UnmanagedType.LPStr)> _
 ByRef p_psNameOut4 As String, _
-<MarshalAs(UnmanagedType.AnsiBStr)> _
+<MarshalAs(UnmanagedType.LPStr)> _
 ByRef p_psNameOut5 As String, _
-<MarshalAs(UnmanagedType.AnsiBStr)> _
+<MarshalAs(UnmanagedType.LPStr)> _
 ByRef p_psNameOut6 As String, _
-<MarshalAs(UnmanagedType.AnsiBStr)> _
+<MarshalAs(UnmanagedType.LPStr)> _
 ByRef p_psNameOut7 As String, _
-<MarshalAs(UnmanagedType.AnsiBStr)> _
+<MarshalAs(UnmanagedType.LPStr)> _
 ByRef p_psNameOut8 As String, _
-<MarshalAs(UnmanagedType.AnsiBStr)> _
+<MarshalAs(UnmanagedType.LPStr)> _
 ByRef p_psNameOut9 As String, _
-<MarshalAs(UnmanagedType.AnsiBStr)> _
+<MarshalAs(UnmanagedType.LPStr)> _
 ByRef p_psNameOut10 As String, _
-<MarshalAs(UnmanagedType.AnsiBStr)> _
+<MarshalAs(UnmanagedType.LPStr)> _
 ByRef p_psNameOut11 As String, _
-<MarshalAs(UnmanagedType.AnsiBStr)> _
+<MarshalAs(UnmanagedType.LPStr)> _
 ByRef p_psNameOut12 As String, _
-<MarshalAs(UnmanagedType.AnsiBStr)> _
+<MarshalAs(UnmanagedType.LPStr)> _
 ByRef p_psNameOut13 As String, _
-<MarshalAs(UnmanagedType.AnsiBStr)> _
+<MarshalAs(UnmanagedType.LPStr)> _
 ByRef p_psNameOut14 As String, _
-<MarshalAs(UnmanagedType.AnsiBStr)> _
+<MarshalAs(UnmanagedType.LPStr)> _
 ByRef p_psNameOut15 As String, _
-<MarshalAs(UnmanagedType.AnsiBStr)> _
+<MarshalAs(UnmanagedType.LPStr)> _
 ByRef p_psNameOut16 As String) As Boolean
     End Function
 
@@ -146,37 +146,37 @@ ByRef p_psNameOut16 As String) As Boolean
     ''' Sixteen group slots per call, fixed by the signature.
     ''' </summary>
     <DllImport("MatrixDriver.dll", CharSet:=CharSet.Ansi, ExactSpelling:=True, SetLastError:=True)> _
-    Public Function GetGroupNames(<MarshalAs(UnmanagedType.AnsiBStr)> _
+    Public Function GetGroupNames(<MarshalAs(UnmanagedType.LPStr)> _
 ByRef p_psNameGroup1 As String, _
-<MarshalAs(UnmanagedType.AnsiBStr)> _
+<MarshalAs(UnmanagedType.LPStr)> _
 ByRef p_psNameGroup2 As String, _
-<MarshalAs(UnmanagedType.AnsiBStr)> _
+<MarshalAs(UnmanagedType.LPStr)> _
 ByRef p_psNameGroup3 As String, _
-<MarshalAs(UnmanagedType.AnsiBStr)> _
+<MarshalAs(UnmanagedType.LPStr)> _
 ByRef p_psNameGroup4 As String, _
-<MarshalAs(UnmanagedType.AnsiBStr)> _
+<MarshalAs(UnmanagedType.LPStr)> _
 ByRef p_psNameGroup5 As String, _
-<MarshalAs(UnmanagedType.AnsiBStr)> _
+<MarshalAs(UnmanagedType.LPStr)> _
 ByRef p_psNameGroup6 As String, _
-<MarshalAs(UnmanagedType.AnsiBStr)> _
+<MarshalAs(UnmanagedType.LPStr)> _
 ByRef p_psNameGroup7 As String, _
-<MarshalAs(UnmanagedType.AnsiBStr)> _
+<MarshalAs(UnmanagedType.LPStr)> _
 ByRef p_psNameGroup8 As String, _
-<MarshalAs(UnmanagedType.AnsiBStr)> _
+<MarshalAs(UnmanagedType.LPStr)> _
 ByRef p_psNameGroup9 As String, _
-<MarshalAs(UnmanagedType.AnsiBStr)> _
+<MarshalAs(UnmanagedType.LPStr)> _
 ByRef p_psNameGroup10 As String, _
-<MarshalAs(UnmanagedType.AnsiBStr)> _
+<MarshalAs(UnmanagedType.LPStr)> _
 ByRef p_psNameGroup11 As String, _
-<MarshalAs(UnmanagedType.AnsiBStr)> _
+<MarshalAs(UnmanagedType.LPStr)> _
 ByRef p_psNameGroup12 As String, _
-<MarshalAs(UnmanagedType.AnsiBStr)> _
+<MarshalAs(UnmanagedType.LPStr)> _
 ByRef p_psNameGroup13 As String, _
-<MarshalAs(UnmanagedType.AnsiBStr)> _
+<MarshalAs(UnmanagedType.LPStr)> _
 ByRef p_psNameGroup14 As String, _
-<MarshalAs(UnmanagedType.AnsiBStr)> _
+<MarshalAs(UnmanagedType.LPStr)> _
 ByRef p_psNameGroup15 As String, _
-<MarshalAs(UnmanagedType.AnsiBStr)> _
+<MarshalAs(UnmanagedType.LPStr)> _
 ByRef p_psNameGroup16 As String) As Boolean
     End Function
 
