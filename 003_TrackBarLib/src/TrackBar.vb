@@ -4,7 +4,8 @@ Imports System.Windows.Forms
 
 ''' <summary>
 ''' The first five styles map to ButtonBorderStyle and use BorderColor. The rest map to
-''' Border3DStyle, which draws in system colours. None draws nothing.
+''' Border3DStyle, which draws in system colours, but the last: a dotted outer and a solid inner
+''' rectangle in BorderColor. None draws nothing.
 ''' </summary>
 Public Enum BorderStyle
     None
@@ -23,6 +24,7 @@ Public Enum BorderStyle
     Sunken
     SunkenInner
     SunkenOuter
+    RectangleOuterDotInnerLine
 End Enum
 
 Public Delegate Sub ValueChangedHandler(ByVal sender As Object, ByVal value As Decimal)
@@ -550,6 +552,53 @@ Public Class TrackBar
 
 #Region "Dessin du potentiomètre et gestion des messages de la souris"
 
+    Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
+        ' Same scale as OnMouseMoveSlider: the first graduation is half a tracker width above
+        ' the bottom indent and the last one half a tracker width below the top indent.
+        Dim tTrackerSize As Size = Me.m_tTrackerImage.Size
+        Dim nScaleTop As Single = Me.m_nIndentHeight + (tTrackerSize.Width / 2)
+        Dim nScaleHeight As Single = Me.Height - (2 * nScaleTop)
+
+        ' As in FitSize, the labels lie between the indents and the tracker: the tracker is on
+        ' the right for TopLeft, on the left for BottomRight and in the middle otherwise.
+        Dim nTrackerX As Single = (Me.Width - tTrackerSize.Width) / 2
+        If Me.m_tTextTickStyle = TickStyle.TopLeft Then nTrackerX = Me.Width - Me.m_nIndentWidth - tTrackerSize.Width
+        If Me.m_tTextTickStyle = TickStyle.BottomRight Then nTrackerX = Me.m_nIndentWidth
+        If Me.m_tTextTickStyle = TickStyle.TopLeft OrElse Me.m_tTextTickStyle = TickStyle.Both Then
+            Me.DrawTickTextLine(e.Graphics, New RectangleF(Me.m_nIndentWidth, nScaleTop, nTrackerX - Me.m_nIndentWidth, nScaleHeight), _
+                                Me.m_nScaleMinValue, Me.m_nScaleMaxValue, Me.ForeColor, Me.Font)
+        End If
+        If Me.m_tTextTickStyle = TickStyle.BottomRight OrElse Me.m_tTextTickStyle = TickStyle.Both Then
+            Me.DrawTickTextLine(e.Graphics, New RectangleF(nTrackerX + tTrackerSize.Width, nScaleTop, Me.Width - Me.m_nIndentWidth - nTrackerX - tTrackerSize.Width, nScaleHeight), _
+                                Me.m_nScaleMinValue, Me.m_nScaleMaxValue, Me.ForeColor, Me.Font)
+        End If
+
+        ' The track line runs up the middle of the tracker from the first graduation to
+        ' TrackLineMaxValue.
+        Dim nLineHeight As Single = Me.GetValuePosOffset(Me.m_nTrackLineMaxValue, nScaleHeight)
+        Me.DrawTrackLine(e.Graphics, New RectangleF(nTrackerX + ((tTrackerSize.Width - Me.m_nTrackLineHeight) / 2), _
+                                                    nScaleTop + nScaleHeight - nLineHeight, Me.m_nTrackLineHeight, nLineHeight))
+
+        ' The tracker is centred on Value, so a press in its middle starts a drag from Value.
+        Me.m_tTrackerRect = New RectangleF(nTrackerX, nScaleTop + nScaleHeight - Me.GetValuePosOffset(Me.m_nValue, nScaleHeight) - (tTrackerSize.Height / 2), _
+                                           tTrackerSize.Width, tTrackerSize.Height)
+        Me.DrawTracker(e.Graphics, Me.m_tTrackerRect, Me.m_tTrackerImage)
+        Me.DrawBorder(e.Graphics)
+    End Sub
+
+    ''' <summary>
+    ''' Height of a value above the first graduation, the inverse of OnMouseMoveSlider: one
+    ''' equal slice of p_nScaleHeight per pair of adjacent scale values, linear inside it.
+    ''' </summary>
+    Private Function GetValuePosOffset(ByVal p_nValue As Integer, ByVal p_nScaleHeight As Single) As Single
+        Dim nSliceIndex As Integer = 0
+        While nSliceIndex < Me.m_nScaleValues.Length - 2 AndAlso p_nValue > Me.m_nScaleValues(nSliceIndex + 1)
+            nSliceIndex += 1
+        End While
+        Return p_nScaleHeight / (Me.m_nScaleValues.Length - 1) * (nSliceIndex + _
+            (p_nValue - Me.m_nScaleValues(nSliceIndex)) / (Me.m_nScaleValues(nSliceIndex + 1) - Me.m_nScaleValues(nSliceIndex)))
+    End Function
+
     Private Sub DrawTrackLine(ByVal p_tGraphics As Graphics, ByVal p_tDrawRect As RectangleF)
         Dim tBrush As SolidBrush = New SolidBrush(Me.m_tTrackLineColor)
         p_tGraphics.FillRectangle(tBrush, p_tDrawRect)
@@ -701,6 +750,11 @@ Public Class TrackBar
                 Windows.Forms.ControlPaint.DrawBorder3D(p_tGraphics, _
                                Me.ClientRectangle, _
                                Windows.Forms.Border3DStyle.SunkenOuter)
+            Case BorderStyle.RectangleOuterDotInnerLine
+                Windows.Forms.ControlPaint.DrawBorder(p_tGraphics, Me.ClientRectangle, Me.m_tBorderColor, _
+                               Windows.Forms.ButtonBorderStyle.Dotted)
+                Windows.Forms.ControlPaint.DrawBorder(p_tGraphics, Rectangle.Inflate(Me.ClientRectangle, -1, -1), Me.m_tBorderColor, _
+                               Windows.Forms.ButtonBorderStyle.Solid)
         End Select
     End Sub
 
