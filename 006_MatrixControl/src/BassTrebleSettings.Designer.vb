@@ -124,7 +124,7 @@ Partial Class BassTrebleSettings
         '
         Me.oTrebleLevelTrackBar.BackColor = System.Drawing.SystemColors.Control
         Me.oTrebleLevelTrackBar.BorderColor = System.Drawing.Color.Blue
-        Me.oTrebleLevelTrackBar.BorderStyle = TrackBarLib.BorderStyle.NextSteps
+        Me.oTrebleLevelTrackBar.BorderStyle = TrackBarLib.BorderStyle.RectangleOuterDotInnerLine
         Me.oTrebleLevelTrackBar.Font = New System.Drawing.Font("Verdana", 6.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.oTrebleLevelTrackBar.ForeColor = System.Drawing.Color.Blue
         Me.oTrebleLevelTrackBar.Location = New System.Drawing.Point(98, 11)
@@ -143,7 +143,7 @@ Partial Class BassTrebleSettings
         '
         Me.oBassLevelTrackBar.BackColor = System.Drawing.SystemColors.Control
         Me.oBassLevelTrackBar.BorderColor = System.Drawing.Color.Blue
-        Me.oBassLevelTrackBar.BorderStyle = TrackBarLib.BorderStyle.NextSteps
+        Me.oBassLevelTrackBar.BorderStyle = TrackBarLib.BorderStyle.RectangleOuterDotInnerLine
         Me.oBassLevelTrackBar.Font = New System.Drawing.Font("Verdana", 6.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.oBassLevelTrackBar.ForeColor = System.Drawing.Color.Blue
         Me.oBassLevelTrackBar.Location = New System.Drawing.Point(26, 11)
