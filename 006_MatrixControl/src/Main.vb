@@ -3069,7 +3069,7 @@ ERR_HtmlExportCurrConfig:
             Case TAB_MODULE_INDEX_T.TAB_MODULE_INDEX_SOURCE_TYPES
 
                 ' Sélection de l'onglet de traitement
-                CurrCTabPolling = g_tCTabRouting
+                CurrCTabPolling = g_tCTabSourceTypes
 
             Case TAB_MODULE_INDEX_T.TAB_MODULE_INDEX_PRIORITIES
 

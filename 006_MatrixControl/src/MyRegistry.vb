@@ -47,6 +47,8 @@ Public Module MyRegistry
                         Main.g_tCurrLanguage = LANGUAGE_T.LANGUAGE_FR
                     Case LANGUAGE_T.LANGUAGE_EN
                         Main.g_tCurrLanguage = LANGUAGE_T.LANGUAGE_EN
+                    Case LANGUAGE_T.LANGUAGE_ES
+                        Main.g_tCurrLanguage = LANGUAGE_T.LANGUAGE_ES
                     Case Else
                         Main.g_tCurrLanguage = LANGUAGE_T.LANGUAGE_FR
                 End Select
