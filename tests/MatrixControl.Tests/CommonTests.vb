@@ -3,15 +3,15 @@ Public Class CommonTests
     <Fact>
     Public Sub ChangeAdminPasswordChecksTheOldOneAndTheRepeat()
         Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Albevo\MatrixControl\Settings\UserRights") _
-            .SetValue("AdminPassword", Password.EncryptStr(Password.NoPasswordStr))
-        Assert.True(Password.SystemIsFreeAccess())
-        Assert.Equal(Password.CHANGE_PASS_RESULT.CHANGE_PASS_RESULT_PASS1_DIFFER_PASS2, Password.ChangeAdminPassword("", "abc", "abd"))
-        Assert.Equal(Password.CHANGE_PASS_RESULT.CHANGE_PASS_RESULT_OK, Password.ChangeAdminPassword("", "abc", "abc"))
-        Assert.True(Password.CheckPass("abc"))
-        Assert.False(Password.SystemIsFreeAccess())
-        Assert.Equal(Password.CHANGE_PASS_RESULT.CHANGE_PASS_RESULT_BAD_ORG_PASSWORD, Password.ChangeAdminPassword("xyz", "d", "d"))
-        Assert.Equal(Password.CHANGE_PASS_RESULT.CHANGE_PASS_RESULT_OK, Password.ChangeAdminPassword("abc", "", ""))
-        Assert.True(Password.SystemIsFreeAccess())
+            .SetValue("AdminPassword", Common.Password.EncryptStr(Common.Password.NoPasswordStr))
+        Assert.True(Common.Password.SystemIsFreeAccess())
+        Assert.Equal(Common.Password.CHANGE_PASS_RESULT.CHANGE_PASS_RESULT_PASS1_DIFFER_PASS2, Common.Password.ChangeAdminPassword("", "abc", "abd"))
+        Assert.Equal(Common.Password.CHANGE_PASS_RESULT.CHANGE_PASS_RESULT_OK, Common.Password.ChangeAdminPassword("", "abc", "abc"))
+        Assert.True(Common.Password.CheckPass("abc"))
+        Assert.False(Common.Password.SystemIsFreeAccess())
+        Assert.Equal(Common.Password.CHANGE_PASS_RESULT.CHANGE_PASS_RESULT_BAD_ORG_PASSWORD, Common.Password.ChangeAdminPassword("xyz", "d", "d"))
+        Assert.Equal(Common.Password.CHANGE_PASS_RESULT.CHANGE_PASS_RESULT_OK, Common.Password.ChangeAdminPassword("abc", "", ""))
+        Assert.True(Common.Password.SystemIsFreeAccess())
     End Sub
 
     <Theory>
