@@ -1,5 +1,5 @@
-Imports Common.CommandDefs
-Imports Common.LanguageDefs
+Imports Common.XX3XXXDefs
+Imports Common.GlobalDefs
 
 Partial Public Class CTabControl : Inherits CTabPolling
 #Region "Fields"

@@ -1,10 +1,10 @@
-Imports Common.GlobalTranslations
+Imports Common.Translations
 Imports Common.GlobalDefs
 Imports Common.GlobalConsts
-Imports Common.GlobalFuncs
+Imports Common.Misc
 Imports Common.XX3XXXDefs
 Imports CustomComboBox
-Imports MatrixControl.Translations.CTabGX3016KeysTranslations
+Imports MatrixControl.Translations
 Imports System.Threading
 
 

@@ -1,5 +1,5 @@
-Imports MatrixControl.Common.GlobalDefs
-Imports MatrixControl.Common.XX3XXXDefs
+Imports Common.GlobalDefs
+Imports Common.XX3XXXDefs
 
 ''' <summary>
 ''' Holds the polling state for one tab module: the timer, the communication error and response

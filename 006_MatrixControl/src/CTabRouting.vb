@@ -1,6 +1,6 @@
 Imports Common
 Imports Common.XX3XXXDefs
-Imports Common.ASCIIEncoding
+Imports System.Text
 
 
 Partial Public Class CTabRouting

@@ -1,7 +1,7 @@
 Imports System.Math
 Imports Common.GlobalDefs
-Imports Common.AudioDefs
-Imports Common.ErrorDefs
+Imports Common.XX3XXXConsts
+Imports Common.ComErrorDefs
 Imports Common.XX3XXXDefs
 Imports Common.XX3XXXMatrixDriverApi
 Imports Crystal

@@ -1,7 +1,7 @@
 Imports System.Windows.Forms
 Imports Common.GlobalDefs
 Imports Common.Translations
-Imports Common.clsAppInfo
+Imports MatrixControl.clsAppInfo
 
 
 ''' <summary>

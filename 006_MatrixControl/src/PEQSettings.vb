@@ -1,4 +1,4 @@
-Imports CustomComboBox.CustomCombo.CustomCombo
+Imports CustomComboBox
 Imports TrackBarLib
 Imports Common
 
