@@ -198,7 +198,6 @@ Partial Class Main
         'tabControl
         '
         Me.tabControl.AutoScroll = True
-        Me.tabControl.BackColor = System.Drawing.Color.Transparent
         Me.tabControl.Location = New System.Drawing.Point(4, 22)
         Me.tabControl.Name = "tabControl"
         Me.tabControl.Padding = New System.Windows.Forms.Padding(3)
