@@ -34,7 +34,10 @@ Partial Public Class CTabGroups : Inherits CTabPolling
    Public Sub InitCtrls()
 
       Dim tLblSize As SizeF
-      Dim tChkSize As Size = New CheckBox().PreferredSize
+      ' An empty checkbox sized to its box only
+      Dim tChkSize As Size = New CheckBox() With {.AutoSize = True}.PreferredSize
+      ' The labels and buttons are drawn in the page's font
+      Dim tFont As Font = Main.tabGroups.Font
       Dim nLblHeight As Integer
       Dim nOutLblWidth As Integer
       Dim nGroupLblWidth As Integer
@@ -43,10 +46,10 @@ Partial Public Class CTabGroups : Inherits CTabPolling
       Dim nPosY As Integer
 
       ' "Out 16" gives the width of the output columns, "Group 16" that of the group labels
-      tLblSize = Main.g_tGraphics.MeasureString(Translations.m_sOut_i_Txt.Replace("%sOutIndex%", XX3XXX_NB_MAX_AUDIO_OUTPUTS.ToString), GLOBAL_DEF_FONT)
+      tLblSize = Main.g_tGraphics.MeasureString(Translations.m_sOut_i_Txt.Replace("%sOutIndex%", XX3XXX_NB_MAX_AUDIO_OUTPUTS.ToString), tFont)
       nOutLblWidth = CInt(Fix(tLblSize.Width) + 2)
       nLblHeight = CInt(Fix(tLblSize.Height) + 2)
-      tLblSize = Main.g_tGraphics.MeasureString(Translations.m_sGroup_i_Txt.Replace("%sGroupIndex%", XX3XXX_NB_MAX_GROUPS.ToString), GLOBAL_DEF_FONT)
+      tLblSize = Main.g_tGraphics.MeasureString(Translations.m_sGroup_i_Txt.Replace("%sGroupIndex%", XX3XXX_NB_MAX_GROUPS.ToString), tFont)
       nGroupLblWidth = CInt(Fix(tLblSize.Width) + 2)
 
       ' Rows are as high as the tallest of a label, a name and a checkbox, plus 5
@@ -115,7 +118,7 @@ Partial Public Class CTabGroups : Inherits CTabPolling
          .UseVisualStyleBackColor = True
          .TextAlign = ContentAlignment.MiddleCenter
          .Text = Translations.m_sResetTxt
-         .Size = Main.g_tGraphics.MeasureString(.Text, GLOBAL_DEF_FONT).ToSize + New Size(20, 10)
+         .Size = Main.g_tGraphics.MeasureString(.Text, tFont).ToSize + New Size(20, 10)
          .Location = New Point(nFirstColX, nPosY + 5)
          AddHandler .Click, AddressOf m_btnReset_Click
       End With
@@ -126,7 +129,7 @@ Partial Public Class CTabGroups : Inherits CTabPolling
          .UseVisualStyleBackColor = True
          .TextAlign = ContentAlignment.MiddleCenter
          .Text = Translations.m_sApplyTxt
-         .Size = Main.g_tGraphics.MeasureString(.Text, GLOBAL_DEF_FONT).ToSize + New Size(20, 10)
+         .Size = Main.g_tGraphics.MeasureString(.Text, tFont).ToSize + New Size(20, 10)
          .Location = New Point(m_btnReset.Right + 5, m_btnReset.Top)
          AddHandler .Click, AddressOf m_btnApply_Click
       End With
