@@ -125,8 +125,8 @@ Public Class Main
     Private m_tAcousticTreatment As AcousticTreatment = Nothing
 
     ''' <summary>
-    ''' The matrix node whose configuration is being loaded. Set by the "load" menu item, and
-    ''' cleared when loading or the later import fails.
+    ''' The matrix node whose configuration is being loaded. Set by InitCom and the "load" menu
+    ''' item, and cleared when loading or the later import fails.
     ''' </summary>
     Private m_tnCurrXX3XXX As TreeNode = Nothing
 
@@ -630,8 +630,81 @@ Public Class Main
 
     End Sub
 
-    ' PLACEHOLDER: opening the link (issue 5)
+    ''' <summary>
+    ''' Opens the link chosen by m_tComType: the RS232 port of the Settings menu, or the selected
+    ''' IP/RS converter. The matrix's size is read before its node is added, since the import keeps
+    ''' the current m_tConfig. A failed import closes the link itself (UpdCtrlsAfterImpExp). Its
+    ''' partner is CloseCom.
+    ''' </summary>
     Private Sub InitCom()
+
+        Dim sErrMsg As String = ""
+        Dim nNbAudioIns As Byte
+        Dim nNbAudioOuts As Byte
+        Dim nExtensionCardType As Byte
+        Dim tnMatrix As TreeNode = Nothing
+
+        ' Affichage de l'opération en cours
+        SetStateInfos(True, g_tTranslations.m_sConnectInProgrTxt)
+
+        ' Ouvrir le port COM
+        Select Case m_tComType
+
+            Case GlobalDefs.COM_TYPE_T.COM_TYPE_RS232
+
+                If Not CommonMatrixDriverApi.InitSerialCom(m_nComPortNum, CurrMatrixType) Then sErrMsg = g_tTranslations.m_sMatrixComErrTxt
+
+            Case GlobalDefs.COM_TYPE_T.COM_TYPE_IP
+
+                Select Case CommonMatrixDriverApi.InitIPCom(m_tSelectIPRSConvParams.m_sIPAddr, m_tSelectIPRSConvParams.m_nPort, CurrMatrixType)
+                    Case ComErrorDefs.IP_COM_ERR_T.IP_COM_ERR_NO
+                    Case ComErrorDefs.IP_COM_ERR_T.IP_COM_ERR_IP_RS_INTERFACE
+                        sErrMsg = g_tTranslations.m_sIPRSInterfaceComErrTxt
+                    Case Else
+                        sErrMsg = g_tTranslations.m_sMatrixComErrTxt
+                End Select
+
+        End Select
+
+        ' Lecture de la configuration de la matrice
+        If sErrMsg = "" AndAlso Not (XX3XXXMatrixDriverApi.GetMatrixNbAudioInsOuts(nNbAudioIns, nNbAudioOuts) AndAlso _
+                                     XX3XXXMatrixDriverApi.GetExtensionCardType(nExtensionCardType)) Then sErrMsg = g_tTranslations.m_sMatrixComErrTxt
+
+        SetStateInfos(False, "")
+
+        If sErrMsg <> "" Then
+
+            ' Fermer la communication et afficher l'erreur
+            CloseCom()
+            ShowErrMsgBox(g_tCurrLanguage, sErrMsg)
+            Exit Sub
+
+        End If
+
+        ' Paramètres de la matrice connectée. Le nom, le type, l'id et le firmware viennent de
+        ' l'import, qui renomme le noeud m_tnCurrXX3XXX.
+        InitCurrMatrixParams(nNbAudioIns, nNbAudioOuts)
+        _tCurrXX3XXXParams.m_tConfig.m_tExtensionCardType = nExtensionCardType
+
+        ' Etat connecté
+        g_bConnected = True
+        UpdCtrlsComState()
+
+        ' Ajout du noeud matrice
+        If m_tComType = GlobalDefs.COM_TYPE_T.COM_TYPE_IP Then
+            AddNewIPComMatrixTreeNode(_tCurrXX3XXXParams.m_tInfos, _tCurrXX3XXXParams.m_tConfig, m_tSelectIPRSConvParams, tnMatrix)
+        Else
+            AddNewRS232ComMatrixTreeNode(_tCurrXX3XXXParams.m_tInfos, _tCurrXX3XXXParams.m_tConfig, tnMatrix)
+        End If
+
+        m_tnCurrXX3XXX = tnMatrix
+
+        ' Lecture de toute la matrice
+        ImportModParams()
+
+        ' Déverrouillage d'une DN3816 verrouillée
+        checkMatrixUnlock(tnMatrix)
+
     End Sub
 
     ' ----------------------------------------
