@@ -1,10 +1,4 @@
-
-' One Main (its default instance) and one stand-in matrix serve every test: they run one at a time.
-<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
-
 Public Class GroupsTests
-
-    Private Shared m_tTab As CTabGroups
 
     ' The tab works on Main's default instance (My.Forms.Main): its page tabGroups and CurrMatrixParams.
     Private Shared Function GetMain() As Main
@@ -12,16 +6,14 @@ Public Class GroupsTests
         Return CType(tForms.GetType().GetProperty("Main").GetValue(tForms, Nothing), Main)
     End Function
 
-    ' File > New: a fresh offline matrix of that size, and the Groups page entered
-    Private Shared Function NewMatrix(ByVal p_nOuts As XX3XXX_NB_AUDIO_OUTS_T) As Main
-        Dim tMain As Main
-        tMain = GetMain()
+    ' File > New: a fresh offline matrix of that size, and the Groups page built and entered.
+    ' Callers dispose Main (a form left to the finalizer crashes Mono's X11 driver at the end).
+    Private Shared Function NewMatrix(ByVal p_nOuts As XX3XXX_NB_AUDIO_OUTS_T, Optional ByRef p_tTab As CTabGroups = Nothing) As Main
+        Dim tMain As Main = GetMain()
         GetType(Main).GetMethod("InitCurrMatrixParams", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(tMain, New Object() {XX3XXX_NB_AUDIO_INS_T.XX3XXX_NB_INS_8, p_nOuts})
-        If m_tTab Is Nothing Then
-            m_tTab = New CTabGroups(GlobalDefs.LANGUAGE_T.LANGUAGE_EN)
-            m_tTab.InitCtrls()
-        End If
-        m_tTab.TabEnter()
+        p_tTab = New CTabGroups(GlobalDefs.LANGUAGE_T.LANGUAGE_EN)
+        p_tTab.InitCtrls()
+        p_tTab.TabEnter()
         Return tMain
     End Function
 
@@ -41,48 +33,53 @@ Public Class GroupsTests
 
     <Fact>
     Public Sub ApplyOfflineStoresTheTickedOutputsAndResetRestoresThem()
-        Dim tMain As Main = NewMatrix(XX3XXX_NB_AUDIO_OUTS_T.XX3XXX_NB_AUDIO_OUTS_16)
-        ' A new matrix's group 1 holds every output.
-        Assert.True(Chk(tMain, 0, 0).Checked)
-        Chk(tMain, 0, 0).Checked = False
-        Chk(tMain, 1, 2).Checked = True
-        Click(tMain, 1)
-        Assert.False(tMain.CurrMatrixParams.m_tGroups(0).m_bOutTab(0))
-        Assert.True(tMain.CurrMatrixParams.m_tGroups(1).m_bOutTab(2))
-        Chk(tMain, 1, 2).Checked = False
-        Click(tMain, 0)
-        Assert.True(Chk(tMain, 1, 2).Checked)
-        Assert.False(Chk(tMain, 0, 0).Checked)
+        Using tMain As Main = NewMatrix(XX3XXX_NB_AUDIO_OUTS_T.XX3XXX_NB_AUDIO_OUTS_16)
+            ' A new matrix's group 1 holds every output.
+            Assert.True(Chk(tMain, 0, 0).Checked)
+            Chk(tMain, 0, 0).Checked = False
+            Chk(tMain, 1, 2).Checked = True
+            Click(tMain, 1)
+            Assert.False(tMain.CurrMatrixParams.m_tGroups(0).m_bOutTab(0))
+            Assert.True(tMain.CurrMatrixParams.m_tGroups(1).m_bOutTab(2))
+            Chk(tMain, 1, 2).Checked = False
+            Click(tMain, 0)
+            Assert.True(Chk(tMain, 1, 2).Checked)
+            Assert.False(Chk(tMain, 0, 0).Checked)
+        End Using
     End Sub
 
     <Fact>
     Public Sub ApplyConnectedSendsTheGroupToTheMatrix()
-        Dim tMain As Main = NewMatrix(XX3XXX_NB_AUDIO_OUTS_T.XX3XXX_NB_AUDIO_OUTS_16)
+        Dim tTab As CTabGroups = Nothing
         Dim nOuts(15) As Byte
-        Assert.True(CommonMatrixDriverApi.InitSerialCom(1, MATRIX_TYPE_T.MATRIX_TYPE_DN3XXX))
-        tMain.g_bConnected = True
-        Try
-            Chk(tMain, 2, 5).Checked = True
-            Click(tMain, 1)
-            Assert.True(XX3XXXMatrixDriverApi.GetGroupOuts(2, nOuts(0)))
-            Assert.Equal(CByte(1), nOuts(5))
-            Assert.Equal(CByte(0), nOuts(4))
-            Assert.True(tMain.CurrMatrixParams.m_tGroups(2).m_bOutTab(5))
-        Finally
-            tMain.g_bConnected = False
-            CommonMatrixDriverApi.CloseCom()
-        End Try
+        Using tMain As Main = NewMatrix(XX3XXX_NB_AUDIO_OUTS_T.XX3XXX_NB_AUDIO_OUTS_16, tTab)
+            Assert.True(CommonMatrixDriverApi.InitSerialCom(1, MATRIX_TYPE_T.MATRIX_TYPE_DN3XXX))
+            tMain.g_bConnected = True
+            Try
+                Chk(tMain, 2, 5).Checked = True
+                Click(tMain, 1)
+                Assert.True(XX3XXXMatrixDriverApi.GetGroupOuts(2, nOuts(0)))
+                Assert.Equal(CByte(1), nOuts(5))
+                Assert.Equal(CByte(0), nOuts(4))
+                Assert.True(tMain.CurrMatrixParams.m_tGroups(2).m_bOutTab(5))
+            Finally
+                tTab.StopPolling()
+                tMain.g_bConnected = False
+                CommonMatrixDriverApi.CloseCom()
+            End Try
+        End Using
     End Sub
 
     <Fact>
     Public Sub OutputsBeyondTheMatrixSizeCannotBeTicked()
         ' 8 outputs: outputs 9 to 16 are off, and a tick there is not stored.
-        Dim tMain As Main = NewMatrix(XX3XXX_NB_AUDIO_OUTS_T.XX3XXX_NB_AUDIO_OUTS_8)
-        Assert.True(Chk(tMain, 1, 7).Enabled)
-        Assert.False(Chk(tMain, 1, 8).Enabled)
-        Chk(tMain, 1, 8).Checked = True
-        Click(tMain, 1)
-        Assert.False(tMain.CurrMatrixParams.m_tGroups(1).m_bOutTab(8))
+        Using tMain As Main = NewMatrix(XX3XXX_NB_AUDIO_OUTS_T.XX3XXX_NB_AUDIO_OUTS_8)
+            Assert.True(Chk(tMain, 1, 7).Enabled)
+            Assert.False(Chk(tMain, 1, 8).Enabled)
+            Chk(tMain, 1, 8).Checked = True
+            Click(tMain, 1)
+            Assert.False(tMain.CurrMatrixParams.m_tGroups(1).m_bOutTab(8))
+        End Using
     End Sub
 
 End Class
