@@ -1,25 +1,8 @@
-Imports System.Reflection
-
-' The stand-in driver is one matrix for the whole process: tests that connect must not run at once.
-<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
-
 Public Class ConnectTests
-
-    ' The program's classes reach the window through its default instance (My.Forms.Main). Super-user
-    ' mode skips the rights dialog of Main_Load. Callers dispose it (a form left to the finalizer
-    ' crashes Mono's X11 driver at the end of the run).
-    Private Shared Function ShowMain() As MatrixControl.Main
-        Dim tForms As Object = GetType(MatrixControl.Main).Assembly.GetType("MatrixControl.My.MyProject").GetProperty("Forms", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
-        Dim tMain As MatrixControl.Main = tForms.GetType().GetProperty("Main").GetValue(tForms)
-        tMain.g_tUserRightsConfig.m_bSuperUserMode = True
-        tMain.Show()
-        tMain.g_tComType = GlobalDefs.COM_TYPE_T.COM_TYPE_RS232
-        Return tMain
-    End Function
 
     ' Matrix > Connect, which toggles the link
     Private Shared Sub ClickConnect(ByVal p_tMain As MatrixControl.Main)
-        GetType(MatrixControl.Main).GetMethod("mnuConnect_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(p_tMain, {Nothing, EventArgs.Empty})
+        CallPrivate(p_tMain, "mnuConnect_Click", Nothing, EventArgs.Empty)
     End Sub
 
     <Fact>

@@ -1,16 +1,10 @@
 Public Class GroupsTests
 
-    ' The tab works on Main's default instance (My.Forms.Main): its page tabGroups and CurrMatrixParams.
-    Private Shared Function GetMain() As Main
-        Dim tForms As Object = GetType(Main).Assembly.GetType("MatrixControl.My.MyProject").GetProperty("Forms", Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic).GetValue(Nothing, Nothing)
-        Return CType(tForms.GetType().GetProperty("Main").GetValue(tForms, Nothing), Main)
-    End Function
-
     ' File > New: a fresh offline matrix of that size, and the Groups page built and entered.
     ' Callers dispose Main (a form left to the finalizer crashes Mono's X11 driver at the end).
     Private Shared Function NewMatrix(ByVal p_nOuts As XX3XXX_NB_AUDIO_OUTS_T, Optional ByRef p_tTab As CTabGroups = Nothing) As Main
-        Dim tMain As Main = GetMain()
-        GetType(Main).GetMethod("InitCurrMatrixParams", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(tMain, New Object() {XX3XXX_NB_AUDIO_INS_T.XX3XXX_NB_INS_8, p_nOuts})
+        Dim tMain As Main = DefaultMain()
+        CallPrivate(tMain, "InitCurrMatrixParams", XX3XXX_NB_AUDIO_INS_T.XX3XXX_NB_INS_8, p_nOuts)
         p_tTab = New CTabGroups(GlobalDefs.LANGUAGE_T.LANGUAGE_EN)
         p_tTab.InitCtrls()
         p_tTab.TabEnter()
@@ -24,11 +18,11 @@ Public Class GroupsTests
 
     Private Shared Sub Click(ByVal p_tMain As Main, ByVal p_nButton As Integer)
         ' PerformClick needs a shown form: the click itself, as a user's
-        GetType(Button).GetMethod("OnClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Page(p_tMain).Controls.OfType(Of Button)()(p_nButton), New Object() {EventArgs.Empty})
+        GetType(Button).GetMethod("OnClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Page(p_tMain).Controls.OfType(Of Button)()(p_nButton), {EventArgs.Empty})
     End Sub
 
     Private Shared Function Page(ByVal p_tMain As Main) As TabPage
-        Return CType(GetType(Main).GetProperty("tabGroups", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(p_tMain, Nothing), TabPage)
+        Return CType(GetPrivate(p_tMain, "tabGroups"), TabPage)
     End Function
 
     <Fact>

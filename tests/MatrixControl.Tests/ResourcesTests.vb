@@ -15,9 +15,7 @@ Public Class ResourcesTests
     <Fact>
     Public Sub HtmlExportShowsTheMatrixValues()
         ' Config reads the program's default Main, whose translations Main_Load would set
-        Dim tForms As Object = GetType(MatrixControl.Main).Assembly.GetType("MatrixControl.My.MyProject") _
-            .GetProperty("Forms", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
-        Dim tMain As MatrixControl.Main = tForms.GetType().GetProperty("Main").GetValue(tForms)
+        Dim tMain As MatrixControl.Main = DefaultMain()
         GetType(MatrixControl.Main).GetField("m_tTranslations", BindingFlags.NonPublic Or BindingFlags.Instance) _
             .SetValue(tMain, MatrixControl.Translations.GetInstance(GlobalDefs.LANGUAGE_T.LANGUAGE_EN))
         tMain.CurrMatrixName = "Studio 4"
