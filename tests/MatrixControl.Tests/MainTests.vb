@@ -55,4 +55,24 @@ Public Class MainTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub HelpContentsOpensTheHelpFileOfTheLanguage()
+        ' An hh.exe of the test's own on PATH records what it was asked to open
+        Dim sDir As String = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "hh" & Guid.NewGuid().ToString("N"))).FullName
+        IO.File.WriteAllText(IO.Path.Combine(sDir, "hh.exe"), "#!/bin/sh" & vbLf & "echo ""$*"" > """ & sDir & "/asked""" & vbLf)
+        Process.Start("chmod", "+x """ & sDir & "/hh.exe""").WaitForExit()
+        Environment.SetEnvironmentVariable("PATH", sDir & ":" & Environment.GetEnvironmentVariable("PATH"))
+        Dim sLanguageId As String
+        Using tMain As Main = ShowMain()
+            sLanguageId = tMain.g_tTranslations.m_sLanguageIdTxt.ToUpper
+            CallPrivate(tMain, "mnuContents_Click", Nothing, EventArgs.Empty)
+        End Using
+        Dim sAsked As String = IO.Path.Combine(sDir, "asked")
+        For i As Integer = 1 To 50
+            If IO.File.Exists(sAsked) AndAlso IO.File.ReadAllText(sAsked) <> "" Then Exit For
+            Threading.Thread.Sleep(100)
+        Next
+        Assert.EndsWith("\" & sLanguageId & " Help Cc3816.chm", IO.File.ReadAllText(sAsked).Trim())
+    End Sub
+
 End Class
