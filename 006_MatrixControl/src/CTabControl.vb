@@ -388,6 +388,110 @@ Main.CurrMatrixParams.m_tAudioOutputs(nNdx))
         Next
     End Sub
 
+    '''''''''''''''''''''''''''''''''''''''
+    ' Run the current polling request and update the controls
+    ' with its result (False on a com failure). The settings
+    ' windows only get the values changed on the device, so that
+    ' their unapplied edits stay
+    '''''''''''''''''''''''''''''''''''''''
+    Protected Overrides Function ExecCurrReq() As Boolean
+        Dim nNdx As Byte
+        Dim nLevel, nTreble As Int16
+        Dim nState, nUnit As Byte
+        Dim nValue As UInt16
+        Dim tabFreq(4) As UInt16, tabQ(4) As Single, tabGain(4) As Int16
+        Dim tPEQ As New Common.XX3XXXDefs.PEQ_T
+
+        Select Case CurrReqType
+            Case PollingSequence.COM_REQUEST_TYPE_T.COM_REQUEST_IN_OUT_EFF_LEVELS
+                If Not XX3XXXMatrixDriverApi.GetInOutEfficientLevels(m_tabInEffLevel(0), m_tabOutEffLevel(0)) Then Return False
+                UpdCtrlsEffLevels()
+
+            Case PollingSequence.COM_REQUEST_TYPE_T.COM_REQUEST_OUT_OCCUPS
+                If Not XX3XXXMatrixDriverApi.GetOutOccupants(m_tabOutOccup(0), m_tabOutOccupPrio(0)) Then Return False
+                UpdCtrlsOutsOccups()
+
+            Case PollingSequence.COM_REQUEST_TYPE_T.COM_REQUEST_IN_VOLS
+                If Not XX3XXXMatrixDriverApi.GetInVolumes(m_tabVol(0), m_tabMute(0)) Then Return False
+                For nNdx = 0 To CType(XX3XXX_NB_MAX_AUDIO_INPUTS - 1, Byte)
+                    m_tAudioInputs(nNdx).SetVolume(m_tabVol(nNdx), m_tabMute(nNdx))
+                Next
+
+            Case PollingSequence.COM_REQUEST_TYPE_T.COM_REQUEST_OUT_VOLS
+                If Not XX3XXXMatrixDriverApi.GetOutVolumes(m_tabVol(0), m_tabMute(0)) Then Return False
+                For nNdx = 0 To CType(XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1, Byte)
+                    m_tAudioOutputs(nNdx).SetVolume(m_tabVol(nNdx), m_tabMute(nNdx))
+                Next
+
+            Case PollingSequence.COM_REQUEST_TYPE_T.COM_REQUEST_IN_NAMES
+                If Not XX3XXXMatrixDriverApi.GetInNames(m_tabName(0), m_tabName(1), m_tabName(2), m_tabName(3), _
+                    m_tabName(4), m_tabName(5), m_tabName(6), m_tabName(7)) Then Return False
+                For nNdx = 0 To CType(XX3XXX_NB_MAX_AUDIO_INPUTS - 1, Byte)
+                    If Main.CurrMatrixParams.m_tConfig.m_tAudioInsEnable(nNdx) And m_tabName(nNdx) <> m_tAudioInputs(nNdx).GetParams().m_sName Then
+                        m_tAudioInputs(nNdx).SetHostSystemName(m_tabName(nNdx))
+                    End If
+                Next
+
+            Case PollingSequence.COM_REQUEST_TYPE_T.COM_REQUEST_OUT_NAMES
+                If Not XX3XXXMatrixDriverApi.GetOutNames(m_tabName(0), m_tabName(1), m_tabName(2), m_tabName(3), _
+                    m_tabName(4), m_tabName(5), m_tabName(6), m_tabName(7), m_tabName(8), m_tabName(9), _
+                    m_tabName(10), m_tabName(11), m_tabName(12), m_tabName(13), m_tabName(14), m_tabName(15)) Then Return False
+                For nNdx = 0 To CType(XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1, Byte)
+                    If Main.CurrMatrixParams.m_tConfig.m_tAudioOutsEnable(nNdx) And m_tabName(nNdx) <> m_tAudioOutputs(nNdx).GetParams().m_sName Then
+                        m_tAudioOutputs(nNdx).SetHostSystemName(m_tabName(nNdx))
+                    End If
+                Next
+
+            Case PollingSequence.COM_REQUEST_TYPE_T.COM_REQUEST_NOISE_GATE
+                If Not XX3XXXMatrixDriverApi.GetInNoiseGate(CByte(CurrInOutIndex), nLevel, nState) Then Return False
+                If nLevel <> _nNoiseGateLevel Or nState <> _nNoiseGateState Then
+                    _nNoiseGateLevel = nLevel
+                    _nNoiseGateState = nState
+                    m_tAudioInputs(CurrInOutIndex).SetHostSystemNoiseGate(nLevel, CBool(nState))
+                End If
+
+            Case PollingSequence.COM_REQUEST_TYPE_T.COM_REQUEST_BASS_TREBLE
+                If Not XX3XXXMatrixDriverApi.GetInBassTrebleLevel(CByte(CurrInOutIndex), nLevel, nTreble) Then Return False
+                If nLevel <> _nBass Or nTreble <> _nTreble Then
+                    _nBass = nLevel
+                    _nTreble = nTreble
+                    m_tAudioInputs(CurrInOutIndex).SetHostSystemBassTreble(nLevel, nTreble)
+                End If
+
+            Case PollingSequence.COM_REQUEST_TYPE_T.COM_REQUEST_PEQ
+                If Not XX3XXXMatrixDriverApi.GetOutPEQParams(CByte(CurrInOutIndex), tabFreq(0), tabQ(0), tabGain(0)) Then Return False
+                tPEQ.Initialize()
+                _bIsPEQConfigModified = False
+                For nNdx = 0 To 4
+                    _bIsPEQConfigModified = _bIsPEQConfigModified Or tabFreq(nNdx) <> _tabFreq(nNdx) Or tabQ(nNdx) <> _tabQ(nNdx) Or tabGain(nNdx) <> _tabGain(nNdx)
+                    tPEQ.m_tPEQBands(nNdx).m_nFrequency = tabFreq(nNdx)
+                    tPEQ.m_tPEQBands(nNdx).m_nQ = tabQ(nNdx)
+                    tPEQ.m_tPEQBands(nNdx).m_nGain = tabGain(nNdx)
+                Next
+                If _bIsPEQConfigModified Then
+                    _tabFreq = tabFreq
+                    _tabQ = tabQ
+                    _tabGain = tabGain
+                    m_tAudioOutputs(CurrInOutIndex).SetHostSystemPEQ(tPEQ)
+                End If
+
+            Case PollingSequence.COM_REQUEST_TYPE_T.COM_REQUEST_DELAY
+                If Not XX3XXXMatrixDriverApi.GetOutDelay(CByte(CurrInOutIndex), nUnit, nValue, nState) Then Return False
+                If nUnit <> _nDelayUnit Or nValue <> _nDelayValue Or nState <> _nDelayState Then
+                    _nDelayUnit = nUnit
+                    _nDelayValue = nValue
+                    _nDelayState = nState
+                    m_tAudioOutputs(CurrInOutIndex).SetHostSystemDelay(CType(nUnit, Common.XX3XXXDefs.DELAY_UNIT_T), nValue, CBool(nState))
+                End If
+
+            Case Else
+                If Not MyBase.ExecCurrReq() Then Return False
+                If IsSeqModif Then UpdCtrlsHostSystem()
+        End Select
+
+        Return True
+    End Function
+
 #End Region
 
 End Class

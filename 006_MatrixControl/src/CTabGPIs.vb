@@ -889,4 +889,36 @@ Partial Public Class CTabGPIs : Inherits CTabPolling
 
    End Sub
    '
+   ' ============================================================
+   ' NAME: ExecCurrReq
+   ' DESC: Runs the current polling request; GPIs changed on the device update the stored
+   '       copy and the controls
+   ' RET : False on a com failure
+   '
+   Protected Overrides Function ExecCurrReq() As Boolean
+
+      Select Case CurrReqType
+         Case PollingSequence.COM_REQUEST_TYPE_T.COM_REQUEST_GPIS_CONFIG
+            If Not XX3XXXMatrixDriverApi.GetGPIsConfig(_tabFuncCode(0), _tabOutNum(0)) Then Return False
+
+            _bIsGPIsConfigModified = False
+            For GPIs_nbr As Byte = 0 To 7
+               If _tabFuncCode(GPIs_nbr) <> CByte(Main.CurrMatrixParams.m_tGPIs(GPIs_nbr).m_tFuncCode) OrElse _
+                     _tabOutNum(GPIs_nbr) <> Main.CurrMatrixParams.m_tGPIs(GPIs_nbr).m_nOutNum Then
+                  Main.CurrMatrixParams.m_tGPIs(GPIs_nbr).m_tFuncCode = CType(_tabFuncCode(GPIs_nbr), GPI_FUNCTION_CODE_T)
+                  Main.CurrMatrixParams.m_tGPIs(GPIs_nbr).m_nOutNum = _tabOutNum(GPIs_nbr)
+                  _bIsGPIsConfigModified = True
+               End If
+            Next GPIs_nbr
+
+            ' Update tab GPIs
+            If _bIsGPIsConfigModified Then UpdCtrls()
+         Case Else
+            If Not MyBase.ExecCurrReq() Then Return False
+            If IsSeqModif Then UpdCtrlsHostSystem()
+      End Select
+      Return True
+
+   End Function
+   '
 End Class

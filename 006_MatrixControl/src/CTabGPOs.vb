@@ -1006,6 +1006,37 @@ Partial Public Class CTabGPOs
       StartPolling()
    End Sub
 
+   Protected Overrides Function ExecCurrReq() As Boolean
+      ' ##################################################################################
+      ' Description : Runs the current polling request; GPOs changed on the device update
+      '               the stored config and the controls
+      '
+      ' Return      : False on a com failure
+      '
+      ' ##################################################################################
+      Select Case CurrReqType
+         Case PollingSequence.COM_REQUEST_TYPE_T.COM_REQUEST_GPOS_CONFIG
+            If Not GetGPOsConfig(_tabFuncCode(0), _tabInNum(0), _tabOutNum(0)) Then Return False
+
+            _bIsGPOsConfigModified = False
+            For byTemp As Byte = 0 To XX3XXX_NB_MAX_GPOS - 1
+               If (_tabFuncCode(byTemp) <> Main.CurrMatrixParams.m_tGPOs(byTemp).m_tFuncCode) Or (_tabOutNum(byTemp) <> Main.CurrMatrixParams.m_tGPOs(byTemp).m_nOutNum) Or (_tabInNum(byTemp) <> Main.CurrMatrixParams.m_tGPOs(byTemp).m_nInsNum) Then
+                  Main.CurrMatrixParams.m_tGPOs(byTemp).m_tFuncCode = CType(_tabFuncCode(byTemp), GPO_FUNCTION_CODE_T)
+                  Main.CurrMatrixParams.m_tGPOs(byTemp).m_nInsNum = _tabInNum(byTemp)
+                  Main.CurrMatrixParams.m_tGPOs(byTemp).m_nOutNum = _tabOutNum(byTemp)
+                  _bIsGPOsConfigModified = True
+               End If
+            Next byTemp
+
+            ' update the interface
+            If _bIsGPOsConfigModified Then UpdCtrls()
+         Case Else
+            If Not MyBase.ExecCurrReq() Then Return False
+            If IsSeqModif Then UpdCtrlsHostSystem()
+      End Select
+      Return True
+   End Function
+
 #End Region
 
 End Class ' End Class CTabGPOs

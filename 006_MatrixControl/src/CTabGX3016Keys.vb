@@ -407,6 +407,37 @@ Partial Public Class CTabGX3016Keys
 
 
     ' *****************************************************************************
+    ' Purpose      : Runs the current polling request; keys changed on the device
+    '                update the parameters and the controls.
+    ' Inputs       : None
+    ' Outputs      : False on a com failure
+    ' *****************************************************************************
+    Protected Overrides Function ExecCurrReq() As Boolean
+        Select Case Me.CurrReqType
+            Case PollingSequence.COM_REQUEST_TYPE_T.COM_REQUEST_GX3016_KEYS_CONFIG
+                If Not Common.XX3XXXMatrixDriverApi.GetGX3016KeysConfig(m_nGX3016Index, _tabFuncCode(0), _tabOutNum(0)) Then Return False
+
+                _bIsGX3016KeyConfigModified = False
+                For nKeyIndex As Byte = 0 To 15
+                    If _tabFuncCode(nKeyIndex) <> Main.CurrMatrixParams.m_tGX3016s(m_nGX3016Index).m_tGX3016KeysConfigs(nKeyIndex).m_nFuncCode OrElse _tabOutNum(nKeyIndex) <> Main.CurrMatrixParams.m_tGX3016s(m_nGX3016Index).m_tGX3016KeysConfigs(nKeyIndex).m_nOutNum Then
+                        Main.CurrMatrixParams.m_tGX3016s(m_nGX3016Index).m_tGX3016KeysConfigs(nKeyIndex).m_nFuncCode = _tabFuncCode(nKeyIndex)
+                        Main.CurrMatrixParams.m_tGX3016s(m_nGX3016Index).m_tGX3016KeysConfigs(nKeyIndex).m_nOutNum = _tabOutNum(nKeyIndex)
+                        _bIsGX3016KeyConfigModified = True
+                    End If
+                Next nKeyIndex
+
+                ' Updates all controls with the latest GX3016 parameters
+                If _bIsGX3016KeyConfigModified Then Me.UpdCtrls()
+            Case Else
+                If Not MyBase.ExecCurrReq() Then Return False
+                ' Updates the apply button according to the host system type
+                If Me.IsSeqModif Then Me.UpdCtrlsHostSystem()
+        End Select
+        Return True
+    End Function
+
+
+    ' *****************************************************************************
     ' Purpose      : [UNSAFE] Updates the controls of the GX3016 host keys
     '                configuration tab.
     ' Inputs       : None

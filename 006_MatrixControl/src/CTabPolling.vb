@@ -259,9 +259,53 @@ Public Class CTabPolling
     Public Sub StopPolling()
         Me.PollingTimer.Stop()
     End Sub
-    ' PLACEHOLDER: the polling tick (issue 6)
+    ''' <summary>
+    ''' Polling tick: runs the current request of the sequence, counts the successive com errors
+    ''' (yellow state) up to NB_MAX_COM_ERROR_RETRIES, closes the link on the next one, and moves
+    ''' to the next request. A sequence rebuilt by the request starts at its first request.
+    ''' </summary>
     Protected Sub OnPollingTimerElapsed(ByVal sender As Object, ByVal e As EventArgs)
+        Me._CurrReqType = Me._tPollingSequence.GetCurrReqType()
+        Me._bIsSeqModif = False
+        Me._bComReqRes = Me.ExecCurrReq()
+
+        If Me._bComReqRes Then
+            If Me._nComErrorCounter > 0 Then Main.UpdCtrlComStateColor(COM_STATE_T.COM_STATE_CONNECTED_NO_RETRY)
+            Me._nComErrorCounter = 0
+        ElseIf Me._nComErrorCounter >= NB_MAX_COM_ERROR_RETRIES Then
+            Me.StopPolling()
+            Main.CloseCom()
+            Exit Sub
+        Else
+            Me._nComErrorCounter += 1
+            Main.UpdCtrlComStateColor(COM_STATE_T.COM_STATE_CONNECTED_RETRY)
+        End If
+
+        If Not Me._bIsSeqModif Then Me._tPollingSequence.SetNextReqType()
     End Sub
+    ''' <summary>
+    ''' Runs CurrReqType through the driver and hands the result to the controls; False when the
+    ''' driver call fails. Here the requests common to the tabs: each tab overrides this for its
+    ''' own ones and updates its host system dependent controls when IsSeqModif is set.
+    ''' </summary>
+    Protected Overridable Function ExecCurrReq() As Boolean
+        Dim nHostSystemType As Byte
+        Dim sMatrixName As String = Nothing
+
+        Select Case Me._CurrReqType
+            Case PollingSequence.COM_REQUEST_TYPE_T.COM_REQUEST_TEST_CONNECT
+                Return CommonMatrixDriverApi.IsConnect()
+            Case PollingSequence.COM_REQUEST_TYPE_T.COM_REQUEST_HOST_SYSTEM
+                If Not XX3XXXMatrixDriverApi.GetHostSystemType(nHostSystemType) Then Return False
+                ' Another host system type rebuilds the sequence and sets Main.CurrHostSystemType
+                Me._tHostSystemType = CType(nHostSystemType, DN3816_HOST_SYSTEM_TYPE_T)
+                Me.SelectPollingSequence(Me._tCurrMatrixType, Me._tHostSystemType, Me._bIsSeqModif)
+            Case PollingSequence.COM_REQUEST_TYPE_T.COM_REQUEST_MATRIX_NAME
+                If Not XX3XXXMatrixDriverApi.GetMatrixName(sMatrixName) Then Return False
+                Main.UpdCtrlsCurrMatrixName(sMatrixName)
+        End Select
+        Return True
+    End Function
 
 #End Region
 

@@ -505,6 +505,40 @@ Partial Public Class CTabPriorities
         End If
     End Sub
 
+    '=================================================================
+    ' Runs the current polling request; priorities changed on the device update the stored
+    ' settings and the grid. False on a com failure.
+    Protected Overrides Function ExecCurrReq() As Boolean
+        Dim bLoop As Byte
+        Dim bLoop2 As Byte
+
+        Select Case CurrReqType
+            Case PollingSequence.COM_REQUEST_TYPE_T.COM_REQUEST_PRIORITIES
+                _bIsPrioValueModified = False
+                For bLoop = 0 To CByte(XX3XXX_NB_MAX_AUDIO_INPUTS - 1)
+                    If Not Main.CurrMatrixParams.m_tConfig.m_tAudioInsEnable(bLoop) Then Continue For
+
+                    If Not GetInPriorities(bLoop, _tabInPrioValue(bLoop, 0), _tabInPrioState(bLoop, 0)) Then Return False
+
+                    For bLoop2 = 0 To CByte(XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1)
+                        If _tabInPrioValue(bLoop, bLoop2) <> Main.CurrMatrixParams.m_tPriorities(bLoop2, bLoop).m_nValue Or _
+                           CBool(_tabInPrioState(bLoop, bLoop2)) <> Main.CurrMatrixParams.m_tPriorities(bLoop2, bLoop).m_bState Then
+                            Main.CurrMatrixParams.m_tPriorities(bLoop2, bLoop).m_nValue = _tabInPrioValue(bLoop, bLoop2)
+                            Main.CurrMatrixParams.m_tPriorities(bLoop2, bLoop).m_bState = CBool(_tabInPrioState(bLoop, bLoop2))
+                            _bIsPrioValueModified = True
+                        End If
+                    Next bLoop2
+                Next bLoop
+
+                ' Update controls
+                If _bIsPrioValueModified Then UpdCtrls()
+            Case Else
+                If Not MyBase.ExecCurrReq() Then Return False
+                If IsSeqModif Then UpdCtrlsHostSystem()
+        End Select
+        Return True
+    End Function
+
     Private Sub UpdCtrlsNamesValues()
         Dim bLoop As Byte
 

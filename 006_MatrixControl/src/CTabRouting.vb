@@ -714,8 +714,8 @@ Partial Public Class CTabRouting
 
         ' Inits the priorities occupations ctrls state
         InitOccupsPriosCtrlsState(p_tMatrixType)
-        ' *** Store the current device matrix type ***
-        CurrMatrixType = p_tMatrixType
+        ' The device matrix type is stored by SelectPollingSequence, which rebuilds the polling
+        ' sequence only for a type other than the stored one
 
     End Sub
 
@@ -1101,6 +1101,34 @@ Partial Public Class CTabRouting
         End If
 
     End Sub
+
+    '++
+    ' Protected Overrides Function ExecCurrReq() As Boolean
+    '--
+    ' Description: Runs the current polling request and updates the diagram with its result.
+    ' Returns False on a com failure.
+
+    Protected Overrides Function ExecCurrReq() As Boolean
+
+        Select Case CurrReqType
+            Case PollingSequence.COM_REQUEST_TYPE_T.COM_REQUEST_OUT_OCCUPS
+                If Not XX3XXXMatrixDriverApi.GetOutOccupants(m_tabOutOccup(0), m_tabOutOccupPrio(0)) Then Return False
+                UpdCtrlsOutsOccups()
+                UpdCtrlsOutsOccupsPriorities()
+            Case PollingSequence.COM_REQUEST_TYPE_T.COM_REQUEST_GPIS_STATES
+                If Not XX3XXXMatrixDriverApi.GetGPIsStatus(m_tCurrGPIStates(0)) Then Return False
+                UpdCtrlsGPIsStates()
+            Case PollingSequence.COM_REQUEST_TYPE_T.COM_REQUEST_GPOS_STATES
+                If Not XX3XXXMatrixDriverApi.GetGPOsStatus(m_tCurrGPOStates(0)) Then Return False
+                UpdCtrlsGPOsStates()
+            Case Else
+                If Not MyBase.ExecCurrReq() Then Return False
+                If IsSeqModif Then UpdCtrlsHostSystem()
+        End Select
+
+        Return True
+
+    End Function
 
 #End Region
 

@@ -942,6 +942,45 @@ Public Class CTabSourcesTypes
         Next
     End Sub
 
+    ''' <summary>
+    ''' Runs the current polling request; source types or detection parameters changed on the
+    ''' device update the configuration and the controls. False on a com failure.
+    ''' </summary>
+    Protected Overrides Function ExecCurrReq() As Boolean
+        Select Case CurrReqType
+            Case PollingSequence.COM_REQUEST_TYPE_T.COM_REQUEST_SOURCE_TYPES
+                If Not GetInSourceTypes(_tabSourceType(0)) Then Return False
+                _bIsSourceTypeModified = False
+                For nInIndex As Byte = 0 To 7
+                    If _tabSourceType(nInIndex) <> Main.CurrMatrixParams.m_tSourcesTypes(nInIndex) Then
+                        Main.CurrMatrixParams.m_tSourcesTypes(nInIndex) = CType(_tabSourceType(nInIndex), SOURCE_TYPE_T)
+                        _bIsSourceTypeModified = True
+                    End If
+                Next
+                ' Update Sources Types values if changed
+                If _bIsSourceTypeModified Then UpdCtrlsSourcesTypes()
+            Case PollingSequence.COM_REQUEST_TYPE_T.COM_REQUEST_MOD_DETECT_PARAMS
+                For nIndex As Byte = 0 To 1
+                    Dim nSourceType As Byte = CByte(Main.CurrMatrixParams.m_tModDetectParams(nIndex).m_tSourceType)
+                    If Not GetModDetectParams(nSourceType, _tabThreshold(nIndex), _tabDetectTime(nIndex), _tabReleaseTime(nIndex)) Then Return False
+                    If _tabThreshold(nIndex) <> Main.CurrMatrixParams.m_tModDetectParams(nIndex).m_nThreshold Or _
+                       _tabDetectTime(nIndex) <> Main.CurrMatrixParams.m_tModDetectParams(nIndex).m_nDetectTime Or _
+                       _tabReleaseTime(nIndex) <> Main.CurrMatrixParams.m_tModDetectParams(nIndex).m_nReleaseTime Then
+                        Main.CurrMatrixParams.m_tModDetectParams(nIndex).m_nThreshold = _tabThreshold(nIndex)
+                        Main.CurrMatrixParams.m_tModDetectParams(nIndex).m_nDetectTime = _tabDetectTime(nIndex)
+                        Main.CurrMatrixParams.m_tModDetectParams(nIndex).m_nReleaseTime = _tabReleaseTime(nIndex)
+                        ' Update Ctrls
+                        UpdModDetectParamsCtrls(nSourceType)
+                    End If
+                Next
+            Case Else
+                If Not MyBase.ExecCurrReq() Then Return False
+                ' Update Ctrls Host System
+                If IsSeqModif Then UpdCtrlsHostSystem()
+        End Select
+        Return True
+    End Function
+
 
 #End Region
 

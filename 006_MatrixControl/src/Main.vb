@@ -797,6 +797,9 @@ Public Class Main
 
         Dim tnMatrixInfoName As TreeNode
 
+        ' Vérifier l'existance du noeud (oublié après un chargement de configuration manqué)
+        If p_tnMatrix Is Nothing Then Exit Sub
+
         ' Vérifier le changement
         If String.Compare(p_tnMatrix.Text, CurrMatrixName) = 0 Then Exit Sub
 
