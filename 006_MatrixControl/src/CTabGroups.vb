@@ -310,4 +310,47 @@ Partial Public Class CTabGroups : Inherits CTabPolling
 
    End Sub
    '
+   '********************************************************************************
+   ' Name:  ExecCurrReq
+   ' Descr: Runs the current polling request; groups changed on the device update the stored
+   '        groups and the controls. False on a com failure.
+   '********************************************************************************
+   '
+   Protected Overrides Function ExecCurrReq() As Boolean
+
+      Dim bModified As Boolean = False
+      Dim nOuts(XX3XXX_NB_MAX_AUDIO_OUTPUTS_INDEX) As Byte
+      Dim sNames(XX3XXX_NB_MAX_GROUPS_INDEX) As String
+
+      Select Case CurrReqType
+         Case PollingSequence.COM_REQUEST_TYPE_T.COM_REQUEST_GROUPS
+            For nGroup As Byte = 0 To XX3XXX_NB_MAX_GROUPS_INDEX
+               If Not XX3XXXMatrixDriverApi.GetGroupOuts(nGroup, nOuts(0)) Then Return False
+               For nOut As Byte = 0 To XX3XXX_NB_MAX_AUDIO_OUTPUTS_INDEX
+                  If Main.CurrMatrixParams.m_tGroups(nGroup).m_bOutTab(nOut) <> Convert.ToBoolean(nOuts(nOut)) Then
+                     Main.CurrMatrixParams.m_tGroups(nGroup).m_bOutTab(nOut) = Convert.ToBoolean(nOuts(nOut))
+                     bModified = True
+                  End If
+               Next
+            Next
+         Case PollingSequence.COM_REQUEST_TYPE_T.COM_REQUEST_GROUP_NAMES
+            If Not XX3XXXMatrixDriverApi.GetGroupNames(sNames(0), sNames(1), sNames(2), sNames(3), sNames(4), sNames(5), sNames(6), sNames(7), _
+                                                       sNames(8), sNames(9), sNames(10), sNames(11), sNames(12), sNames(13), sNames(14), sNames(15)) Then Return False
+            For nGroup As Byte = 0 To XX3XXX_NB_MAX_GROUPS_INDEX
+               If sNames(nGroup) <> Main.CurrMatrixParams.m_tGroups(nGroup).m_sName Then
+                  Main.CurrMatrixParams.m_tGroups(nGroup).m_sName = sNames(nGroup)
+                  bModified = True
+               End If
+            Next
+         Case Else
+            If Not MyBase.ExecCurrReq() Then Return False
+            If IsSeqModif Then UpdCtrlsHostSystem()
+      End Select
+
+      ' update the interface
+      If bModified Then UpdCtrls()
+      Return True
+
+   End Function
+   '
 End Class

@@ -65,6 +65,33 @@ Public Class GroupsTests
     End Sub
 
     <Fact>
+    Public Sub PollingShowsTheGroupsThatTheMatrixHolds()
+        Dim tTab As CTabGroups = Nothing
+        Dim nOuts(15) As Byte, sName As String = "Hall", bModif As Boolean
+        Using tMain As Main = NewMatrix(XX3XXX_NB_AUDIO_OUTS_T.XX3XXX_NB_AUDIO_OUTS_16, tTab)
+            Assert.True(CommonMatrixDriverApi.InitSerialCom(1, MATRIX_TYPE_T.MATRIX_TYPE_DN3XXX))
+            tMain.g_bConnected = True
+            Try
+                tTab.StopPolling()
+                tTab.SelectPollingSequence(MATRIX_TYPE_T.MATRIX_TYPE_DN3XXX, DN3816_HOST_SYSTEM_TYPE_T.DN3816_HOST_SYSTEM_NONE, bModif)
+                ' Another client changes group 5 on the matrix
+                nOuts(9) = 1
+                Assert.True(XX3XXXMatrixDriverApi.SetGroupOuts(4, nOuts(0)) And XX3XXXMatrixDriverApi.SetGroupName(5, sName))
+                For i As Integer = 1 To 4
+                    CallPrivate(tTab, "OnPollingTimerElapsed", Nothing, EventArgs.Empty)
+                Next
+                Assert.True(Chk(tMain, 4, 9).Checked)
+                Assert.False(Chk(tMain, 4, 0).Checked)
+                Assert.Equal("Hall", tMain.CurrMatrixParams.m_tGroups(4).m_sName)
+            Finally
+                tTab.StopPolling()
+                tMain.g_bConnected = False
+                CommonMatrixDriverApi.CloseCom()
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub OutputsBeyondTheMatrixSizeCannotBeTicked()
         ' 8 outputs: outputs 9 to 16 are off, and a tick there is not stored.
         Using tMain As Main = NewMatrix(XX3XXX_NB_AUDIO_OUTS_T.XX3XXX_NB_AUDIO_OUTS_8)
