@@ -714,8 +714,6 @@ Partial Public Class CTabRouting
 
         ' Inits the priorities occupations ctrls state
         InitOccupsPriosCtrlsState(p_tMatrixType)
-        ' The device matrix type is stored by SelectPollingSequence, which rebuilds the polling
-        ' sequence only for a type other than the stored one
 
     End Sub
 
