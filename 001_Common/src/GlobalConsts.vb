@@ -29,7 +29,7 @@ Public Module GlobalConsts
     ''' <summary>
     ''' The default font of the names and captions built in code.
     ''' </summary>
-    Public GLOBAL_DEF_FONT As System.Drawing.Font = New System.Drawing.Font("Verdana", 8.25!)
+    Public GLOBAL_DEF_FONT As System.Drawing.Font = New System.Drawing.Font("Verdana", 8.25!, System.Drawing.FontStyle.Bold)
     ''' <summary>
     ''' The colour of the name labels.
     ''' </summary>

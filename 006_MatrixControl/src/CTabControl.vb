@@ -296,7 +296,7 @@ Main.CurrMatrixParams.m_tAudioOutputs(nNdx))
                               tCurrWindowSettingsEntity, nInOutIndex)
 
         'Start polling timer
-        StartPolling()
+        If Main.g_bConnected Then StartPolling()
     End Sub
 
     '''''''''''''''''''''''''''''''''''''''''''''''''''

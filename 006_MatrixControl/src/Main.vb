@@ -455,6 +455,7 @@ Public Class Main
 
                         ' Modifier le nom                                              
                         tvModules.Nodes.Item(nIndex).Text = p_tIPRSConvParams.m_sAlias & " (" & p_tIPRSConvParams.m_sIPAddr & ":" & p_tIPRSConvParams.m_nPort.ToString + ")"
+                        tvModules.Nodes.Item(nIndex).ContextMenuStrip.Tag = p_tIPRSConvParams
 
                         ' The registry copy is rebuilt from the node texts, so it is saved after
                         ' the text changes.
@@ -746,6 +747,7 @@ Public Class Main
 
                             ' Modifier le nom                                              
                             tvModules.Nodes.Item(nIndex).Text = p_tIPRSConvParams.m_sAlias & " (" & p_tIPRSConvParams.m_sIPAddr & ":" & p_tIPRSConvParams.m_nPort.ToString + ")"
+                            tvModules.Nodes.Item(nIndex).ContextMenuStrip.Tag = p_tIPRSConvParams
 
                         End If
 
@@ -1643,6 +1645,8 @@ Public Class Main
             ' Afficher l'onglet de contrôle
             Me.tabModule.SelectedTab = Me.tabControl
             Me._tCTabControl.TabEnter()
+            ' The groups' display names, which the other tabs list, as the strips give theirs
+            Me.g_tCTabGroups.UpdCtrls()
 
             ' Afficher les informations complémentaires de la matrice
             AddMatrixInfo(_tCurrXX3XXXParams.m_tInfos, g_bConnected)
@@ -2237,6 +2241,7 @@ Public Class Main
 
                 ' Modifier le nom du noeud                                              
                 tnRenameIPRSConv.Text = tNameCapture.GetIPRSConvParams().m_sAlias & " (" & tnRenameIPRSConv.Name & ")"
+                tnRenameIPRSConv.ContextMenuStrip.Tag = tNameCapture.GetIPRSConvParams()
 
                 ' Sauvegarder les paramétres de communication
                 UpdRegistryIPRSComParams()
@@ -2914,6 +2919,7 @@ ERR_HtmlExportCurrConfig:
         ClearMatrixInfo()
 
         ' Mise à jour des onglets                            
+        If tabModule.SelectedTab IsNot Nothing Then tabModule.SelectedTab.Hide()
         tabModule.SelectedIndex = -1
 
         ' Mise à jour du bouton connexion
@@ -3626,7 +3632,7 @@ ERR_HtmlExportCurrConfig:
                             ' Only the second tab-separated field is read, and the first field is
                             ' ignored. A value that does not convert aborts the file through the
                             ' outer Catch.
-                            dCoeff = System.Convert.ToDecimal(sLineParams(1).Trim.Replace(".", ","))
+                            dCoeff = System.Convert.ToDecimal(sLineParams(1).Trim.Replace(".", Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator))
                         Catch ex As Exception
                             ' ERREUR FATALE: format de coefficient invalide
                             Throw (New System.Exception("Format de coefficient invalide"))

@@ -396,7 +396,7 @@ Public Class PEQSettings
         Try
             ' The rewritten text stays in the box, and after a pass the caller parses that same
             ' text again with Convert.ToSingle.
-            m_txtQ(p_nBandIndex).Text = m_txtQ(p_nBandIndex).Text.Replace(".", ",")
+            m_txtQ(p_nBandIndex).Text = m_txtQ(p_nBandIndex).Text.Replace(".", Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator)
             nNewValue = Single.Parse(m_txtQ(p_nBandIndex).Text)
 
             If (nNewValue < p_nMinValue) Or (nNewValue > p_nMaxValue) Then

@@ -95,8 +95,6 @@ Public Class PollingSequence
 
                         If (p_tEntityType <> Main.WINDOWS_SETTINGS_ENTITY_TYPE_T.WINDOWS_SETTINGS_ENTITY_NONE) Then
 
-                            ' Only these four entity types add requests. Any other value that
-                            ' is not NONE leaves the list empty.
                             Select Case (p_tEntityType)
 
                                 Case Main.WINDOWS_SETTINGS_ENTITY_TYPE_T.WINDOWS_SETTINGS_ENTITY_IN_NOISE_GATE
@@ -113,6 +111,9 @@ Public Class PollingSequence
 
                                 Case Main.WINDOWS_SETTINGS_ENTITY_TYPE_T.WINDOWS_SETTINGS_ENTITY_OUT_DELAY
                                     Me._lstReq.Add(COM_REQUEST_TYPE_T.COM_REQUEST_DELAY)
+                                    Me._lstReq.Add(COM_REQUEST_TYPE_T.COM_REQUEST_HOST_SYSTEM)
+
+                                Case Main.WINDOWS_SETTINGS_ENTITY_TYPE_T.WINDOWS_SETTINGS_ENTITY_OUT_CRYSTAL
                                     Me._lstReq.Add(COM_REQUEST_TYPE_T.COM_REQUEST_HOST_SYSTEM)
 
                             End Select
@@ -310,10 +311,6 @@ Public Class PollingSequence
 
     End Sub
 
-    ''' <summary>
-    ''' The list must hold at least one entry. Otherwise index 0 is out of range and List
-    ''' indexing throws ArgumentOutOfRangeException.
-    ''' </summary>
     Public Function GetCurrReqType() As COM_REQUEST_TYPE_T
 
         Return _lstReq(_nNextReqIndex)

@@ -110,13 +110,17 @@ static i16 InLevel(int i)
     return m.nInVol[i];
 }
 
-/* The heard input with the best (lowest) enabled priority on output o: 1-based, 0 for none */
+/* Patch source types (remote-control music, remote-control speech, GX3016) */
+static int Patch(int i) { return m.nSrcType[i] == 3 || m.nSrcType[i] == 5 || m.nSrcType[i] == 6; }
+
+/* The heard input with the best (lowest) enabled priority on output o: 1-based, 0 for none. A patch-type
+ * input whose priority is switched off keeps its place: it stays the occupant, and the output is silent */
 static int Occupant(int o)
 {
     int i, nBest = 0;
     if (o >= m.nOuts) return 0;
     for (i = 0; i < NI; i++)
-        if (m.nPrioOn[o][i] && m.nPrio[o][i] && InLevel(i) > SILENCE && (!nBest || m.nPrio[o][i] < m.nPrio[o][nBest - 1]))
+        if ((m.nPrioOn[o][i] || Patch(i)) && m.nPrio[o][i] && InLevel(i) > SILENCE && (!nBest || m.nPrio[o][i] < m.nPrio[o][nBest - 1]))
             nBest = i + 1;
     return nBest;
 }
@@ -234,7 +238,8 @@ BOOL GetOutOccupants(u8 *p, u8 *pPrio)
     for (o = 0; o < NO; o++) { i = Occupant(o); p[o] = i; pPrio[o] = i ? m.nPrio[o][i - 1] : 0; }
     return 1;
 }
-/* In: the heard input's volume. Out: its occupant's level plus the output volume, or the test signal */
+/* In: the heard input's volume. Out: its occupant's level plus the output volume (silence while the occupant's
+ * priority is off), or the test signal */
 BOOL GetInOutEfficientLevels(i16 *pIn, i16 *pOut)
 {
     int i, o, n;
@@ -242,7 +247,7 @@ BOOL GetInOutEfficientLevels(i16 *pIn, i16 *pOut)
     for (i = 0; i < NI; i++) pIn[i] = InLevel(i);
     for (o = 0; o < NO; o++) {
         i = Occupant(o);
-        n = m.nTestSig[o] && o < m.nOuts ? m.nOutVol[o] : i ? InLevel(i - 1) + m.nOutVol[o] : SILENCE;
+        n = m.nTestSig[o] && o < m.nOuts ? m.nOutVol[o] : i && m.nPrioOn[o][i - 1] ? InLevel(i - 1) + m.nOutVol[o] : SILENCE;
         pOut[o] = m.nOutMute[o] || n < SILENCE ? SILENCE : n > 10 ? 10 : n;
     }
     return 1;

@@ -75,4 +75,73 @@ Public Class MainTests
         Assert.EndsWith("\" & sLanguageId & " Help Cc3816.chm", IO.File.ReadAllText(sAsked).Trim())
     End Sub
 
+    <Fact>
+    Public Sub AnEtxFileWithDecimalPointsIsReadOnAnEnglishSystem()
+        Dim tCulture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Dim sPath As String = IO.Path.GetTempFileName()
+        IO.File.WriteAllText(sPath, "* process_code" & vbTab & "3" & vbLf & "* process_type" & vbTab & "Hall A" & vbLf & "* samplerate[hz]" & vbTab & "48000" & vbLf &
+                             "* nb_outs" & vbTab & "1" & vbLf & "* nb_blocks" & vbTab & "1" & vbLf & "* lg_block" & vbTab & "2" & vbLf &
+                             "0" & vbTab & "0.5" & vbLf & "1" & vbTab & "-0.25" & vbLf & "* eof" & vbLf)
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
+        Try
+            Dim tTreatments As Collection = CType(GetType(Main).GetMethod("ExtractAcousticTreatmentsParamsFromEtxFile", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).Invoke(Nothing, {sPath}), Collection)
+            Assert.Equal(1, tTreatments.Count)
+            Dim tTreatment As XX3XXXDefs.ACOUSTIC_TREATMENT_PARAMS_T = CType(tTreatments(1), XX3XXXDefs.ACOUSTIC_TREATMENT_PARAMS_T)
+            Assert.Equal({&H3FFFFFFFUI, &HE0000000UI}, tTreatment.m_tCoeffs.Cast(Of UInteger)().ToArray())
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = tCulture
+            IO.File.Delete(sPath)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ARenamedConverterIsRenamedAgainUnderItsNewName()
+        Dim tParams As New GlobalDefs.IP_RS_CONVERTER_PARAMS_T With {.m_sAlias = "Hall A", .m_sIPAddr = "127.0.0.1", .m_nPort = 4001}
+        Dim sShown As String = ""
+        Using tMain As Main = ShowMain(), tTimer As New Timer With {.Interval = 300}
+            CallPrivate(tMain, "AddNewIPRSConvTreeNode", tParams, False, False)
+            Dim tNode As TreeNode = CType(GetPrivate(tMain, "tvModules"), TreeView).Nodes(0)
+            ' The rename dialog is modal: the timer types the new alias and confirms it
+            AddHandler tTimer.Tick, Sub()
+                                        For Each tForm As Form In Application.OpenForms.OfType(Of JalsaVik.IPRSConvParamsCapture)().ToList()
+                                            Dim tAlias As Control = tForm.Controls.Find("txtAlias", True)(0)
+                                            sShown = tAlias.Text
+                                            tAlias.Text = "Lobby"
+                                            CType(tForm.Controls.Find("btnOk", True)(0), Button).PerformClick()
+                                        Next
+                                    End Sub
+            tTimer.Start()
+            CallPrivate(tMain, "IPRSConvCtxtMnuStrip_Click", tNode.ContextMenuStrip.Items("rename"), EventArgs.Empty)
+            Assert.Equal("Lobby (127.0.0.1:4001)", tNode.Text)
+            ' Its menu names it Lobby now: the next rename opens with Lobby
+            CallPrivate(tMain, "IPRSConvCtxtMnuStrip_Click", tNode.ContextMenuStrip.Items("rename"), EventArgs.Empty)
+            Assert.Equal("Lobby", sShown)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ThePageShownAtADisconnectIsHiddenAfterTheReconnect()
+        Using tMain As Main = ShowMain()
+            Dim tTabs As TabControl = CType(GetPrivate(tMain, "tabModule"), TabControl)
+            Dim tRouting As TabPage = CType(GetPrivate(tMain, "tabRouting"), TabPage), tGroups As TabPage = CType(GetPrivate(tMain, "tabGroups"), TabPage)
+            CallPrivate(tMain, "mnuConnect_Click", Nothing, EventArgs.Empty)
+            tTabs.SelectedTab = tRouting
+            CallPrivate(tMain, "mnuConnect_Click", Nothing, EventArgs.Empty)
+            CallPrivate(tMain, "mnuConnect_Click", Nothing, EventArgs.Empty)
+            tTabs.SelectedTab = tGroups
+            Assert.False(tRouting.Visible)
+            Assert.True(tGroups.Visible)
+            CallPrivate(tMain, "mnuConnect_Click", Nothing, EventArgs.Empty)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ANewMatrixNamesItsGroupsBeforeTheGroupsPageIsOpened()
+        Using tMain As Main = ShowMain()
+            NewOfflineMatrix(tMain, "8x16")
+            Assert.Equal("Groupe 1", tMain.CurrMatrixParams.m_tGroups(0).m_sNameDisplay)
+            Assert.Equal("Groupe 16", tMain.CurrMatrixParams.m_tGroups(15).m_sNameDisplay)
+        End Using
+    End Sub
+
 End Class
