@@ -1645,7 +1645,7 @@ Public Class Main
             ' Afficher l'onglet de contrôle
             Me.tabModule.SelectedTab = Me.tabControl
             Me._tCTabControl.TabEnter()
-            ' The groups' display names, which the other tabs list, as the strips give theirs
+            ' The Groups page gives the groups the display names that the other tabs list
             Me.g_tCTabGroups.UpdCtrls()
 
             ' Afficher les informations complémentaires de la matrice

@@ -39,11 +39,11 @@ Public Class ControlTabTests
     <Fact>
     Public Sub TheCrystalButtonLiesBelowTestInsideTheStrip()
         Using tMain As MatrixControl.Main = ShowMain()
-            For Each tStrip As AudioOutputCrystal In tMain.Controls.Find("btnCrystal", True).Select(Function(c) c.Parent.Parent)
-                Dim tCrystal As Control = tStrip.Controls.Find("btnCrystal", True)(0)
-                Dim tTest As Control = tStrip.Controls.Find("btnTestSignal", True)(0)
-                Assert.True(tCrystal.Top >= tTest.Bottom, "Crystal under TEST")
-                Assert.True(tCrystal.Bottom <= tCrystal.Parent.ClientSize.Height And tCrystal.Parent.Bottom <= tStrip.Height, "Crystal outside its strip")
+            ' Each output strip: its group box holds TEST and Crystal
+            For Each tCrystal As Control In tMain.Controls.Find("btnCrystal", True)
+                Dim tGroup As Control = tCrystal.Parent
+                Assert.True(tCrystal.Top >= tGroup.Controls("btnTestSignal").Bottom, "Crystal under TEST")
+                Assert.True(tCrystal.Bottom <= tGroup.ClientSize.Height And tGroup.Bottom <= tGroup.Parent.Height, "Crystal outside its strip")
             Next
         End Using
     End Sub
