@@ -63,6 +63,7 @@ Public Class Password
             If TypeOf (objValue) Is String Then
                 sPass = CStr(objValue)
             End If
+            regSubKey.Close()
         End If
 
         Return sPass
@@ -84,6 +85,7 @@ Public Class Password
 
         If regSubKey IsNot Nothing Then
             regSubKey.SetValue(RegKeyPassword, EncryptStr(value))
+            regSubKey.Close()
             bRes = True
         End If
 
@@ -178,12 +180,15 @@ Public Class Password
         End If
 
         If tRes = CHANGE_PASS_RESULT.CHANGE_PASS_RESULT_NO_OK Then
+            Dim bStored As Boolean = False
             If String.Compare(NewPassword1, "") = 0 Then
-                SetCurrentPassToReg(NoPasswordStr)
+                bStored = SetCurrentPassToReg(NoPasswordStr)
             Else
-                SetCurrentPassToReg(NewPassword1)
+                bStored = SetCurrentPassToReg(NewPassword1)
             End If
-            tRes = CHANGE_PASS_RESULT.CHANGE_PASS_RESULT_OK
+            If bStored Then
+                tRes = CHANGE_PASS_RESULT.CHANGE_PASS_RESULT_OK
+            End If
         End If
 
         Return tRes
