@@ -31,8 +31,11 @@ Public Class XmlTransf
 
         ' Ecriture du document résultant de la transformation
         Dim writer As XmlWriter = XmlWriter.Create(p_sOutputPath, xmlSettings)
-        xslt.Transform(p_tXmlDoc, writer)
-        writer.Close()
+        Try
+            xslt.Transform(p_tXmlDoc, writer)
+        Finally
+            writer.Close()
+        End Try
 
     End Sub
 
