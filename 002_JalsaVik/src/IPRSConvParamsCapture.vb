@@ -184,9 +184,9 @@ Public Class IPRSConvParamsCapture
 
         ' extraction de l'ALIAS
         nFound = sIPRSConvParams.IndexOf("(", 0)
-        ' Fails with -1 when there is no "(", and also when "(" sits at index 0 or 1. At least
-        ' two characters must come before it.
-        If (nFound <= 1) Then
+        ' Fails with -1 when there is no "(", and also when "(" sits at index 0. At least
+        ' one character must come before it.
+        If (nFound < 1) Then
             p_tIPRSConvParams.Initialize()
             Return False
         End If

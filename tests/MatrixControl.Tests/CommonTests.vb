@@ -32,6 +32,8 @@ Public Class CommonTests
         Assert.Equal("Conv1", p.m_sAlias)
         Assert.Equal("127.0.0.1", p.m_sIPAddr)
         Assert.Equal(4001US, p.m_nPort)
+        Assert.True(JalsaVik.IPRSConvParamsCapture.ExtractIPComParamsFromTxt("C(127.0.0.1:4001)", p))
+        Assert.Equal("C", p.m_sAlias)
         Assert.False(JalsaVik.IPRSConvParamsCapture.ExtractIPComParamsFromTxt("Conv1 127.0.0.1:4001", p))
         Assert.False(JalsaVik.IPRSConvParamsCapture.ExtractIPComParamsFromTxt("Conv1(127.0.0.1:1:2)", p))
         Assert.False(JalsaVik.IPRSConvParamsCapture.ExtractIPComParamsFromTxt("Conv1(127.0.0.1:70000)", p))
