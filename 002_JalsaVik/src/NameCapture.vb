@@ -71,6 +71,7 @@ Public Class NameCapture
             fltStringWidth = Fix(sizeF1.Width) + 1 'add a single pixel bc SizeF returns decimal instead of int
         Loop
 
+        graphics1.Dispose()
         Return sName
     End Function
 
