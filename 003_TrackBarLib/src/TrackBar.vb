@@ -359,7 +359,7 @@ Public Class TrackBar
         End Set
     End Property
 
-    <DefaultValue(GetType(BorderStyle), "None"), _
+    <DefaultValue(GetType(BorderStyle), "Adjust"), _
      DesignerSerializationVisibilityAttribute(System.ComponentModel.DesignerSerializationVisibility.Visible), _
      Category("Appearance"), _
      Description("Obtient ou définit le style de la bordure.")> _
@@ -396,7 +396,7 @@ Public Class TrackBar
             Return Me.m_tTrackLineColor
         End Get
         Set(ByVal Value As Color)
-            If (Not Me.Value.Equals(Me.m_tTrackLineColor)) Then
+            If (Not Value.Equals(Me.m_tTrackLineColor)) Then
                 Me.m_tTrackLineColor = Value
                 Me.Invalidate()
             End If
@@ -681,6 +681,8 @@ Public Class TrackBar
                                p_tDrawRect.Left + (p_tDrawRect.Width / 2), _
                                p_tDrawRect.Top, _
                                tStringFormat)
+        tTextBrush.Dispose()
+        tStringFormat.Dispose()
     End Sub
 
     Private Sub DrawBorder(ByVal p_tGraphics As Graphics)
@@ -839,7 +841,6 @@ Public Class TrackBar
 
             If nLastValue <> Me.m_nValue Then
                 Me.OnScroll()
-                Me.OnValueChanged(Me.m_nValue)
             End If
         End Try
     End Sub

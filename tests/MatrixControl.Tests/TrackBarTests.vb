@@ -14,8 +14,11 @@ Public Class TrackBarTests
         ' Height 206, indent 3, tracker 20 x 10: the default scale's 7 slices are 180 / 7 px from
         ' Y = 193 up, so the tracker of -20 is centred on Y = 141.6, and right of the labels.
         Dim tBar As New MouseTrackBar With {.Height = 206, .Value = -20}
-        Dim nLastValue As Decimal = 0
-        AddHandler tBar.ValueChanged, Sub(s, v) nLastValue = v
+        Dim nLastValue As Decimal = 0, nChanges As Integer = 0
+        AddHandler tBar.ValueChanged, Sub(s, v)
+                                          nLastValue = v
+                                          nChanges += 1
+                                      End Sub
         tBar.DrawToBitmap(New Bitmap(tBar.Width, tBar.Height), tBar.ClientRectangle)
         ' A press below the tracker starts no drag.
         tBar.Drag(tBar.Width - 15, 160, 115)
@@ -24,6 +27,7 @@ Public Class TrackBarTests
         tBar.Drag(tBar.Width - 15, 142, 115)
         Assert.Equal(-10, tBar.Value)
         Assert.Equal(-10D, nLastValue)
+        Assert.Equal(1, nChanges)
     End Sub
 
 End Class
