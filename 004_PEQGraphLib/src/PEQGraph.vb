@@ -306,7 +306,9 @@ Public Class PEQGraph
             m_nMinGain = m_nDefaultMinGain
         End If
 
-        Font = New Font("Verdana", 8, FontStyle.Regular, GraphicsUnit.Point, CType(0, Byte))
+        Dim paintFont As Font = New Font("Verdana", 8, FontStyle.Regular, GraphicsUnit.Point, CType(0, Byte))
+        Font = paintFont
+        If Not Object.ReferenceEquals(Font, paintFont) Then paintFont.Dispose()
 
 
         ' calcul de la police bold
@@ -482,6 +484,9 @@ Public Class PEQGraph
 
         Call DrawCurves(e.Graphics, gridRectangle)
 
+        backPen.Dispose()
+        boldFont.Dispose()
+
     End Sub
 
     '##############################################################################
@@ -509,6 +514,8 @@ Public Class PEQGraph
                                               p_tGraphics.MeasureString(sFreqUnitLegend, p_tFont).Width, _
                                               p_tGraphics.MeasureString(sFreqUnitLegend, p_tFont).Height) _
                                , stringFormat)
+        foreBrush.Dispose()
+        stringFormat.Dispose()
     End Sub
     '##############################################################################
 
@@ -559,6 +566,8 @@ Public Class PEQGraph
             End If
         Next
 
+        foreBrush.Dispose()
+        stringFormat.Dispose()
 
     End Sub
     '##############################################################################
@@ -588,6 +597,8 @@ Public Class PEQGraph
                                               p_tGraphics.MeasureString(sFreqUnitLegend, p_tFont).Width, _
                                               p_tGraphics.MeasureString(sFreqUnitLegend, p_tFont).Height) _
                                , stringFormat)
+        foreBrush.Dispose()
+        stringFormat.Dispose()
 
     End Sub
     '##############################################################################
@@ -633,6 +644,9 @@ Public Class PEQGraph
                                        , stringFormat)
             End If
         Next
+
+        foreBrush.Dispose()
+        stringFormat.Dispose()
 
     End Sub
     '##############################################################################
@@ -768,6 +782,7 @@ Public Class PEQGraph
         curvePen.Width = 2
         curvePen.Color = m_tFrequencyCurveColors(m_nNbCurves)
         p_tGraphics.DrawCurve(curvePen, tPoints)
+        curvePen.Dispose()
 
     End Sub
     '##############################################################################
