@@ -194,8 +194,11 @@ Imports System
                '
                m_nScaleMinValue = m_nScaleValues(0)
 
-               ' A value, peak or threshold set before this is not clamped again to the new
-               ' range.
+               ' A value, peak or threshold set before this is clamped again to the new range.
+               m_nValue = ClampToScale(m_nValue)
+               m_nPrecedenteValue = ClampToScale(m_nPrecedenteValue)
+               m_nMusicModDetectThreshold = ClampToScale(m_nMusicModDetectThreshold)
+               m_nSpeechModDetectThreshold = ClampToScale(m_nSpeechModDetectThreshold)
                Me.Invalidate()
            End Set
        End Property
@@ -281,7 +284,7 @@ Imports System
                ' rise, the peak falls to the current value, even a lower one.
                If refreshCompteur < nbRefresh Then
                    If m_nPrecedenteValue < Value Then
-                       ' The raw value is kept as the peak, before any clamping to the scale.
+                       ' The raw value is kept as the peak, then clamped to the scale below.
                        m_nPrecedenteValue = Value
                        refreshCompteur = 0
                    Else
@@ -298,6 +301,7 @@ Imports System
                    m_nPrecedenteValue = m_nScaleMinValue
                    refreshCompteur = 0
                End If
+               m_nPrecedenteValue = ClampToScale(m_nPrecedenteValue)
 
                ' An unchanged value does not repaint, even when the peak was just moved above.
                ' That change shows on the next repaint.
@@ -599,6 +603,12 @@ Imports System
            '
            Return nResult + nResultOffset
 
+       End Function
+
+       Private Function ClampToScale(ByVal p_nValue As Short) As Short
+           If p_nValue < m_nScaleMinValue Then Return m_nScaleMinValue
+           If p_nValue > m_nScaleMaxValue Then Return m_nScaleMaxValue
+           Return p_nValue
        End Function
 
    End Class
