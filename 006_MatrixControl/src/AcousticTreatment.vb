@@ -799,7 +799,12 @@ Public Class AcousticTreatment
         Dim tAcousticTreatment As ACOUSTIC_TREATMENT_PARAMS_T = CType(btnTmp.Tag, ACOUSTIC_TREATMENT_PARAMS_T)
         ' SelectedIndex is zero based, so the item "Out 1" is sent as 0. The row is found from the
         ' button Name, so Name must stay the row index written when the buttons are created.
-        Dim nFirstOutNum As Byte = CType(m_cmbFirstOutsNums(Convert.ToByte(btnTmp.Name)).SelectedIndex, Byte)
+        Dim nSelIndex As Integer = m_cmbFirstOutsNums(Convert.ToByte(btnTmp.Name)).SelectedIndex
+        ' No first output selected: nothing to send
+        If nSelIndex < 0 Then
+            Exit Sub
+        End If
+        Dim nFirstOutNum As Byte = CType(nSelIndex, Byte)
         ' The buffer always holds 512 values. Entries past the treatment's coefficient count stay
         ' zero when it is passed to the driver.
         Dim anCoeffs(511) As UInt32
@@ -832,6 +837,20 @@ Public Class AcousticTreatment
 
         ' Informations are unlock
         Main.g_bActionInProgr = False
+
+    End Sub
+
+    ''' -----------------------------------------------------------------------------------------------------------
+    ''' <summary>
+    ''' Form disposed: releases the measuring graphics.
+    ''' </summary>
+    ''' -----------------------------------------------------------------------------------------------------------
+    Private Sub AcousticTreatment_GraphicsDisposed(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Disposed
+
+        If m_tGraphics IsNot Nothing Then
+            m_tGraphics.Dispose()
+            m_tGraphics = Nothing
+        End If
 
     End Sub
 

@@ -95,6 +95,21 @@ Public Class MainTests
     End Sub
 
     <Fact>
+    Public Sub ATreatmentForMoreThanSixteenOutputsHasNoFirstOutputToSend()
+        Dim tTreatments As New Collection
+        For Each nNbOuts As Byte In {4, 24}
+            Dim tTreatment As New XX3XXXDefs.ACOUSTIC_TREATMENT_PARAMS_T
+            tTreatment.Initialize()
+            tTreatment.m_nNbOuts = nNbOuts
+            tTreatments.Add(tTreatment)
+        Next
+        Using tDlg As New AcousticTreatment(GlobalDefs.LANGUAGE_T.LANGUAGE_EN, "hall.etx", tTreatments)
+            Dim tSend As Button = CType(GetPrivate(tDlg, "m_btnMatrixesSend"), Button())(1)
+            Assert.Null(Record.Exception(Sub() CallPrivate(tDlg, "m_btnMatrixSend_Click", tSend, EventArgs.Empty)))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ARenamedConverterIsRenamedAgainUnderItsNewName()
         Dim tParams As New GlobalDefs.IP_RS_CONVERTER_PARAMS_T With {.m_sAlias = "Hall A", .m_sIPAddr = "127.0.0.1", .m_nPort = 4001}
         Dim sShown As String = ""
