@@ -41,6 +41,7 @@ Public Class AudioInput
         m_nPrevModDetectThresholds(1) = m_nCurrModDetectThresholds(1)
 
         m_tAudioInput.Initialize(p_nInIndex)
+        m_tAudioInput.m_sName = p_sName
         m_tLanguage = p_tLanguage
         m_tTranslations = AudioInputTranslations.GetInstance(m_tLanguage)
         m_ttName = p_ttName
@@ -164,6 +165,8 @@ Public Class AudioInput
         If (p_bConnected) Then
             Exit Sub
         End If
+
+        m_bConnected = False
 
         If ((m_tBassTrebleSettings IsNot Nothing) AndAlso m_tBassTrebleSettings.Visible) Then
             m_tBassTrebleSettings.Close()
@@ -517,6 +520,8 @@ Public Class AudioInput
         If (dlg.GetName(sName)) Then
             SetMatrixInName(sName)
         End If
+
+        dlg.Dispose()
     End Sub
 
     Private Sub lblName_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblName.MouseEnter
