@@ -46,6 +46,8 @@ Public Class AudioOutput
 
         ' Ajoutez une initialisation quelconque après l'appel InitializeComponent().
         m_tAudioOutput.Initialize(p_nOutIndex)
+        m_tAudioOutput.m_sName = p_sName
+        m_tAudioOutput.m_sNameDisplayTxt = GetNameDisplayTxt(p_sName, Me.lblName)
         m_tLanguage = p_tLanguage
 
         m_tTranslations = AudioOutputTranslations.GetInstance(m_tLanguage)
@@ -53,6 +55,7 @@ Public Class AudioOutput
         m_ttName = p_ttName
 
         InitCtrls()
+        UpdCtrlName()
 
     End Sub
 #End Region
