@@ -94,6 +94,7 @@ Public Class BassTrebleSettings
         Dim nButtonWidth As Integer = Fix(tTextSize.Width) + nButtonsHorizMargin
         Dim nButtonHeight As Integer = Fix(tTextSize.Height) + nButtonsVertMargin
         tTextSize = m_tGraphics.MeasureString(btnClose.Text, btnClose.Font)
+        m_tGraphics.Dispose()
         nButtonWidth = Math.Max(nButtonWidth, Fix(tTextSize.Width) + nButtonsHorizMargin)
         nButtonHeight = Math.Max(nButtonHeight, Fix(tTextSize.Height) + nButtonsVertMargin)
         Dim nButtonsSpacer As Integer = 5
