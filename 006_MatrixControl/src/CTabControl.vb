@@ -215,13 +215,13 @@ Main.CurrMatrixParams.m_tAudioOutputs(nNdx))
 
         For nNdx = 0 To CType(XX3XXX_NB_MAX_AUDIO_INPUTS - 1, Byte)
             If Main.CurrMatrixParams.m_tConfig.m_tAudioInsEnable(nNdx) <> False Then
-                m_tAudioInputs(nNdx).SetComState(False)
+                m_tAudioInputs(nNdx).SetComState(p_bConnected)
             End If
         Next
 
         For nNdx = 0 To CType(XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1, Byte)
             If Main.CurrMatrixParams.m_tConfig.m_tAudioOutsEnable(nNdx) <> False Then
-                m_tAudioOutputs(nNdx).SetComState(False)
+                m_tAudioOutputs(nNdx).SetComState(p_bConnected)
             End If
         Next
     End Sub
