@@ -773,6 +773,19 @@ Partial Public Class CTabGPOs
                      m_tInChk(byTemp, byTemp4).Enabled = False
                   End If
                Next byTemp4
+            Else
+               If Not m_tOutCmb(byTemp).Enabled Then
+                  m_tOutCmb(byTemp).Enabled = True
+               End If
+
+               For byTemp4 = 0 To XX3XXX_NB_MAX_AUDIO_INPUTS - 1
+                  If Not Main.CurrMatrixParams.m_tConfig.m_tAudioInsEnable(byTemp4) Then
+                     Continue For
+                  End If
+                  If Not m_tInChk(byTemp, byTemp4).Enabled Then
+                     m_tInChk(byTemp, byTemp4).Enabled = True
+                  End If
+               Next byTemp4
             End If
          End If
 
