@@ -670,6 +670,7 @@ Partial Public Class CTabGX3016Keys
 
             For nKeyIndex As Byte = 0 To 15 Step 1
                 bKeyChanged = False
+                nOutNum = 0
                 nFuncCode = Me.m_tFuncCmb(nKeyIndex).SelectedIndex
                 ' Functions 0 and 3 take no target and always send output 0.
                 If nFuncCode = 0 Or nFuncCode = 3 Then
