@@ -411,7 +411,7 @@ Partial Public Class CTabPriorities
         Next bLoop
 
         'Out_j_NameLbl placement
-        nOutLblYPos = 5 + nInsLblSpacing + nInNbLblSpacing + nInNameLblSpacing + 5 + nOutNbLblOffset
+        nOutLblYPos = 5 + nInsLblSpacing + nInNbLblSpacing + nInNameLblSpacing + 5 + nOutNameLblOffset
         For bLoop = 0 To CByte(XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1)
             With m_tOutNameLbl(bLoop)
                 .Size = New Size(nOutNameLblWidth, nOutNameLblHeight)
