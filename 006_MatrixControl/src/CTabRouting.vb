@@ -601,7 +601,7 @@ Partial Public Class CTabRouting
         Next
 
         ' OUT names labels
-        nLblTop = 5 + nInsCapRowHeight + nInsRowHeight + nInNamesRowHeight + 5 + nOutLblTopOffset
+        nLblTop = 5 + nInsCapRowHeight + nInsRowHeight + nInNamesRowHeight + 5 + nOutNameLblTopOffset
         For nCpt As Byte = 0 To (XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1)
             m_tOutNameLbl(nCpt).Size = New Drawing.Size(nOutNameLblWidth, nOutNameLblHeight)
             m_tOutNameLbl(nCpt).Location = New Drawing.Point(5 + nOutsCapColWidth + nOutsColWidth + 5, nLblTop)
@@ -662,7 +662,7 @@ Partial Public Class CTabRouting
         nLblTop = 5 + nInsCapRowHeight + nInsRowHeight + nInNamesRowHeight + 5 + nOccupPrioTopOffset
         For nCpt As Byte = 0 To (XX3XXX_NB_MAX_AUDIO_OUTPUTS - 1)
             m_tOccupPrioLbl(nCpt).Size = New Drawing.Size(nOccupPrioWidth, nOccupPrioHeight)
-            m_tOccupPrioLbl(nCpt).Location = New Drawing.Point(nLblLeft + nOccupPrioLeftOffset, nLblTop + nOccupPrioTopOffset)
+            m_tOccupPrioLbl(nCpt).Location = New Drawing.Point(nLblLeft + nOccupPrioLeftOffset, nLblTop)
             Main.tabRouting.Controls.Add(m_tOccupPrioLbl(nCpt))
             nLblTop += nSoloRowHeight
         Next
