@@ -91,10 +91,11 @@ Public Class CTabSourcesTypes
         UpdCtrls()                      ' Update Ctrls Values
         UpdNamesCtrlsValues()           ' Update Ctrls Names Values
         UpdCtrlsHostSystem()            ' Update Ctrls Host System
-        m_ttGlobal.RemoveAll()
         For nCnt As Byte = 0 To 7
             If Main.CurrMatrixParams.m_tConfig.m_tAudioInsEnable(nCnt) Then
                 m_ttGlobal.SetToolTip(m_tInLbl(nCnt), Translations.m_sIn_i_Txt.Replace("%sInIndex%", (nCnt + 1).ToString()) & " (" & Main.CurrMatrixParams.m_tAudioInputs(nCnt).m_sName & ")")
+            Else
+                m_ttGlobal.SetToolTip(m_tInLbl(nCnt), Nothing)
             End If
         Next
         If Main.g_bConnected Then
