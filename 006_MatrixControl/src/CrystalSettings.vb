@@ -124,6 +124,8 @@ Public Class CrystalSettings
         btnApply.Location = New Point(btnReset.Location.X + btnReset.Size.Width + nSpaceWidth, btnApply.Location.Y)
         btnClose.Size = New Size(nMaxWidth, nMaxHeight)
         btnClose.Location = New Point(btnApply.Location.X + btnApply.Size.Width + nSpaceWidth, btnClose.Location.Y)
+        m_tGraphics.Dispose()
+        m_tGraphics = Nothing
     End Sub
     '**********************************************************************************
     'Update Ctrl State
