@@ -109,6 +109,8 @@ Public Class DelaySettings
         l_nBtnWidth = Math.Max(l_nBtnWidth, Fix(l_tTextSize.Width) + l_nMargin)
         l_nBtnHeight = Math.Max(l_nBtnHeight, Fix(l_tTextSize.Height) + l_nTextVPos)
 
+        m_tGraphics.Dispose()
+
         Dim l_nBtnsGap As Integer = 5
 
         ' This centres the three equal buttons with 5-pixel gaps; a 300-wide form with 80-wide
