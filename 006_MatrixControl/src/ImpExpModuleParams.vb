@@ -125,7 +125,11 @@ Public Class ImpExpModuleParams
           ' export adds one per output written. The crystal import adds none. The info and ID
           ' reads count only on import. A full export with crystal thus adds 34 increments, an
           ' import 20.
-          Main.InitCtrlProgress(36)
+          If (m_tAction = ACTION_T.ACTION_EXPORT) Then
+            Main.InitCtrlProgress(34)
+          Else
+            Main.InitCtrlProgress(20)
+          End If
           m_tState = STATE_T.STATE_MATRIX_NAME
         '======================================================================================================================
         Case STATE_T.STATE_MATRIX_NAME
@@ -540,13 +544,13 @@ ProcessErrorCounter10:
           m_tState = STATE_T.STATE_CRYSTAL
         '======================================================================================================================
         Case STATE_T.STATE_CRYSTAL
-          ' Builds "major.minor" and parses it with the invariant culture, so the dot is the
-          ' decimal separator whatever the system locale. Firmware 1.58 gives 1.58 and passes.
+          ' Compares the major number first, then the minor number, both as integers. Firmware
+          ' 1.58 passes.
           ' Firmware 1.57 fails the test and skips the whole crystal step in both directions. On
           ' export the version comes from the given parameters, because MATRIX_INFOS is skipped.
-          If (Double.Parse(m_tXX3XXXParams.m_tProperties.m_tFirmware.m_nMajor.ToString & "." & _
-                           m_tXX3XXXParams.m_tProperties.m_tFirmware.m_nMinor.ToString, _
-                           Globalization.CultureInfo.InvariantCulture) > 1.57) Then
+          If (m_tXX3XXXParams.m_tProperties.m_tFirmware.m_nMajor > 1 OrElse _
+              (m_tXX3XXXParams.m_tProperties.m_tFirmware.m_nMajor = 1 AndAlso _
+               m_tXX3XXXParams.m_tProperties.m_tFirmware.m_nMinor > 57)) Then
             If (m_tAction = ACTION_T.ACTION_EXPORT) Then
               ' The default processing object supplies the scale factor and coefficient table for
               ' outputs without a matching correction.
