@@ -19,8 +19,9 @@ Public Class MessageBoxAlbevo
     ''' Returns the DialogResult of the button the user clicked.
     ''' </summary>
     Public Shared Function Show(ByVal p_tLanguage As LANGUAGE_T, ByVal bouttons As MessageBoxButtons, ByVal texte As String, ByVal titre As String) As DialogResult
-        Dim msgBox As New MessageBoxAlbevo(p_tLanguage, bouttons, texte, titre)
-        Return msgBox.ShowDialog()
+        Using msgBox As New MessageBoxAlbevo(p_tLanguage, bouttons, texte, titre)
+            Return msgBox.ShowDialog()
+        End Using
 
     End Function
 
