@@ -15,6 +15,7 @@ Public Module MyRegistry
         Dim lcuRegApp As RegistryKey = Nothing
         Dim lcuValueVar As Object = Nothing
 
+        Try
         lcuRegApp = Registry.CurrentUser
         If lcuRegApp Is Nothing Then
             Return
@@ -146,6 +147,15 @@ Public Module MyRegistry
 
         End If
 
+        Finally
+            If lcuRegKeyIP IsNot Nothing Then lcuRegKeyIP.Close()
+            If lcuRegKeyRS IsNot Nothing Then lcuRegKeyRS.Close()
+            If lcuRegKeyCom IsNot Nothing Then lcuRegKeyCom.Close()
+            If lcuRegKeySettings IsNot Nothing Then lcuRegKeySettings.Close()
+            If lcuAppRegKey IsNot Nothing Then lcuAppRegKey.Close()
+            If lcuRegUserRights IsNot Nothing Then lcuRegUserRights.Close()
+        End Try
+
     End Sub
 
     Public Sub SaveLanguage(ByVal p_tLanguage As LANGUAGE_T)
@@ -163,6 +173,7 @@ Public Module MyRegistry
         End If
 
         lcuAppRegKey.SetValue("Language", CByte(p_tLanguage), Microsoft.Win32.RegistryValueKind.DWord)
+        lcuAppRegKey.Close()
     End Sub
 
     Public Sub SaveComType(ByVal p_tComType As COM_TYPE_T)
@@ -180,6 +191,7 @@ Public Module MyRegistry
         End If
 
         lcuAppRegKey.SetValue("Type", CByte(p_tComType), Microsoft.Win32.RegistryValueKind.DWord)
+        lcuAppRegKey.Close()
     End Sub
 
     Public Sub SaveRS232ComParams(ByVal p_nPortComNum As Byte)
@@ -197,6 +209,7 @@ Public Module MyRegistry
         End If
 
         lcuAppRegKey.SetValue("Port", p_nPortComNum, Microsoft.Win32.RegistryValueKind.DWord)
+        lcuAppRegKey.Close()
     End Sub
 
     Public Sub SaveIPComParams(ByVal p_tIPComParamsList As ArrayList)
@@ -227,6 +240,7 @@ Public Module MyRegistry
         End If
 
         lcuAppRegKey.SetValue("IPComParamsList", lsIPComParams, Microsoft.Win32.RegistryValueKind.String)
+        lcuAppRegKey.Close()
 
     End Sub
 
@@ -249,6 +263,7 @@ Public Module MyRegistry
 
         lcuRegAppName.SetValue("AdminPassword", lcoDefaultUserRightsCfg.m_sAdminPassword, Microsoft.Win32.RegistryValueKind.String)
         lcuRegAppName.SetValue("PrevUserRights", CByte(lcoDefaultUserRightsCfg.m_tPrevLevel), Microsoft.Win32.RegistryValueKind.DWord)
+        lcuRegAppName.Close()
     End Sub
 
     Public Sub SavePrevUserRightsLevel(ByVal p_tPrevUserRightsLevel As USER_RIGHTS_LEVEL_T)
@@ -266,6 +281,7 @@ Public Module MyRegistry
         End If
 
         lcuRegAppName.SetValue("PrevUserRights", CByte(p_tPrevUserRightsLevel), Microsoft.Win32.RegistryValueKind.DWord)
+        lcuRegAppName.Close()
     End Sub
 
 End Module
