@@ -142,6 +142,7 @@ Public Class NoiseGateSettings
         tBtnSize = m_tGraphics.MeasureString(btnClose.Text, btnClose.Font)
         nBtnWidth = CInt(Math.Max(nBtnWidth, Fix(tBtnSize.Width) + nBtnXSpaceMargin))
         nBtnHeight = CInt(Math.Max(nBtnHeight, Fix(tBtnSize.Height) + nBtnYSpaceMargin))
+        m_tGraphics.Dispose()
 
         ' - Update position of buttons
         Dim nSpaceBetweenBtn As Integer = 5
