@@ -107,6 +107,8 @@ Public Class TestSignal
         nMaxButtonWidth = Math.Max(nMaxButtonWidth, Fix(fSize.Width) + nXMargin)
         nMaxButtonHeight = Math.Max(nMaxButtonHeight, Fix(fSize.Height) + nYMargin)
 
+        m_tGraphics.Dispose()
+
         Dim nBorderWidth As Integer = 5
         ' Centres the three equal-width buttons with two 5 px gaps, e.g. a 320 px form and 80 px
         ' buttons give (320 - 240 - 10) / 2 = 35.
