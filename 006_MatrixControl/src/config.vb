@@ -508,10 +508,10 @@ LoadParamErr:
                 If (l_tPeqQNoeud Is Nothing) Then GoTo LoadParamErr
 
                 Try
-                    ' Convert.ToSingle uses the current culture's decimal separator, as does
-                    ' the ToString in SaveOutsParams. A file is read with the separator of the
-                    ' machine loading it.
-                    p_tXX3XXXParams.m_tAudioOutputs(l_nOutNum).m_tPEQ.m_tPEQBands(l_nPeqBandNum).m_nQ = Convert.ToSingle(l_tPeqQNoeud.InnerText.Trim())
+                    ' The ToString in SaveOutsParams uses the current culture's decimal
+                    ' separator. Either a comma or a dot is accepted here as the decimal point,
+                    ' whatever the culture of the machine loading the file.
+                    p_tXX3XXXParams.m_tAudioOutputs(l_nOutNum).m_tPEQ.m_tPEQBands(l_nPeqBandNum).m_nQ = Convert.ToSingle(l_tPeqQNoeud.InnerText.Trim().Replace(","c, "."c), Globalization.CultureInfo.InvariantCulture)
                 Catch Ex As Exception
                     GoTo LoadParamErr
                 End Try

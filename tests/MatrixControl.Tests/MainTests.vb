@@ -43,13 +43,23 @@ Public Class MainTests
             Dim tParams As XX3XXXDefs.XX3XXX_PARAMS_T = tMain.CurrMatrixParams
             tParams.m_tAudioOutputs(2).m_tCrystal.m_nCodeType = tMain.g_HpsBouyers(1).CodeType
             tParams.m_tAudioOutputs(2).m_tCrystal.m_bState = True
+            tParams.m_tAudioOutputs(2).m_tPEQ.m_tPEQBands(1).m_nQ = 1.5F
             Dim tXml As Xml.XmlDocument = Nothing, sErrMsg As String = ""
-            Assert.True(Config.SaveXX3XXXCurrParamsIntoXmlDoc(tXml, tParams, False, sErrMsg))
-            Dim sPath As String = IO.Path.GetTempFileName()
-            tXml.Save(sPath)
+            Dim tCulture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
             Dim tLoaded As New XX3XXXDefs.XX3XXX_PARAMS_T
-            Assert.True(Config.LoadConfig(sPath, tLoaded, sErrMsg), sErrMsg)
-            IO.File.Delete(sPath)
+            Dim sPath As String = IO.Path.GetTempFileName()
+            ' Saved on a French system, loaded on an English one
+            Try
+                Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("fr-FR")
+                Assert.True(Config.SaveXX3XXXCurrParamsIntoXmlDoc(tXml, tParams, False, sErrMsg))
+                tXml.Save(sPath)
+                Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
+                Assert.True(Config.LoadConfig(sPath, tLoaded, sErrMsg), sErrMsg)
+            Finally
+                Threading.Thread.CurrentThread.CurrentCulture = tCulture
+                IO.File.Delete(sPath)
+            End Try
+            Assert.Equal(1.5F, tLoaded.m_tAudioOutputs(2).m_tPEQ.m_tPEQBands(1).m_nQ)
             Assert.Equal(tMain.g_HpsBouyers(1).CodeType, tLoaded.m_tAudioOutputs(2).m_tCrystal.m_nCodeType)
             Assert.True(tLoaded.m_tAudioOutputs(2).m_tCrystal.m_bState)
         End Using
