@@ -197,6 +197,8 @@ Public Class AudioOutput
             Exit Sub
         End If
 
+        m_bConnected = False
+
         ' The field is cleared after disposal, so the click handler that opened the dialog finds
         ' Nothing after ShowDialog returns and does not read it a second time.
         If Not (m_tPEQSettings Is Nothing) Then
@@ -660,6 +662,7 @@ Public Class AudioOutput
             SetMatrixOutName(sName)
         End If
 
+        oCapture.Dispose()
     End Sub
 
     Private Sub lblName_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblName.MouseEnter

@@ -217,6 +217,7 @@ Partial Public Class CTabGroups : Inherits CTabPolling
 
       ' The new name is only shown; Apply sends or stores it, Reset drops it.
       If tNameCapture.GetName(sName) Then SetName(nGroup, sName)
+      tNameCapture.Dispose()
 
    End Sub
    '

@@ -228,6 +228,7 @@ Public Class PEQSettings
         tSizeGainUnit = m_tGraphics.MeasureString(m_lblGainUnit(0).Text, Me.Font)
         nHeight_GainUnit = Fix(tSizeGainUnit.Height) + 2
         nWidth_GainUnit = Fix(tSizeGainUnit.Width) + 2
+        m_tGraphics.Dispose()
 
         For i = 0 To 4
             m_grpBand(i).Size = New System.Drawing.Size(110, 198)
