@@ -16,136 +16,136 @@ Public Module MyRegistry
         Dim lcuValueVar As Object = Nothing
 
         Try
-        lcuRegApp = Registry.CurrentUser
-        If lcuRegApp Is Nothing Then
-            Return
-        End If
-
-        lcuRegUserRights = lcuRegApp.OpenSubKey("Software\Albevo\" + Application.ProductName.Replace(" ", "") + "\Settings\UserRights\")
-        If lcuRegUserRights Is Nothing Then
-            InitUserRights()
-            lcuRegUserRights = lcuRegApp.OpenSubKey("Software\Albevo\" + Application.ProductName.Replace(" ", "") + "\Settings\UserRights\")
-            If lcuRegUserRights Is Nothing Then
+            lcuRegApp = Registry.CurrentUser
+            If lcuRegApp Is Nothing Then
                 Return
             End If
-        End If
 
-        lcuAppRegKey = lcuRegApp.OpenSubKey("Software\Albevo\" + Application.ProductName.Replace(" ", "") + "\")
-        If lcuAppRegKey Is Nothing Then
-            Return
-        End If
-
-        lcuRegKeySettings = lcuAppRegKey.OpenSubKey("Settings")
-        If lcuRegKeySettings Is Nothing Then
-            Return
-        End If
-
-        lcuValueVar = lcuRegKeySettings.GetValue("Language")
-        If lcuValueVar IsNot Nothing Then
-            Try
-                Select Case CByte(lcuValueVar)
-                    Case LANGUAGE_T.LANGUAGE_FR
-                        Main.g_tCurrLanguage = LANGUAGE_T.LANGUAGE_FR
-                    Case LANGUAGE_T.LANGUAGE_EN
-                        Main.g_tCurrLanguage = LANGUAGE_T.LANGUAGE_EN
-                    Case LANGUAGE_T.LANGUAGE_ES
-                        Main.g_tCurrLanguage = LANGUAGE_T.LANGUAGE_ES
-                    Case Else
-                        Main.g_tCurrLanguage = LANGUAGE_T.LANGUAGE_FR
-                End Select
-            Catch ex As Exception
-                'ignore
-            End Try
-        End If
-
-        lcuValueVar = lcuRegUserRights.GetValue("AdminPassword")
-        If lcuValueVar IsNot Nothing Then
-            Try
-                Dim lsPassword As String = CStr(lcuValueVar)
-                If lsPassword <> "" Then
-                    If lsPassword.Length > 20 Then
-                        lsPassword = lsPassword.Substring(0, 20)
-                    End If
-                    Main.g_tUserRightsConfig.m_sAdminPassword = lsPassword
+            lcuRegUserRights = lcuRegApp.OpenSubKey("Software\Albevo\" + Application.ProductName.Replace(" ", "") + "\Settings\UserRights\")
+            If lcuRegUserRights Is Nothing Then
+                InitUserRights()
+                lcuRegUserRights = lcuRegApp.OpenSubKey("Software\Albevo\" + Application.ProductName.Replace(" ", "") + "\Settings\UserRights\")
+                If lcuRegUserRights Is Nothing Then
+                    Return
                 End If
-            Catch ex As Exception
-                'ignore
-            End Try
-        End If
+            End If
 
-        lcuValueVar = lcuRegUserRights.GetValue("PrevUserRights")
-        If lcuValueVar IsNot Nothing Then
-            Try
-                Main.g_tUserRightsConfig.m_tPrevLevel = CType(CByte(lcuValueVar), USER_RIGHTS_LEVEL_T)
-            Catch ex As Exception
-                'ignore
-            End Try
-        End If
+            lcuAppRegKey = lcuRegApp.OpenSubKey("Software\Albevo\" + Application.ProductName.Replace(" ", "") + "\")
+            If lcuAppRegKey Is Nothing Then
+                Return
+            End If
 
-        lcuValueVar = lcuRegUserRights.GetValue("SuperUserMode")
-        If lcuValueVar IsNot Nothing Then
-            Try
-                Main.g_tUserRightsConfig.m_bSuperUserMode = CType(lcuValueVar, Boolean)
-            Catch ex As Exception
-                'ignore
-            End Try
-        End If
+            lcuRegKeySettings = lcuAppRegKey.OpenSubKey("Settings")
+            If lcuRegKeySettings Is Nothing Then
+                Return
+            End If
 
-        lcuRegKeyCom = lcuRegKeySettings.OpenSubKey("Com")
-        If lcuRegKeyCom Is Nothing Then
-            Return
-        End If
-
-        lcuValueVar = lcuRegKeyCom.GetValue("Type")
-        If lcuValueVar IsNot Nothing Then
-            Try
-                Main.g_tComType = CByte(lcuValueVar)
-            Catch ex As Exception
-                'ignore
-            End Try
-        End If
-
-        lcuRegKeyRS = lcuRegKeyCom.OpenSubKey("RS232")
-        If lcuRegKeyRS IsNot Nothing Then
-
-            lcuValueVar = lcuRegKeyRS.GetValue("Port")
+            lcuValueVar = lcuRegKeySettings.GetValue("Language")
             If lcuValueVar IsNot Nothing Then
                 Try
-                    Main.g_nComPortNum = CByte(lcuValueVar)
+                    Select Case CByte(lcuValueVar)
+                        Case LANGUAGE_T.LANGUAGE_FR
+                            Main.g_tCurrLanguage = LANGUAGE_T.LANGUAGE_FR
+                        Case LANGUAGE_T.LANGUAGE_EN
+                            Main.g_tCurrLanguage = LANGUAGE_T.LANGUAGE_EN
+                        Case LANGUAGE_T.LANGUAGE_ES
+                            Main.g_tCurrLanguage = LANGUAGE_T.LANGUAGE_ES
+                        Case Else
+                            Main.g_tCurrLanguage = LANGUAGE_T.LANGUAGE_FR
+                    End Select
                 Catch ex As Exception
                     'ignore
                 End Try
             End If
-        End If
 
-        lcuRegKeyIP = lcuRegKeyCom.OpenSubKey("IP")
-        If lcuRegKeyIP IsNot Nothing Then
-
-            lcuValueVar = lcuRegKeyIP.GetValue("IPComParamsList")
+            lcuValueVar = lcuRegUserRights.GetValue("AdminPassword")
             If lcuValueVar IsNot Nothing Then
                 Try
-                    Dim lsIPComParams As String = CStr(lcuValueVar)
-                    If lsIPComParams = "" Then
-                        Return
-                    End If
-
-                    Dim laParams As Array = lsIPComParams.Split(";"c)
-                    If laParams.Length() < 1 Then
-                        Return
-                    End If
-
-                    Dim lstParams As IP_RS_CONVERTER_PARAMS_T = Nothing
-                    For lnCpt As Byte = 0 To CByte(laParams.Length() - 1)
-                        If IPRSConvParamsCapture.ExtractIPComParamsFromTxt(CStr(laParams(lnCpt)), lstParams) Then
-                            Main.g_tIPComParamsList.Add(lstParams)
+                    Dim lsPassword As String = CStr(lcuValueVar)
+                    If lsPassword <> "" Then
+                        If lsPassword.Length > 20 Then
+                            lsPassword = lsPassword.Substring(0, 20)
                         End If
-                    Next
+                        Main.g_tUserRightsConfig.m_sAdminPassword = lsPassword
+                    End If
                 Catch ex As Exception
-                    Main.g_tIPComParamsList.Clear()
+                    'ignore
                 End Try
             End If
 
-        End If
+            lcuValueVar = lcuRegUserRights.GetValue("PrevUserRights")
+            If lcuValueVar IsNot Nothing Then
+                Try
+                    Main.g_tUserRightsConfig.m_tPrevLevel = CType(CByte(lcuValueVar), USER_RIGHTS_LEVEL_T)
+                Catch ex As Exception
+                    'ignore
+                End Try
+            End If
+
+            lcuValueVar = lcuRegUserRights.GetValue("SuperUserMode")
+            If lcuValueVar IsNot Nothing Then
+                Try
+                    Main.g_tUserRightsConfig.m_bSuperUserMode = CType(lcuValueVar, Boolean)
+                Catch ex As Exception
+                    'ignore
+                End Try
+            End If
+
+            lcuRegKeyCom = lcuRegKeySettings.OpenSubKey("Com")
+            If lcuRegKeyCom Is Nothing Then
+                Return
+            End If
+
+            lcuValueVar = lcuRegKeyCom.GetValue("Type")
+            If lcuValueVar IsNot Nothing Then
+                Try
+                    Main.g_tComType = CByte(lcuValueVar)
+                Catch ex As Exception
+                    'ignore
+                End Try
+            End If
+
+            lcuRegKeyRS = lcuRegKeyCom.OpenSubKey("RS232")
+            If lcuRegKeyRS IsNot Nothing Then
+
+                lcuValueVar = lcuRegKeyRS.GetValue("Port")
+                If lcuValueVar IsNot Nothing Then
+                    Try
+                        Main.g_nComPortNum = CByte(lcuValueVar)
+                    Catch ex As Exception
+                        'ignore
+                    End Try
+                End If
+            End If
+
+            lcuRegKeyIP = lcuRegKeyCom.OpenSubKey("IP")
+            If lcuRegKeyIP IsNot Nothing Then
+
+                lcuValueVar = lcuRegKeyIP.GetValue("IPComParamsList")
+                If lcuValueVar IsNot Nothing Then
+                    Try
+                        Dim lsIPComParams As String = CStr(lcuValueVar)
+                        If lsIPComParams = "" Then
+                            Return
+                        End If
+
+                        Dim laParams As Array = lsIPComParams.Split(";"c)
+                        If laParams.Length() < 1 Then
+                            Return
+                        End If
+
+                        Dim lstParams As IP_RS_CONVERTER_PARAMS_T = Nothing
+                        For lnCpt As Byte = 0 To CByte(laParams.Length() - 1)
+                            If IPRSConvParamsCapture.ExtractIPComParamsFromTxt(CStr(laParams(lnCpt)), lstParams) Then
+                                Main.g_tIPComParamsList.Add(lstParams)
+                            End If
+                        Next
+                    Catch ex As Exception
+                        Main.g_tIPComParamsList.Clear()
+                    End Try
+                End If
+
+            End If
 
         Finally
             If lcuRegKeyIP IsNot Nothing Then lcuRegKeyIP.Close()
