@@ -506,6 +506,7 @@ Public Class AcousticTreatment
         ' The button gets 10 pixels more height and 20 pixels more width than its text.
         nFullMaxProcHeight = Fix(nSizeTmp.Height) + 10
         nFullMaxProcWidth = Fix(nSizeTmp.Width) + 20
+        m_tGraphics.Dispose()
 
         ' Compute the headers label maximum size
         nFullMaxLstCoefsHeight = Math.Max(nFullMaxProcCodeHeight, nFullMaxNbOutsHeight)
@@ -837,20 +838,6 @@ Public Class AcousticTreatment
 
         ' Informations are unlock
         Main.g_bActionInProgr = False
-
-    End Sub
-
-    ''' -----------------------------------------------------------------------------------------------------------
-    ''' <summary>
-    ''' Form disposed: releases the measuring graphics.
-    ''' </summary>
-    ''' -----------------------------------------------------------------------------------------------------------
-    Private Sub AcousticTreatment_GraphicsDisposed(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Disposed
-
-        If m_tGraphics IsNot Nothing Then
-            m_tGraphics.Dispose()
-            m_tGraphics = Nothing
-        End If
 
     End Sub
 

@@ -125,7 +125,6 @@ Public Class CrystalSettings
         btnClose.Size = New Size(nMaxWidth, nMaxHeight)
         btnClose.Location = New Point(btnApply.Location.X + btnApply.Size.Width + nSpaceWidth, btnClose.Location.Y)
         m_tGraphics.Dispose()
-        m_tGraphics = Nothing
     End Sub
     '**********************************************************************************
     'Update Ctrl State
