@@ -517,11 +517,11 @@ Public Function GetOutCrystal(ByVal p_nIndex As Byte, ByRef p_pbState As Byte, B
     End Function
 
     ''' <summary>
-    ''' p_pbState is ByRef Boolean. Boolean is not blittable, so the marshaller converts the one
-    ''' value passed through a temporary BOOL instead of handing over the caller's memory.
+    ''' p_pbState is one Byte per output, as in GetOutsCrystals, so the caller's array is handed
+    ''' over under the array rule above.
     ''' </summary>
     <DllImport("MatrixDriver.dll", CharSet:=CharSet.Auto, SetLastError:=True)> _
-    Public Function SetOutsCrystals(ByRef p_pbState As Boolean, ByRef p_pnCodeType As Byte, ByRef p_pnFacteurEchelle As UInt32, ByRef p_pnCoeffs As UInt32) As Boolean
+    Public Function SetOutsCrystals(ByRef p_pbState As Byte, ByRef p_pnCodeType As Byte, ByRef p_pnFacteurEchelle As UInt32, ByRef p_pnCoeffs As UInt32) As Boolean
     End Function
 
 #End Region

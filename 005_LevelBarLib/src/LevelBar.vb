@@ -139,9 +139,9 @@ Imports System
            m_nScaleValues(6) = 5
            m_nScaleValues(7) = 10
            m_nScaleValues(8) = 15
-           ' The last entry, not the largest, becomes the scale maximum. With these values, Value
-           ' and the thresholds are capped at 10.
-           m_nScaleValues(9) = 10
+           ' The last entry becomes the scale maximum, so Value and the thresholds are capped at
+           ' 20.
+           m_nScaleValues(9) = 20
 
            '
            '  Initialise la valeur maximale de la graguation.
@@ -229,7 +229,7 @@ Imports System
                '
                If (Value > m_nScaleValues(m_nScaleValues.Length - 1)) Then
                    ' Thresholds are clamped to the first and last graduations. With the default
-                   ' scale, 25 is stored as 10 and -80 as -60.
+                   ' scale, 25 is stored as 20 and -80 as -60.
                    m_nMusicModDetectThreshold = m_nScaleValues(m_nScaleValues.Length - 1)
                ElseIf (Value < m_nScaleValues(0)) Then
                    m_nMusicModDetectThreshold = m_nScaleValues(0)
@@ -273,8 +273,8 @@ Imports System
        ''' </summary>
        <Category("Behavior"), Global.System.ComponentModel.Description("Obtient ou définit la valeur numérique représentant la position courante du vu-mètre.")> Public Property Value() As Integer
            Get
-               ' Returns the clamped value, so after setting 20 on the default scale this reads
-               ' 10.
+               ' Returns the clamped value, so after setting 25 on the default scale this reads
+               ' 20.
                Return m_nValue
            End Get
            Set(ByVal Value As Integer)
@@ -312,7 +312,7 @@ Imports System
                    '
                    If Value < m_nScaleMinValue Then
                        ' Out-of-range values are clamped. On the default scale, -80 shows as -60
-                       ' and 20 as 10.
+                       ' and 25 as 20.
                        m_nValue = m_nScaleMinValue
                    Else
                        m_nValue = Value

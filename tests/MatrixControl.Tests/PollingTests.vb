@@ -45,6 +45,14 @@ Public Class PollingTests
     End Sub
 
     <Fact>
+    Public Sub ALevelBarOnItsDefaultScaleShowsLevelsUpToItsTopGraduation()
+        Using tBar As New LevelBarLib.LevelBar
+            tBar.Value = 15
+            Assert.Equal(15, tBar.Value)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub FailingRequestsTurnTheStateYellowThenCloseTheLink()
         Dim tTab As CTabControl = Nothing
         Using tMain As MatrixControl.Main = ConnectedControlTab(tTab)
